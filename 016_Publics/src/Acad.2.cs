@@ -8,16 +8,8 @@ using System.Linq;
 
 namespace Publics
 {
-    public class Acad : Methods
+    public partial class Acad : Methods
     {
-        #region 【图元】
-        private Entity c_Text = null;
-        private Entity c_Line = null;
-        private Entity c_Arc = null;
-        #endregion
-        #region 【全局变量】
-        public static GlobalSetup g_setup = null;
-        #endregion
         #region 【公共类】
         //------------------框选直线并进行线长匹配--------------------
         public List<int> PickLineLength(int zdkj, int ydkj, int color, int bzzg, string bhq, int bhh)

@@ -39,10 +39,10 @@ namespace Publics
                 this.AddLayer("测量层", 3);
                 if (num == 1)
                 {
-                    SelectionSet set = base.mySelectionSets("Text", "");
+                    SelectionSet set = mySelectionSets("Text", "");
                     if (set.Count > 0)
                     {
-                        base.BoFang_bool("警告.wav");
+                        BoFang_bool("警告.wav");
                     }
                     for (int i = 0; i < set.Count; i++)
                     {
@@ -85,13 +85,13 @@ namespace Publics
                         array = ToCAD.Utility.GetPoint("请指定第一点:");
                         values.Add(array[0]);
                         values.Add(array[1]);
-                        base.BoFang_bool("警告.wav");
+                        BoFang_bool("警告.wav");
                         // Each segment starts at the point before it; cancelling ends the loop,
                         // and the points picked up to then are kept.
                         for (int i = 0; i < 100; i++)
                         {
                             pt = ToCAD.Utility.GetPoint(array, "请指定下一点:");
-                            base.BoFang_bool("警告.wav");
+                            BoFang_bool("警告.wav");
                             double num5 = Math.Abs((double) (array[0] - pt[0]));
                             double num6 = Math.Abs((double) (array[1] - pt[1]));
                             double num7 = ceiling(Math.Sqrt((double) ((num5 * num5) + (num6 * num6))), 5);
@@ -119,8 +119,8 @@ namespace Publics
                 }
                 if (num == 4)
                 {
-                    SelectionSet set = base.mySelectionSets("实体", "");
-                    base.BoFang_bool("警告.wav");
+                    SelectionSet set = mySelectionSets("实体", "");
+                    BoFang_bool("警告.wav");
                     for (int i = 0; i < set.Count; i++)
                     {
                         if (set[i].ObjectName == "AcDbLine")
@@ -167,8 +167,8 @@ namespace Publics
                 }
                 if (num == 5)
                 {
-                    SelectionSet set = base.mySelectionSets("Text,MTEXT,Dimension", "");
-                    base.BoFang_bool("警告.wav");
+                    SelectionSet set = mySelectionSets("Text,MTEXT,Dimension", "");
+                    BoFang_bool("警告.wav");
                     for (int i = 0; i < set.Count; i++)
                     {
                         if (set[i].ObjectName == "AcDbText")
@@ -193,8 +193,8 @@ namespace Publics
                 }
                 if (num == 6)
                 {
-                    SelectionSet set = base.mySelectionSets("AcDbPolyline", "");
-                    base.BoFang_bool("警告.wav");
+                    SelectionSet set = mySelectionSets("AcDbPolyline", "");
+                    BoFang_bool("警告.wav");
                     for (int i = 0; i < set.Count; i++)
                     {
                         this.c_PLine = set[i];
@@ -211,7 +211,7 @@ namespace Publics
             }
             catch (Exception exception)
             {
-                base.SetWindow(1);
+                SetWindow(1);
                 MessageBox.Show(exception.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
             return list;
@@ -225,8 +225,8 @@ namespace Publics
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void Liangbianhao_tongji(string xdzf, string bhsx, int id, int bzzg)
         {
-            base.BoFang("Voice.wav");
-            SelectionSet set = base.mySelectionSets("Text", "");
+            BoFang("Voice.wav");
+            SelectionSet set = mySelectionSets("Text", "");
             if (set != null)
             {
                 string str = "XXXXXXXX";
@@ -237,7 +237,7 @@ namespace Publics
                     xdzf = "L-Liang";
                     str = "XXLLHH";
                 }
-                base.TextTypy("romans.shx", 0.8f);
+                TextTypy("romans.shx", 0.8f);
                 DataTable table = new DataTable();
                 table.Columns.Add("text", typeof(string));
                 table.Columns.Add("x", typeof(double));
@@ -458,8 +458,8 @@ namespace Publics
             table.Columns.Add("highly", typeof(double));
             table.Columns.Add("x1", typeof(double));
             table.Columns.Add("y1", typeof(double));
-            base.BoFang("Voice.wav");
-            SelectionSet set = base.mySelectionSets("Text", "");
+            BoFang("Voice.wav");
+            SelectionSet set = mySelectionSets("Text", "");
             if (set != null)
             {
                 // Input "prefix+start+height", for example "底板+1+500"; missing parts keep the
@@ -552,7 +552,7 @@ namespace Publics
             float num = 1f;
             try
             {
-                SelectionSet set = base.mySelectionSets("Text,MTEXT,Dimension", "");
+                SelectionSet set = mySelectionSets("Text,MTEXT,Dimension", "");
                 if (set[0].ObjectName == "AcDbBlockReference")
                 {
                     Entity entity = set[0];
@@ -570,7 +570,7 @@ namespace Publics
                     float num2 = this.GetNumeric(set[0]);
                     if (num2 > 0f)
                     {
-                        num = num2 / base.MeasuringLength1("请指定线的起点：", false);
+                        num = num2 / MeasuringLength1("请指定线的起点：", false);
                     }
                     return num;
                 }

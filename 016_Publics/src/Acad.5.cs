@@ -19,12 +19,8 @@ using System.Collections;
 
 namespace Publics
 {
-    public class Acad: Methods
+    public partial class Acad: Methods
     {
-        Entity c_Text;
-        Entity c_PLine;
-        Entity c_Line;
-        public static GlobalSetup g_setup;
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         int fanhuifangxiang(SelectionSet mySel)

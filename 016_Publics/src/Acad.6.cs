@@ -80,8 +80,8 @@ namespace Publics
 				catch
 				{
 				}
-				this.BoFang("text");
-				ToCAD.SelectionSet selectionSets = this.mySelectionSets("text", "");
+				BoFang("text");
+				ToCAD.SelectionSet selectionSets = mySelectionSets("text", "");
 				int count = selectionSets.Count;
 				num2 = 0;
 				while (num2 < count)
@@ -104,8 +104,8 @@ namespace Publics
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void PickEmbeddedColumnSize_lg(ref string gj2, ref int cd, ref int gs, int color)
 		{
-			this.BoFang("hole");
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("hole", "");
+			BoFang("hole");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("hole", "");
 			int count = selectionSets.Count;
 			int num = 0;
 			while (num < count)
@@ -114,8 +114,8 @@ namespace Publics
 				gs++;
 				num++;
 			}
-			this.BoFang("text");
-			selectionSets = this.mySelectionSets("text", "");
+			BoFang("text");
+			selectionSets = mySelectionSets("text", "");
 			count = selectionSets.Count;
 			num = 0;
 			while (num < count)
@@ -148,8 +148,8 @@ namespace Publics
 			dataTable2.Columns.Add("编号", typeof(string));
 			dataTable2.Columns.Add("X", typeof(int));
 			dataTable2.Columns.Add("Y", typeof(int));
-			this.BoFang("text");
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("num", "");
+			BoFang("text");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("num", "");
 			int count = selectionSets.Count;
 			int num = 0;
 			while (num < count)
@@ -234,7 +234,7 @@ namespace Publics
 		{
 			for (int i = 0; i < 100; i++)
 			{
-				ToCAD.SelectionSet selectionSets = this.mySelectionSets("config", "");
+				ToCAD.SelectionSet selectionSets = mySelectionSets("config", "");
 				bool flag = selectionSets.Count == 0;
 				if (flag)
 					break;
@@ -284,7 +284,7 @@ namespace Publics
 			DataTable dataTable = new DataTable();
 			dataTable.Columns.Add("X", typeof(double));
 			dataTable.Columns.Add("Y", typeof(double));
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("hther", "");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("hther", "");
 			int count = selectionSets.Count;
 			for (int i = 0; i < count; i++)
 			{
@@ -304,7 +304,7 @@ namespace Publics
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void kz_shujutiaozheng(int tzfs)
 		{
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("text", "");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("text", "");
 			int count = selectionSets.Count;
 			bool flag = count == 0;
 			if (!flag)
@@ -414,7 +414,7 @@ namespace Publics
 		public ArrayList huoquzigao_wenzi()
 		{
 			ArrayList result = new ArrayList();
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("text", "");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("text", "");
 			int count = selectionSets.Count;
 			bool flag = count > 0;
 			if (flag)
@@ -442,8 +442,8 @@ namespace Publics
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void MB_PickPillarData(ref string zhuhao, ref float Bcc, ref float Hcc, int color)
 		{
-			this.BoFang("text");
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("text", "");
+			BoFang("text");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("text", "");
 			int count = selectionSets.Count;
 			int num = 0;
 			while (num < count)
@@ -478,16 +478,16 @@ namespace Publics
 			{
 				if (!flag3)
 				{
-					this.BoFang("rectangleW");
-					selectionSets = this.mySelectionSets("text", "");
+					BoFang("rectangleW");
+					selectionSets = mySelectionSets("text", "");
 					num = 0;
 					while (num < selectionSets.Count)
 					{
 						Bcc += (float)((int)Math.Round((double)this.GetNumeric(selectionSets[num])));
 						num++;
 					}
-					this.BoFang("rectangleH");
-					selectionSets = this.mySelectionSets("text", "");
+					BoFang("rectangleH");
+					selectionSets = mySelectionSets("text", "");
 					num = 0;
 					while (num < selectionSets.Count)
 					{
@@ -521,8 +521,8 @@ namespace Publics
 		public string[] MB_GetPolyLine_GetAreaLength(float bl, float lineW, int color, float bzzg)
 		{
 			string[] array = new string[2];
-			this.BoFang("pick");
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("pick", "");
+			BoFang("pick");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("pick", "");
 			bool flag = selectionSets.Count > 0;
 			if (flag)
 			{
@@ -624,8 +624,8 @@ namespace Publics
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		public void MB_PickBeamData(ref string gjmc, ref int sl, ref int ks, ref string tiao, ref float Bcc, ref float Hcc, int color)
 		{
-			this.BoFang("text");
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("text", "");
+			BoFang("text");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("text", "");
 			int count = selectionSets.Count;
 			checked
 			{
@@ -696,8 +696,8 @@ namespace Publics
 		public List<string[]> MB_NormalPositionSection(int color)
 		{
 			List<string[]> list = new List<string[]>();
-			this.BoFang("太平祥符2");
-			ToCAD.SelectionSet selectionSets = this.mySelectionSets("text", "");
+			BoFang("太平祥符2");
+			ToCAD.SelectionSet selectionSets = mySelectionSets("text", "");
 			checked
 			{
 				for (int num = 0; num < selectionSets.Count; num++)

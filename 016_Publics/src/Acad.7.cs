@@ -14,17 +14,12 @@ using System.Media;
 namespace Publics
 {
     //柱子界面所有方法
-    public class Acad : Methods
+    public partial class Acad : Methods
     {
-        //接收Dim直径标注中的TEXT
-        private Entity c_Text;
-        private Entity c_PLine;
-        private Entity c_Line;
         public Acad()
         {
         }
 
-        public static GlobalSetup g_setup;
         #region 修改普通标注字母
         //柱子：普通标注的字母
         public double[] MB_NormalPositionSection_tiao(int color)

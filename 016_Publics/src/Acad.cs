@@ -15,7 +15,7 @@ namespace Publics
     /// <summary>
     /// 和CAD相关的类
     /// </summary>
-    public class Acad : Methods
+    public partial class Acad : Methods
     {
         Entity c_Text, c_PLine, c_Line, c_Arc;
         /// <summary>
@@ -110,7 +110,6 @@ namespace Publics
             }
         }
 
-        static SoundPlayer player;
 
         /// <summary>
         /// 交互方式选择实体
@@ -295,7 +294,7 @@ namespace Publics
         {
             for (int i = 0; i < Layers.Count; i++)
             {
-                Layers[i].LayerOn = OnOff;
+                Layers.Item(i).LayerOn = OnOff;
             }
         }
         /// <summary>
@@ -309,9 +308,9 @@ namespace Publics
             {
                 for (int j = 0; j < Layers.Count; j++)
                 {
-                    if (layerName[i].Equals(Layers[j].Name))
+                    if (layerName[i].Equals(Layers.Item(j).Name))
                     {
-                        Layers[j].LayerOn = OnOff;
+                        Layers.Item(j).LayerOn = OnOff;
                         break;
                     }
                 }
@@ -331,14 +330,14 @@ namespace Publics
                 {
                     // The match uses Contains on each listed name, so a layer whose name is a
                     // substring of a listed name also stays untouched.
-                    if (layerName[j].Contains(Layers[i].Name))
+                    if (layerName[j].Contains(Layers.Item(i).Name))
                     {
                         b = true;
                         break;
                     }
                 }
                 if (!b)
-                    Layers[i].LayerOn = OnOff;
+                    Layers.Item(i).LayerOn = OnOff;
             }
         }
         /// <summary>

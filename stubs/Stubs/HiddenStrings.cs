@@ -1,0 +1,27 @@
+// Stand-ins for the lookups through which the code hides its own strings. They decode nothing
+// and hold none of the program's texts: each returns a token made from its number alone, the same
+// token for the same number.
+namespace q3uifC6dT931xg0UY6
+{
+    public static class KYJngMCOCJNSf8T7gH
+    {
+        public static string Ushn1vyok(int id) { return "#" + id.ToString("X"); }
+    }
+}
+
+namespace Wb_bangzhu
+{
+    public static class DialogContent
+    {
+        public static string Ushn1vyok(int id) { return q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(id); }
+    }
+}
+
+namespace dradatra.CSShareDateStatic
+{
+    /// <summary>Stand-in for softkey's message-text lookup: it returns its key.</summary>
+    public static class CELanguageSet
+    {
+        public static string Language(string key) { return key; }
+    }
+}
