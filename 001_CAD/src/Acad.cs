@@ -299,7 +299,7 @@ namespace CAD
         public static string[] 钢筋数组(string pj)
         {
             string[] arr = { "", "", "", "", "", "" };
-            string pattern = @"S([\d]+)@(\d{3}+)<?(\d{3}+)?>?(\d+)?\((\d+)\)";     //标准形式
+            string pattern = @"(?<dj>S)(?<bj>[\d]+)@(?<fj>\d{3})<?(?<jj>\d{3})?>?(?<jc>\d+)?\((?<sl>\d+)\)";     //标准形式
             if (Regex.IsMatch(pj, pattern))
             {
                 Match matc = Regex.Match(pj, pattern);

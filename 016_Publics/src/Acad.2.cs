@@ -298,8 +298,8 @@ namespace Publics
         {
             //选择文字
             string noStr = "";
-            // The prompt repeats until an entity with a layer name is picked. Exceptions from the
-            // pick are ignored and the prompt is asked again.
+            // The prompt repeats until an entity with a layer name is picked. A cancelled pick ends
+            // the command.
             do
             {
                 try
@@ -307,7 +307,7 @@ namespace Publics
                     c_Text = Utility.GetEntity("选择需要图层拆分的字符 ");
                     noStr = c_Text.Layer.ToString();
                 }
-                catch { }
+                catch { return; }
             } while (noStr == "");
 
             BoFang("(ssget '((0 . \"TEXT\")))");

@@ -88,8 +88,6 @@ namespace Publics
                         string mp3 = Application.StartupPath + "\\cs\\" + txt + ".mp3";
                         if (File.Exists(mp3))
                         {
-                            // player is a static field that this class never creates, so these
-                            // calls depend on it being assigned elsewhere.
                             player.SoundLocation = mp3;
                             player.LoadAsync();
                             player.Play();
@@ -453,9 +451,8 @@ namespace Publics
             else
             {
                 wzbz = thgjfh(wzbz, g_setup.yjgfh, g_setup.ejgfh, g_setup.sjgfh, g_setup.sijgfh);
-                // Only the first match is read. The named groups E, D and C do not exist in this
-                // pattern, so Groups["E"] and the others return empty values.
-                string rgx = @"(E|D|C)(B)(\d+)";
+                // Only the first match is read: grade E, diameter D and, where given, spacing C.
+                string rgx = @"(?<E>E|D|C|B)(?<D>\d+)(?<C>@\d+)?";
                 if (Regex.IsMatch(wzbz, rgx))
                 {
                     Match r = Regex.Match(wzbz, rgx);
@@ -481,7 +478,7 @@ namespace Publics
             else
             {
                 wzbz = thgjfh(wzbz, g_setup.yjgfh, g_setup.ejgfh, g_setup.sjgfh, g_setup.sijgfh);
-                string rgx = @"(E|D)(B)(\d+)";
+                string rgx = @"(?<E>E|D|C|B)(?<D>\d+)@(?<C>\d+)";
                 if (Regex.IsMatch(wzbz, rgx))
                 {
                     Match r = Regex.Match(wzbz, rgx);
@@ -649,9 +646,10 @@ namespace Publics
             {
                 c_PLine = ss[i];
                 // Thickness is formatted as a 15-digit zero-padded integer and read as fixed
-                // fields: digits 1-2 are the count, 3-4 the segment code, 11-14 the size, digit 15
+                // fields: digits 1-2 are the count, 3-4 the segment code, 11-14 the size, digit 14
                 // the joint code. Example: 012030000000250 gives count 12, code 03, size 250 and
-                // joint character "0"; any fractional part is rounded away by the format.
+                // joint character "0" (the size's last digit); any fractional part is rounded away
+                // by the format.
                 string j = c_PLine.Thickness.ToString("000000000000000");
                 int shuliang = int.Parse(j.Substring(1, 2));
                 int duanshu = FanHuiDuanShu(int.Parse(j.Substring(3, 2)));
@@ -659,7 +657,7 @@ namespace Publics
                 // The joint field is a single character, so only "6" can match in jietouzhuanhuan;
                 // the other codes there are two characters long, and anything else yields an empty
                 // string.
-                string jietou = jietouzhuanhuan(j.Substring(15, 1));
+                string jietou = jietouzhuanhuan(j.Substring(14, 1));
                 string wzjt = jietou;
                 if (jietou != "无") wzjt += chicun;
                 double[] p4 = new double[3];//端点

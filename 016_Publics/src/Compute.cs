@@ -40,10 +40,8 @@ namespace Publics
                         mathdata = math1 * math2;
                     if (mathsope == "/")
                         mathdata = math1 / math2;
-                    // The matched text is rebuilt from the parsed values, with the operator
-                    // escaped as a regex literal. For "1.50+2", Val gives 1.5, so the pattern
-                    // becomes "1.5\+2".
-                    string mathstemp = math1 + @"\" + mathsope + math2;
+                    // The matched text itself, escaped as a regex literal, is what gets replaced.
+                    string mathstemp = Regex.Escape(mathstxt);
                     //针对My正则表达式开始而设置
                     // 表达式转换并计算
                     Regex mathsreplace = new Regex(mathstemp);
@@ -117,6 +115,7 @@ namespace Publics
                 //查出表达式
                 string Expression = m.Groups[1].Value;
                 //对表达式 进行分数运算
+                FourOperations(ref  Expression, @"([\*/])");
                 Variable_Compute(ref  Expression);
                 FourOperations(ref  Expression, @"(\-)");
                 FourOperations(ref  Expression, @"(\+)");
@@ -138,13 +137,13 @@ namespace Publics
         {
             //除去空格
             string newtxt = txt.Replace(" ", "");
-            // Brackets are resolved first, then fractions, then minus, then plus; only these
-            // operator passes run, so "*" and "/" between whole terms are not evaluated here.
+            // Brackets are resolved first, then "*" and "/" from left to right, then fractions,
+            // then minus, then plus.
             Brackets_Compute(ref  newtxt);
+            FourOperations(ref  newtxt, @"([\*/])");
             Variable_Compute(ref  newtxt);
             FourOperations(ref  newtxt, @"(\-)");
             FourOperations(ref  newtxt, @"(\+)");
-            // The result is returned as text and may still be a fraction such as "4/6".
             return newtxt;
         }
     }

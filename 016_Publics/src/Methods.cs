@@ -429,7 +429,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public string gjjb(string pj)
          {
-             Regex reg = new Regex(@"[吊竖顶边横砼筋连补n]{1}");
+             Regex reg = new Regex(@"[A-Zn]{1}");
              return reg.Match(pj).Value;
          }
          /// <summary>
@@ -440,7 +440,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public float gjzj(string pj)
          {
-             const string str = @"([吊竖顶边横砼筋连补n]+)(\d+)";
+             const string str = @"([A-Zn]+)(\d+)";
              Match match = Regex.Match(pj, str);
              float result = float.Parse(match.Groups[2].Value);
              return result;
@@ -745,7 +745,7 @@ namespace Publics
          public int mgcd(string pj, string mgcs, int zxcd)//250
          {
              
-             const string str = @"(\d+)([\x4e00-\x9fa5]+)";
+             const string str = @"([A-Z])(\d+)";
              Match match = Regex.Match(pj, str);
              string jb = match.Groups[1].Value;
              float zj = float.Parse(match.Groups[2].Value);
