@@ -23,7 +23,6 @@ using FoldedBeam;
 using ModeOpen;
 using Wb_bangzhu;
 using softkeys;
-using TwsDetectors;
 
 namespace UI
 {
@@ -102,7 +101,7 @@ namespace UI
 	            			}
 	            			else
 	            			{
-	            				TwsDetectors.Tws twts= new TwsDetectors.Tws();	
+	            				Tws twts= new Tws();	
 								string sPath="";
 								int iret=twts.FindPort(0,ref sPath);	
 								if(iret!=0)
@@ -247,7 +246,7 @@ namespace UI
 	            			}
 	            			else
 	            			{
-	            				TwsDetectors.Tws twts= new TwsDetectors.Tws();	
+	            				Tws twts= new Tws();	
 								string sPath="";
 								int iret=twts.FindPort(0,ref sPath);	
 								if(iret!=0)
@@ -356,7 +355,7 @@ namespace UI
 	            			}
 	            			else
 	            			{
-	            				TwsDetectors.Tws twts= new TwsDetectors.Tws();	
+	            				Tws twts= new Tws();	
 								string sPath="";
 								int iret=twts.FindPort(0,ref sPath);	
 								if(iret!=0)
