@@ -67,7 +67,7 @@ namespace ToCAD
         /// (x,y x,y ...), closed, width, thickness, textat, override, scale. "LAYER\tname=..\tcolor=.."
         /// declares a layer.
         /// </summary>
-        public static void Parse(IEnumerable<string> lines)
+        internal static void Parse(IEnumerable<string> lines)
         {
             foreach (string raw in lines)
             {
@@ -355,14 +355,14 @@ namespace ToCAD
         public int Color { get { return d.Color; } set { d.Color = value; } }
         public string Layer { get { return d.Layer; } set { ToCAD.Layers.Add(value); d.Layer = value; } }
         public string TextString { get { return d.TextString; } set { d.TextString = value; } }
-        public string StyleName { get { return d.StyleName; } set { d.StyleName = value; } }
+        internal string StyleName { get { return d.StyleName; } set { d.StyleName = value; } }
         public acAlignment Alignment { get { return d.Alignment; } set { d.Alignment = value; } }
         public double[] InsertionPoint { get { return d.InsertionPoint; } set { d.InsertionPoint = value; } }
         public double Height { get { return d.Height; } set { d.Height = value; } }
         public double Rotation { get { return d.Rotation; } set { d.Rotation = value; } }
         public double Radius { get { return d.Radius; } set { d.Radius = value; } }
-        public double StartAngle { get { return d.StartAngle; } set { d.StartAngle = value; } }
-        public double EndAngle { get { return d.EndAngle; } set { d.EndAngle = value; } }
+        internal double StartAngle { get { return d.StartAngle; } set { d.StartAngle = value; } }
+        internal double EndAngle { get { return d.EndAngle; } set { d.EndAngle = value; } }
         public double[] Center { get { return d.Center; } set { d.Center = value; } }
         public double ConstantWidth { get { return d.ConstantWidth; } set { d.ConstantWidth = value; } }
         /// <summary>Kept exactly: the program stores up to 15 digits of data in it.</summary>
