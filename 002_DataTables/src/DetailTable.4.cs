@@ -3,13 +3,8 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Drawing.Imaging;
 using System.Runtime.CompilerServices;
-using DataTables.Properties;
 using System.Windows.Forms;
 using Publics;
-using iTextSharp.text;
-using iTextSharp.text.pdf;
-using iTextSharp.text.pdf.fonts;
-using iTextSharp.text.pdf.draw;
 namespace DataTables
 {
     public partial class DetailTable

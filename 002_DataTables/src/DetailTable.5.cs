@@ -6,7 +6,6 @@ using Publics;//一些公共函數
 using System.Drawing;// 使用畫刀繪製工程圖圖形
 using System.Collections;//ArrayList
 using System.Runtime.CompilerServices;
-using iTextSharp.text.pdf.parser;//pdf字段的查找類
 using q3uifC6dT931xg0UY6;
 
 namespace DataTables

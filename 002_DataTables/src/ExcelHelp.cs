@@ -9,7 +9,6 @@ using System.Text.RegularExpressions;
 using System.Collections.Generic;
 
 using Publics;
-using Cards;
 
 using NPOI.HSSF.UserModel;
 using NPOI.SS.UserModel;

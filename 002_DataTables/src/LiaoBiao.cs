@@ -1,5 +1,4 @@
 using Ediagram;
-using Ediagram.Properties;
 using System;
 using System.Collections.Generic;
 using System.Collections;

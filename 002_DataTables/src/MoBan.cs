@@ -354,7 +354,7 @@ namespace DataTables
                 }
                 else if (ItemText == "行高")
                 {
-                    string str = InputBox.ShowInputBox("行高", "行高(10-200)", "30");
+                    string str = Publics.InputBox1.ShowInputBox("行高", "行高(10-200)", "30");
                     if (str == "") return;
                     int j = TextToInt(str);
                     // Clamps the input to 10–200 before scaling. Text that is not a number ends up

@@ -18,7 +18,6 @@ using NPOI.SS.UserModel;
 using NPOI.HSSF.Util;
 using NPOI.POIFS.Storage;
 using System.Security.Cryptography;
-using Cards;
 
 namespace DataTables
 {

@@ -34,6 +34,7 @@ namespace Publics
         public string[] cnn1_arr;
         public string[] cnn2_arr;
         public static string szbl = "";
+        public static float xtxsbl = 1f;//显示比例
         public string data1 = "";
         public string data2 = "";
         public string data3 = "";

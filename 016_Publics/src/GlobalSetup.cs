@@ -23,6 +23,7 @@ namespace Publics
 		public float bzzg;//班组工资上限
 		public float bzzk;//班组扣工资比例
 		public float hxxk;//核销扣款
+		public static System.Data.DataTable jiantu0 = new System.Data.DataTable { Columns = { "Jiantuh", "Bjjg" } };//简图边角结构
 		public int sqhwzys;//申请货物的颜色设置，文本框颜色
 		public int gldydx;//系统查询打印几行
 		public string tcgl;//退出系统时的方式
