@@ -4,9 +4,11 @@
 set -eo pipefail
 cd "$(dirname "$0")"
 dotnet build Rebar.slnx -nologo -v q
-runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+# The runner is copied beside the tests, so Application.StartupPath is build/tests, where the
+# parts' data (Array\DataTable.dat ...) is copied.
+cp -u "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* build/tests/
 export MONO_IOMAP=all
-run=(mono "$runner" Tests.dll -parallel none)
+run=(timeout 1200 mono xunit.console.exe Tests.dll -parallel none)
 [ -n "$DISPLAY" ] || run=(xvfb-run -a "${run[@]}")
 cd build/tests
 set +e

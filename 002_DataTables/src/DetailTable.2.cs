@@ -15,17 +15,17 @@ namespace DataTables
             {
                 string cName = dgv.Columns[col].Name;
                 // Only edits to the data, size and count-formula columns trigger a recalculation.
-                if (cName != "gs" && cName != "cd" && cName != "jsgs") return;
-                strData = (string)dgv["gs", row].Value;
-                string diameter = (string)dgv["gg", row].Value;
+                if (cName != "Number2" && cName != "Number10" && cName != "Number12") return;
+                strData = (string)dgv["Number6", row].Value;
+                string diameter = (string)dgv["Number16", row].Value;
                 // The length is recalculated only when the size and the length formula are both
                 // present; the piece count is recalculated only when a count formula is present as
                 // well.
-                if (dgv["cd", row].Value != null && dgv["cd", row].Value.ToString() != "" && dgv["cdgs", row].Value != null)
+                if (dgv["Number10", row].Value != null && dgv["Number10", row].Value.ToString() != "" && dgv["Number7", row].Value != null)
                 {
-                    string formula = dgv["cdgs", row].Value.ToString();
-                    dgv["cd", row].Value = met.gjjbzh(dgv["cd", row].Value.ToString());
-                    string s = dgv["cd", row].Value.ToString();
+                    string formula = dgv["Number7", row].Value.ToString();
+                    dgv["Number10", row].Value = met.gjjbzh(dgv["Number10", row].Value.ToString());
+                    string s = dgv["Number10", row].Value.ToString();
                     if (formula == null || formula == "")
                     {
                         MessageBox.Show("长度公式不能为空。");
@@ -33,10 +33,10 @@ namespace DataTables
                     }
                     // The "cd" value starts with a one-character prefix; Substring(1) passes only
                     // the size part on to the length and weight calculations.
-                    dgv["gzcd", row].Value = this.LengthCompute(strData, formula, s.Substring(1), diameter);
-                    if (dgv["jsgs", row].Value != null && dgv["jsgs", row].Value.ToString() != "")
+                    dgv["Number11", row].Value = this.LengthCompute(strData, formula, s.Substring(1), diameter);
+                    if (dgv["Number12", row].Value != null && dgv["Number12", row].Value.ToString() != "")
                     {
-                        string quantityFormula = dgv["jsgs", row].Value.ToString();
+                        string quantityFormula = dgv["Number12", row].Value.ToString();
                         int count = 0;
                         // A count formula is either a single integer or "a*b" (for example "4*6"
                         // gives 24); int.Parse throws on anything else, and the catch below shows
@@ -50,11 +50,11 @@ namespace DataTables
                         {
                             count = int.Parse(quantityFormula);
                         }
-                        dgv["sl", row].Value = count.ToString();
+                        dgv["Number13", row].Value = count.ToString();
                         // An empty length means the formula failed, so the weight is left as it
                         // was.
-                        if (dgv["gzcd", row].Value.ToString() != "")
-                            dgv["zl", row].Value = WeightCompute((string)s.Substring(1), dgv["gzcd", row].Value.ToString(), count);
+                        if (dgv["Number11", row].Value.ToString() != "")
+                            dgv["Number14", row].Value = WeightCompute((string)s.Substring(1), dgv["Number11", row].Value.ToString(), count);
                     }
                 }
             }
@@ -86,7 +86,7 @@ namespace DataTables
         {
             if (e.KeyCode == Keys.Return)
             {
-                int iy = met.PointMove((string)dgv["tzd", row].Value, dgv.Rows[row].Height, t_setup.lb_hg);
+                int iy = met.PointMove((string)dgv["Number8", row].Value, dgv.Rows[row].Height, t_setup.Lb_hg);
                 tex.Visible = false;
                 tex.Width = 0;
                 // Enter moves to the next data entry when one exists; after the last entry,
@@ -105,7 +105,7 @@ namespace DataTables
                 }
                 else
                 {
-                    dgv.CurrentCell = dgv["gg", row];
+                    dgv.CurrentCell = dgv["Number16", row];
                     DataGridViewEditMode editMode = dgv.EditMode;
                     // Setting EditMode to programmatic for a moment lets BeginEdit open the cell
                     // whatever the grid's user edit mode is; the old mode is then put back.
@@ -117,28 +117,28 @@ namespace DataTables
         }
         private void tex_Validating(object sender, CancelEventArgs e)
         {
-            if (dgv.Rows[row].Cells["tzd"].Value != null && dgv.Rows[row].Cells["tzd"].Value.ToString() != "")
+            if (dgv.Rows[row].Cells["Number5"].Value != null && dgv.Rows[row].Cells["Number5"].Value.ToString() != "")
             {
                 string str = tex.Text;
                 // Values typed in the display unit are multiplied by lb_cddwxs to store them in
                 // base units; this undoes the division done in TextFocus.
-                if (str != "" && t_setup.lb_cddwxs > 1)
+                if (str != "" && t_setup.Lb_cddwxs > 1)
                 {
-                    if (Regex.IsMatch(str, @"^[0-9]*"))
+                    if (Regex.IsMatch(str, @"^[0-9]+$"))
                     {
-                        str = (int.Parse(str) * t_setup.lb_cddwxs).ToString();
+                        str = (int.Parse(str) * t_setup.Lb_cddwxs).ToString();
                     }
                     else if (str.Contains("~"))
                     {
                         string[] strs = str.Split(new char[] { '~' });
-                        str = (int.Parse(strs[0]) * t_setup.lb_cddwxs) + "~" + (int.Parse(strs[1]) * t_setup.lb_cddwxs);
+                        str = (int.Parse(strs[0]) * t_setup.Lb_cddwxs) + "~" + (int.Parse(strs[1]) * t_setup.Lb_cddwxs);
                     }
                     else if (str.Contains("+"))
                     {
                         string[] strs = str.Split(new char[] { '+' });
                         for (int s = 0; s < strs.Length; s++)
                         {
-                            strs[s] = (int.Parse(strs[s]) * t_setup.lb_cddwxs) + "";
+                            strs[s] = (int.Parse(strs[s]) * t_setup.Lb_cddwxs) + "";
                         }
                         str = String.Join("+", strs);
                     }
@@ -146,13 +146,13 @@ namespace DataTables
                     {
                         string[] strs = str.Split(new char[] { '*' });
                         // For "a*b", only the length part a is scaled; b is a count.
-                        str = (int.Parse(strs[0]) * t_setup.lb_cddwxs) + "*" + strs[1];
+                        str = (int.Parse(strs[0]) * t_setup.Lb_cddwxs) + "*" + strs[1];
                     }
                 }
                 arrData[arrCurrent] = str;
                 // The edited entry is written back into the ";"-joined data string, and the row is
                 // then recalculated as if column 1 had been edited.
-                dgv["gs", row].Value = string.Join(";", arrData);
+                dgv["Number6", row].Value = string.Join(";", arrData);
                 this.dgv_CellEndEdit(row, 1);
             }
         }
@@ -165,7 +165,7 @@ namespace DataTables
                 arrData = strData.Split(new char[] { ';' });             //将字符串['']内的数据按照";"分开
                 arrDataPoint = strDataPoint.Split(new char[] { '+' });   //将字符串[]内的数据按照"+"分开
                 arrLength = arrData.Length;
-                int iy = this.met.PointMove((string)dgv["tzd", row].Value, dgv.Rows[row].Height, t_setup.lb_hg);
+                int iy = this.met.PointMove((string)dgv["Number8", row].Value, dgv.Rows[row].Height, t_setup.Lb_hg);
                 int p = 0;
                 for (int i = 0; i < arrLength; i++)
                 {
@@ -214,33 +214,33 @@ namespace DataTables
             tex.Width = wid;
             if (arrData != "")
             {
-                if (t_setup.lb_cddwxs > 1)
+                if (t_setup.Lb_cddwxs > 1)
                 {
-                    if (Regex.IsMatch(arrData, @"^[0-9]*"))
+                    if (Regex.IsMatch(arrData, @"^[0-9]+$"))
                     {
                         // The stored base value is divided by the unit factor for display; adding
                         // 0.1 before rounding moves .5 values up, away from banker's rounding.
-                        tex.Text = "" + Math.Round(int.Parse(arrData) / t_setup.lb_cddwxs + 0.1);
+                        tex.Text = "" + Math.Round(int.Parse(arrData) / t_setup.Lb_cddwxs + 0.1);
                     }
                     else if (arrData.Contains("~"))
                     {
                         string[] arrDataD = arrData.Split(new char[] { '~' });
-                        tex.Text = Math.Round(int.Parse(arrDataD[0]) / t_setup.lb_cddwxs + 0.1)
-                        + "~" + Math.Round(int.Parse(arrDataD[1]) / t_setup.lb_cddwxs + 0.1);
+                        tex.Text = Math.Round(int.Parse(arrDataD[0]) / t_setup.Lb_cddwxs + 0.1)
+                        + "~" + Math.Round(int.Parse(arrDataD[1]) / t_setup.Lb_cddwxs + 0.1);
                     }
                     else if (arrData.Contains("+"))
                     {
                         string[] arrDataD = arrData.Split(new char[] { '+' });
                         for (int i = 0; i < arrDataD.Length; i++)
                         {
-                            arrDataD[i] = "" + Math.Round(int.Parse(arrDataD[i]) / t_setup.lb_cddwxs + 0.1);
+                            arrDataD[i] = "" + Math.Round(int.Parse(arrDataD[i]) / t_setup.Lb_cddwxs + 0.1);
                         }
                         tex.Text = string.Join("+", arrDataD);
                     }
                     else if (arrData.Contains("*"))
                     {
                         string[] arrDataD = arrData.Split(new char[] { '*' });
-                        tex.Text = Math.Round(int.Parse(arrDataD[0]) / t_setup.lb_cddwxs + 0.1)
+                        tex.Text = Math.Round(int.Parse(arrDataD[0]) / t_setup.Lb_cddwxs + 0.1)
                         + "*" + arrDataD[1];
                     }
                     else tex.Text = arrData;
@@ -277,9 +277,9 @@ namespace DataTables
         #region 显示文本框
         private void TextBoxShow(int row)
         {
-            dgv.CurrentCell = dgv["gs", row];
-            this.strData = (string)dgv.Rows[row].Cells["gs"].Value;
-            this.strDataPoint = (string)dgv.Rows[row].Cells["tzd"].Value;
+            dgv.CurrentCell = dgv["Number2", row];
+            this.strData = (string)dgv.Rows[row].Cells["Number6"].Value;
+            this.strDataPoint = (string)dgv.Rows[row].Cells["Number5"].Value;
             // The textbox is shown only when the row has both data and point positions, and it is
             // anchored to column 1's display rectangle.
             if (!string.IsNullOrEmpty(this.strData) && !string.IsNullOrEmpty(this.strDataPoint))
@@ -315,7 +315,7 @@ namespace DataTables
                 // The helix length is the hypotenuse of the unrolled length per turn times the
                 // turns, and the pitch times the turns; for example p=300 and lg=400 give 500.
                 p = Math.Sqrt(p * p + lg * lg);
-                result = p + "+" + dia + "*" + t_setup.has_bjwg[diameter];
+                result = p + "+" + dia + "*" + t_setup.Has_bjwg[diameter];
             }
             else if (result == "钩形2")
             {
@@ -324,7 +324,7 @@ namespace DataTables
                 double p = double.Parse(resultJ);
                 double lg = double.Parse(datas[1]) * met.TextToInt(datas[2]);
                 p = Math.Sqrt(p * p + lg * lg);
-                result = p + "+" + dia + "*" + t_setup.has_bjwg[diameter];
+                result = p + "+" + dia + "*" + t_setup.Has_bjwg[diameter];
             }
             else
             {
@@ -336,30 +336,30 @@ namespace DataTables
                 {
                     // "*D" is expanded to diameter times half of the value looked up in has_jsdkj
                     // for this bar size.
-                    float radius = float.Parse((string)t_setup.has_jsdkj[diameter]) / 2;
+                    float radius = float.Parse((string)t_setup.Has_jsdkj[diameter]) / 2;
                     result = result.Replace("*D", "*" + dia + "*" + radius);
                 }
                 // Only one side-length keyword is expanded per formula; the first match in this
                 // order wins.
                 if (result.Contains("方料边长"))
                 {
-                    result = result.Replace("方料边长", dia + "*" + t_setup.has_gkcd[diameter]);
+                    result = result.Replace("方料边长", dia + "*" + t_setup.Has_gkcd[diameter]);
                 }
                 else if (result.Contains("百料边长"))
                 {
-                    result = result.Replace("百料边长", dia + "*" + t_setup.has_lgwg[diameter]);
+                    result = result.Replace("百料边长", dia + "*" + t_setup.Has_lgwg[diameter]);
                 }
                 else if (result.Contains("圆料边长"))
                 {
-                    result = result.Replace("圆料边长", dia + "*" + t_setup.has_bjwg[diameter]);
+                    result = result.Replace("圆料边长", dia + "*" + t_setup.Has_bjwg[diameter]);
                 }
                 string[] datas = data.Split(new char[] { ';' });
                 for (int n = 0; n < datas.Length; n++)
                 {
-                    // Only entries that start with A or a letter range are substituted; each one
+                    // Only entries that start with a digit are substituted; each one
                     // replaces the first capital letter still left in the formula, so the entry
                     // order must match the order of letters in the formula.
-                    if (Regex.IsMatch(datas[n], @"^[A-a]\d*[,\w]*"))
+                    if (Regex.IsMatch(datas[n], @"^[0-9]\d*[,\w]*"))
                     {
                         for (int k = 0; k < result.Length; k++)
                         {
@@ -391,14 +391,14 @@ namespace DataTables
                         // Each comma-separated piece is evaluated separately and divided by the
                         // unit factor, giving one cut length per piece; the pieces are then joined
                         // with "、".
-                        nums[j] = double.Parse(this.comp.Eval(strs[j])) / t_setup.lb_cddwxs;
-                        if (t_setup.lb_cddw != "米")
+                        nums[j] = double.Parse(this.comp.Eval(strs[j])) / t_setup.Lb_cddwxs;
+                        if (t_setup.Lb_cddw != "米")
                         {
-                            GzcdNums[j] = met.ceiling(nums[j], t_setup.lb_xlcdqz).ToString("0");
+                            GzcdNums[j] = met.ceiling(nums[j], t_setup.Lb_xlcdqz).ToString("0");
                         }
                         else
                         {
-                            GzcdNums[j] = (met.ceiling(nums[j], t_setup.lb_xlcdqz) / 1000f).ToString("0.000");
+                            GzcdNums[j] = (met.ceiling(nums[j], t_setup.Lb_xlcdqz) / 1000f).ToString("0.000");
                         }
                     }
                     result = String.Join("、", GzcdNums);
@@ -411,13 +411,13 @@ namespace DataTables
                     if (result.IndexOf('~') > 0)
                     {
                         string[] gs = result.Split(new char[] { '~' });
-                        if (t_setup.lb_cddw != "米")
+                        if (t_setup.Lb_cddw != "米")
                         {
                             // Adding 0.01 before Math.Round nudges exact .5 values upward, since
                             // Math.Round rounds half to even by default; for example 12.5 becomes
                             // 13 instead of 12.
-                            gs[0] = Math.Round((double.Parse(gs[0]) / t_setup.lb_cddwxs) + 0.01).ToString("0");
-                            gs[1] = Math.Round((double.Parse(gs[1]) / t_setup.lb_cddwxs) + 0.01).ToString("0");
+                            gs[0] = Math.Round((double.Parse(gs[0]) / t_setup.Lb_cddwxs) + 0.01).ToString("0");
+                            gs[1] = Math.Round((double.Parse(gs[1]) / t_setup.Lb_cddwxs) + 0.01).ToString("0");
                         }
                         else
                         {
@@ -431,34 +431,34 @@ namespace DataTables
                     }
                     else
                     {
-                        double num = double.Parse(this.comp.Eval(result)) / t_setup.lb_cddwxs;
+                        double num = double.Parse(this.comp.Eval(result)) / t_setup.Lb_cddwxs;
                         // The shape descriptions in this list round lengths by unit (up to 10 in
                         // millimetres, to a whole number in centimetres, to two places in metres);
                         // all other shapes use the configured ceiling step lb_xlcdqz.
                         if (shuoming != null && shuoming != "" && "钩形,直圆弧,螺旋1,螺旋2,螺旋3,螺旋4,线圈,Ⅱ型" .Contains(shuoming))
                         {
-                            if (t_setup.lb_cddw == "毫米")
+                            if (t_setup.Lb_cddw == "毫米")
                             {
                                 result = met.ceiling(num, 10).ToString("0");
                             }
-                            else if (t_setup.lb_cddw == "厘米")
+                            else if (t_setup.Lb_cddw == "厘米")
                             {
                                 result = Math.Round(num + 0.01).ToString("0");
                             }
-                            else if (t_setup.lb_cddw == "米")
+                            else if (t_setup.Lb_cddw == "米")
                             {
                                 result = Math.Round(num / 1000 + 0.001, 2).ToString("0.000");
                             }
                         }
                         else
                         {
-                            if (t_setup.lb_cddw != "米")
+                            if (t_setup.Lb_cddw != "米")
                             {
-                                result = met.ceiling(num, t_setup.lb_xlcdqz).ToString("0");
+                                result = met.ceiling(num, t_setup.Lb_xlcdqz).ToString("0");
                             }
                             else
                             {
-                                result = (met.ceiling(num, t_setup.lb_xlcdqz) / 1000f).ToString("0.000");
+                                result = (met.ceiling(num, t_setup.Lb_xlcdqz) / 1000f).ToString("0.000");
                             }
                         }
                     }
@@ -477,20 +477,20 @@ namespace DataTables
             // RowCount - 1 skips the grid's new-row placeholder.
             for (int i = 0; i < dgv.RowCount - 1; i++)
             {
-                string strData = (string)dgv["gs", i].Value;
+                string strData = (string)dgv["Number6", i].Value;
                 if (!string.IsNullOrEmpty(strData))
                 {
-                    string diameter = (string)dgv["gg", i].Value;
-                    string cdgs = (string)dgv["cdgs", i].Value;
-                    string cd = (string)dgv["cd", i].Value;
+                    string diameter = (string)dgv["Number16", i].Value;
+                    string cdgs = (string)dgv["Number7", i].Value;
+                    string cd = (string)dgv["Number10", i].Value;
                     if (cd == null || cd == "") continue;
                     string length = this.LengthCompute(strData, cdgs, cd.Substring(1), diameter);
-                    dgv["gzcd", i].Value = length;
-                    string count = (string)dgv["sl", i].Value;
+                    dgv["Number11", i].Value = length;
+                    string count = (string)dgv["Number13", i].Value;
                     // The weight is updated only when a count already exists; met.IsNumeric turns
                     // the stored count into the number used.
                     if (count != null)
-                        dgv["zl", i].Value = WeightCompute(cd.Substring(1), length, met.IsNumeric(count));
+                        dgv["Number14", i].Value = WeightCompute(cd.Substring(1), length, met.IsNumeric(count));
                 }
             }
         }
@@ -502,20 +502,20 @@ namespace DataTables
         /// <param name="row">行号</param>
         public void Length_WeightCompute(int row)
         {
-            string strData = (string)dgv["gs", row].Value;
+            string strData = (string)dgv["Number6", row].Value;
             if (!string.IsNullOrEmpty(strData))
             {
-                string diameter = (string)dgv["gg", row].Value;
-                string cdgs = (string)dgv["cdgs", row].Value;
-                string cd = (string)dgv["cd", row].Value;
+                string diameter = (string)dgv["Number16", row].Value;
+                string cdgs = (string)dgv["Number7", row].Value;
+                string cd = (string)dgv["Number10", row].Value;
                 if (cd == null || cd == "") return;
                 // The size cell is normalised with gjjbzh before it is written back, but the
                 // calculations below use the value read before normalising.
-                this.dgv["cd", row].Value = met.gjjbzh(cd);
-                dgv["gzcd", row].Value = LengthCompute(strData, cdgs, cd.Substring(1), diameter);
-                if (dgv["jsgs", row].Value != null && dgv["jsgs", row].Value.ToString() != "")
+                this.dgv["Number10", row].Value = met.gjjbzh(cd);
+                dgv["Number11", row].Value = LengthCompute(strData, cdgs, cd.Substring(1), diameter);
+                if (dgv["Number12", row].Value != null && dgv["Number12", row].Value.ToString() != "")
                 {
-                    string quantityFormula = dgv["jsgs", row].Value.ToString();
+                    string quantityFormula = dgv["Number12", row].Value.ToString();
                     int count = 0;
                     if (quantityFormula.Contains("*"))
                     {
@@ -526,8 +526,8 @@ namespace DataTables
                     {
                         count = int.Parse(quantityFormula);
                     }
-                    dgv["sl", row].Value = count.ToString();
-                    dgv["zl", row].Value = WeightCompute(cd.Substring(1),  dgv["gzcd", row].Value.ToString(), count);
+                    dgv["Number13", row].Value = count.ToString();
+                    dgv["Number14", row].Value = WeightCompute(cd.Substring(1),  dgv["Number11", row].Value.ToString(), count);
                 }
             }
         }

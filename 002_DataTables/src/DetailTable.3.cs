@@ -25,10 +25,8 @@ namespace DataTables
                 {
                     // 长度范围
                     int index = length.IndexOf('~');
-                    // Takes the text before the '~' minus one more character, so the single
-                    // character just before the separator is dropped; the length becomes the
-                    // midpoint, e.g. "1000 ~1200" gives 1100.
-                    double len1 = Double.Parse(length.Substring(0, index - 1));
+                    // The length becomes the midpoint, e.g. "1000~1200" gives 1100.
+                    double len1 = Double.Parse(length.Substring(0, index));
                     double len2 = Double.Parse(length.Substring(index + 1));
                     len = (len1 + len2) / 2;
                 }
@@ -50,18 +48,18 @@ namespace DataTables
                 }
 
                 // 计算总重量
-                string strVal = (string)t_setup.has_gjzl[diameter];
+                string strVal = (string)t_setup.Has_gjzl[diameter];
                 // A diameter with no entry in has_gjzl shows a message and leaves the weight at
                 // zero.
                 if (strVal != null)
                 {
-                    // Any unit other than "m" is scaled by lb_cddwxs and divided by 1000 before
+                    // Any unit other than "米" is scaled by lb_cddwxs and divided by 1000 before
                     // the weight per metre is applied, e.g. weight 0.617, length 2100, factor 1,
                     // quantity 10 gives 12.957, shown as "12.96".
-                    if (t_setup.lb_cddw != "m")
+                    if (t_setup.Lb_cddw != "米")
                     {
                         // 钢筋长度单位为mm时乘以转换系数
-                        zw = float.Parse(strVal) * len * t_setup.lb_cddwxs / 1000 * num;
+                        zw = float.Parse(strVal) * len * t_setup.Lb_cddwxs / 1000 * num;
                     }
                     else
                     {
@@ -119,33 +117,33 @@ namespace DataTables
                     startRow = curRow1;
                     // Only the first row of the batch carries the tag, marking where the group
                     // begins.
-                    if (tu != null) dgv_gjb["BM", curRow1].Tag = tu;
+                    if (tu != null) dgv_gjb["Number8", curRow1].Tag = tu;
                 }
 
                 // The code is put into the filter text unescaped, so a code containing a quote
                 // breaks the Select call.
-                DataRow[] selRow = dt.Select("bm='" + dt1.Rows[i][3].ToString() + "'");
+                DataRow[] selRow = dt.Select("编号='" + dt1.Rows[i][3].ToString() + "'");
 
-                dgv_gjb["bm", curRow1].Value = dt1.Rows[i][3].ToString();
+                dgv_gjb["Number3", curRow1].Value = dt1.Rows[i][3].ToString();
                 try
                 {
                     // When the code is not found, selRow is empty, the exception is shown, and the
                     // cells after this one stay unset for that row.
-                    dgv_gjb["lblx", curRow1].Value = selRow[0]["lblx"].ToString();
-                    dgv_gjb["gjjg", curRow1].Value = selRow[0]["gjjg"].ToString();
-                    dgv_gjb["gjlx", curRow1].Value = selRow[0]["gjlx"].ToString();
-                    dgv_gjb["gjmc", curRow1].Value = dt1.Rows[i][0].ToString();
-                    dgv_gjb["wzsm", curRow1].Value = dt1.Rows[i][1].ToString();
-                    dgv_gjb["bh", curRow1].Value = curRow1 + 1;
-                    dgv_gjb["cd", curRow1].Value = dt1.Rows[i][2].ToString();
-                    dgv_gjb["sl", curRow1].Value = dt1.Rows[i][4].ToString();
-                    dgv_gjb["zj", curRow1].Value = dt1.Rows[i][5].ToString();
+                    dgv_gjb["Number4", curRow1].Value = selRow[0]["Number4"].ToString();
+                    dgv_gjb["Number5", curRow1].Value = selRow[0]["Number5"].ToString();
+                    dgv_gjb["Number7", curRow1].Value = selRow[0]["Number7"].ToString();
+                    dgv_gjb["Number1", curRow1].Value = dt1.Rows[i][0].ToString();
+                    dgv_gjb["Number6", curRow1].Value = dt1.Rows[i][1].ToString();
+                    dgv_gjb["Number9", curRow1].Value = curRow1 + 1;
+                    dgv_gjb["Number10", curRow1].Value = dt1.Rows[i][2].ToString();
+                    dgv_gjb["Number12", curRow1].Value = dt1.Rows[i][4].ToString();
+                    dgv_gjb["Number15", curRow1].Value = dt1.Rows[i][5].ToString();
 
                     // An empty weight column falls back to the zj value of the matched type row.
                     if (dt1.Rows[i][6].ToString() != "")
-                        dgv_gjb["zw", curRow1].Value = dt1.Rows[i][6].ToString();
+                        dgv_gjb["Number16", curRow1].Value = dt1.Rows[i][6].ToString();
                     else
-                        dgv_gjb["zw", curRow1].Value = selRow[0]["zj"].ToString();
+                        dgv_gjb["Number16", curRow1].Value = selRow[0]["Number16"].ToString();
                 }
                 catch (Exception ex)
                 {
@@ -191,7 +189,7 @@ namespace DataTables
                 if (i == 0)
                 {
                     startRow = curRow1;
-                    if (tu != null) dgv_gjb["BM", curRow1].Tag = tu;
+                    if (tu != null) dgv_gjb["Number8", curRow1].Tag = tu;
                 }
 
 
@@ -229,16 +227,16 @@ namespace DataTables
                     else
                         strB = Cal_Dayang_Str(intA1, intA2, str, str1);
 
-                    dgv_gjb["bm", curRow1].Value = strB[0];
-                    dgv_gjb["lblx", curRow1].Value = strB[1];
-                    dgv_gjb["gjjg", curRow1].Value = strB[2];
-                    dgv_gjb["wzsm", curRow1].Value = strB[3];
-                    dgv_gjb["gjlx", curRow1].Value = strB[4];
-                    dgv_gjb["BM", curRow1].Value = strB[6];
+                    dgv_gjb["Number3", curRow1].Value = strB[0];
+                    dgv_gjb["Number4", curRow1].Value = strB[1];
+                    dgv_gjb["Number5", curRow1].Value = strB[2];
+                    dgv_gjb["Number6", curRow1].Value = strB[3];
+                    dgv_gjb["Number7", curRow1].Value = strB[4];
+                    dgv_gjb["Number8", curRow1].Value = strB[6];
                     string[] strC = strB[6].Split(';');
                     // The first field of the ';'-separated BM text sets the row height.
                     dgv_gjb.Rows[curRow1].Height = int.Parse(strC[0]);
-                    dgv_gjb["zw", curRow1].Value = strB[5];
+                    dgv_gjb["Number16", curRow1].Value = strB[5];
                 }
                 else
                 {
@@ -247,7 +245,7 @@ namespace DataTables
                     // length, quantity and the end-edit step are skipped.
                     if (strA[1] == "")
                     {
-                        dgv_gjb["gjmc", curRow1].Value = strA[0];
+                        dgv_gjb["Number1", curRow1].Value = strA[0];
                         continue;
                     }
 
@@ -255,23 +253,23 @@ namespace DataTables
                     // code "直1".
                     if (strA[3].Contains("堂形") && strA[1] == "孔位") strA[1] = "直1";
 
-                    DataRow[] selRow = dt.Select("bm='" + strA[1] + "'");
-                    dgv_gjb["bm", curRow1].Value = strA[1];
-                    dgv_gjb["wzsm", curRow1].Value = strA[2];
-                    dgv_gjb["lblx", curRow1].Value = selRow[0]["lblx"].ToString();
-                    dgv_gjb["gjjg", curRow1].Value = selRow[0]["gjjg"].ToString();
-                    dgv_gjb["gjlx", curRow1].Value = selRow[0]["gjlx"].ToString();
+                    DataRow[] selRow = dt.Select("编号='" + strA[1] + "'");
+                    dgv_gjb["Number3", curRow1].Value = strA[1];
+                    dgv_gjb["Number6", curRow1].Value = strA[2];
+                    dgv_gjb["Number4", curRow1].Value = selRow[0]["Number4"].ToString();
+                    dgv_gjb["Number5", curRow1].Value = selRow[0]["Number5"].ToString();
+                    dgv_gjb["Number7", curRow1].Value = selRow[0]["Number7"].ToString();
 
-                    if (!string.IsNullOrEmpty(strA[6])) dgv_gjb["zw", curRow1].Value = strA[6];
-                    else dgv_gjb["zw", curRow1].Value = selRow[0]["zj"].ToString();
+                    if (!string.IsNullOrEmpty(strA[6])) dgv_gjb["Number16", curRow1].Value = strA[6];
+                    else dgv_gjb["Number16", curRow1].Value = selRow[0]["Number16"].ToString();
                 }
 
-                dgv_gjb["gjmc", curRow1].Value = strA[0];
+                dgv_gjb["Number1", curRow1].Value = strA[0];
 
-                dgv_gjb["bh", curRow1].Value = curRow1 + 1;
-                dgv_gjb["cd", curRow1].Value = strA[3];
-                dgv_gjb["sl", curRow1].Value = strA[4];
-                dgv_gjb["zj", curRow1].Value = strA[5];
+                dgv_gjb["Number9", curRow1].Value = curRow1 + 1;
+                dgv_gjb["Number10", curRow1].Value = strA[3];
+                dgv_gjb["Number12", curRow1].Value = strA[4];
+                dgv_gjb["Number15", curRow1].Value = strA[5];
 
                 dgv_CellEndEdit(curRow1, 1);
             }
@@ -310,12 +308,12 @@ namespace DataTables
             // The last field starts as the default BM layout text, whose first value is the row
             // height read by ArrayListToDetailTable.
             string[] result = new string[7] { "", "", "", "", "", "", "0;16;0;0;0;0;1" };
-            DataRow[] selRow = dt.Select("bm='直1'");
+            DataRow[] selRow = dt.Select("编号='直1'");
             result[0] = "直1";
-            result[1] = selRow[0]["lblx"].ToString();
-            result[2] = selRow[0]["gjjg"].ToString();
+            result[1] = selRow[0]["Number4"].ToString();
+            result[2] = selRow[0]["Number5"].ToString();
             result[3] = mids;
-            result[4] = selRow[0]["gjlx"].ToString();
+            result[4] = selRow[0]["Number7"].ToString();
             return result;
         }
         #endregion

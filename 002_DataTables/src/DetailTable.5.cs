@@ -423,7 +423,7 @@ namespace DataTables
                         string[] bzlist = dtall.Rows[i][KYJngMCOCJNSf8T7gH.Ushn1vyok(488)/*"bz"*/].ToString().Split(';');
                         // The row height is the first ";"-separated field of bz, but never less
                         // than the set label height.
-                        dgv2.Rows[i].Height = Math.Max(met.IsNumeric(bzlist[0]), t_setup.lb_hg);
+                        dgv2.Rows[i].Height = Math.Max(met.IsNumeric(bzlist[0]), t_setup.Lb_hg);
                     }
 
                     //從dt中複制一行的所有欄材料

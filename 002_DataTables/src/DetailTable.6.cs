@@ -28,7 +28,7 @@ namespace DataTables
             //处理构件数据
             for (int j = dt.Rows.Count - 1; j >= 0; j--)
             {
-                if (dt.Rows[j]["Dia"].ToString().Length == 0 || dt.Rows[j]["Num"].ToString().Length == 0)
+                if (dt.Rows[j]["Number10"].ToString().Length == 0 || dt.Rows[j]["Number13"].ToString().Length == 0)
                 {
                     dt.Rows.RemoveAt(j);
                 }
@@ -41,7 +41,7 @@ namespace DataTables
             string listLet = "";
             for (int j = 0; j < dt.Rows.Count; j++)
             {
-                if (dt.Rows[j]["TotalWeight"].ToString().Length > 0 && t_setup.specialNote.Contains(dt.Rows[j]["TotalWeight"].ToString()))
+                if (dt.Rows[j]["Number15"].ToString().Length > 0 && t_setup.SpecialNote.Contains(dt.Rows[j]["Number15"].ToString()))
                 {
                     // Special-note rows get group "others" with the row count as order, so sorting
                     // by lbLet and dmListTiaoLai groups them apart from the other members.
@@ -50,10 +50,10 @@ namespace DataTables
                     continue;
                 }
                 //axis
-                if (dt.Rows[j]["FileID"].ToString().Length > 1)
+                if (dt.Rows[j]["Number1"].ToString().Length > 1)
                 {
                     listNo = j;
-                    listLet = dt.Rows[j]["FileID"].ToString();
+                    listLet = dt.Rows[j]["Number1"].ToString();
                     dt.Rows[j]["dmListTiaoLai"] = listNo;
                     dt.Rows[j]["lbLet"] = listLet;
                     // An axis row always claims the row after it as well, so both share one group.
@@ -72,21 +72,21 @@ namespace DataTables
             for (int j = 0; j < dt.Rows.Count; j++)
             {
                 //称号合并
-                totalWeight = met.GetText(dt.Rows[j]["Spec"].ToString());
+                totalWeight = met.GetText(dt.Rows[j]["Number6"].ToString());
                 // The merge key is diameter, shape code, note, first three characters of Spec and
                 // the text from met.GetText; rows whose keys match after sorting are collapsed
                 // into one. Spec must have at least three characters or Substring throws.
-                dt.Rows[j]["TotalWeight"] = dt.Rows[j]["Dia"].ToString() + dt.Rows[j]["ShapeCode"].ToString() + dt.Rows[j]["detNote"].ToString() + dt.Rows[j]["Spec"].ToString().Substring(0, 3) + totalWeight;
+                dt.Rows[j]["Number15"] = dt.Rows[j]["Number10"].ToString() + dt.Rows[j]["Number3"].ToString() + dt.Rows[j]["Number11"].ToString() + dt.Rows[j]["Number6"].ToString().Substring(0, 3) + totalWeight;
                 //BZ2不取
-                if (dt.Rows[j]["Spec"].ToString().Contains("WZ2") || dt.Rows[j]["Spec"].ToString().Contains("BZ2"))
+                if (dt.Rows[j]["Number6"].ToString().Contains("WZ2") || dt.Rows[j]["Number6"].ToString().Contains("BZ2"))
                 {
                     // WZ2 and BZ2 rows get their serial number appended to the key, so each stays
                     // unique and is never merged with another row.
-                    dt.Rows[j]["TotalWeight"] += dt.Rows[j]["序号"].ToString();
+                    dt.Rows[j]["Number15"] += dt.Rows[j]["Number9"].ToString();
                 }
 
                 #region weight and num to number
-                string numstr = (string)dt.Rows[j]["CountStr"];
+                string numstr = (string)dt.Rows[j]["Number12"];
                 int num = 0;
                 // CountStr is either a plain integer or "a*b". For example, "4*3" becomes 12.
                 // Anything else makes int.Parse throw.
@@ -100,14 +100,14 @@ namespace DataTables
                     num = int.Parse(numstr);
                 }
                 #endregion
-                dt.Rows[j]["num1"] = dt.Rows[j]["Dia"].ToString().Substring(1);
+                dt.Rows[j]["num1"] = dt.Rows[j]["Number10"].ToString().Substring(1);
                 // The per-bar weight is totalWe divided by the count, rounded to one decimal. A
                 // count of zero gives infinity rather than an exception, because the division is
                 // done in float.
-                dt.Rows[j]["weight"] = Math.Round(float.Parse(dt.Rows[j]["totalWe"].ToString()) / num, 1);
-                dt.Rows[j]["CountStr"] = num;
-                dt.Rows[j]["Num"] = num;
-                dt.Rows[j]["FileID"] = "";
+                dt.Rows[j]["weight"] = Math.Round(float.Parse(dt.Rows[j]["Number14"].ToString()) / num, 1);
+                dt.Rows[j]["Number12"] = num;
+                dt.Rows[j]["Number13"] = num;
+                dt.Rows[j]["Number1"] = "";
             }
             // The sort is by group, then order, then the diameter without its first character. The
             // sort is textual because these columns are strings, so equal keys within a group end
@@ -115,36 +115,36 @@ namespace DataTables
             dt.DefaultView.Sort = "lbLet,dmListTiaoLai,num1";
             DataTable dtFiltered = dt.DefaultView.ToTable();
             int listcount = dtFiltered.Rows.Count;
-            string liststr = dtFiltered.Rows[listcount - 1]["TotalWeight"].ToString();
-            int countNum = int.Parse(dtFiltered.Rows[listcount - 1]["Num"].ToString());
+            string liststr = dtFiltered.Rows[listcount - 1]["Number15"].ToString();
+            int countNum = int.Parse(dtFiltered.Rows[listcount - 1]["Number13"].ToString());
             // Walks the sorted copy from the bottom up, so removing row j+1 never shifts an index
             // still to be visited. countNum carries the running sum of Num across a run of equal
             // keys, and the survivor of each run is its topmost row.
             for (int j = listcount - 2; j >= 0; j--)
             {
-                if (string.Equals(liststr,dtFiltered.Rows[j]["TotalWeight"].ToString() ))
+                if (string.Equals(liststr,dtFiltered.Rows[j]["Number15"].ToString() ))
                 {
-                    countNum = countNum + int.Parse(dtFiltered.Rows[j]["Num"].ToString());
+                    countNum = countNum + int.Parse(dtFiltered.Rows[j]["Number13"].ToString());
                     dtFiltered.Rows.RemoveAt(j + 1);
                 }
                 else
                 {
-                    liststr = dtFiltered.Rows[j]["TotalWeight"].ToString();
-                    countNum = int.Parse(dtFiltered.Rows[j]["Num"].ToString());
+                    liststr = dtFiltered.Rows[j]["Number15"].ToString();
+                    countNum = int.Parse(dtFiltered.Rows[j]["Number13"].ToString());
                 }
-                dtFiltered.Rows[j]["CountStr"] = countNum;
-                dtFiltered.Rows[j]["Num"] = countNum;
+                dtFiltered.Rows[j]["Number12"] = countNum;
+                dtFiltered.Rows[j]["Number13"] = countNum;
             }
-            dtFiltered.DefaultView.Sort = "Num DESC";
+            dtFiltered.DefaultView.Sort = "Number13 DESC";
             DataTable dtFinal = dtFiltered.DefaultView.ToTable();
             // After sorting by Num descending, FileID is written only on the first row of each run
             // of equal lbLet, which acts as a group header.
-            dtFinal.Rows[0]["FileID"] = dtFinal.Rows[0]["lbLet"].ToString();
+            dtFinal.Rows[0]["Number1"] = dtFinal.Rows[0]["lbLet"].ToString();
             for (int j = 1; j < dtFinal.Rows.Count; j++)
             {
                 if (!string.Equals(dtFinal.Rows[j]["lbLet"].ToString(), dtFinal.Rows[j - 1]["lbLet"].ToString()))
                 {
-                    dtFinal.Rows[j]["FileID"] = dtFinal.Rows[j]["lbLet"].ToString();
+                    dtFinal.Rows[j]["Number1"] = dtFinal.Rows[j]["lbLet"].ToString();
                 } 
             }
             dtFinal.Columns.Remove("dmListTiaoLai");
@@ -156,20 +156,20 @@ namespace DataTables
             for (int j = 0; j < dtFinal.Rows.Count; j++)
             {
                 dgv2.Rows.Add();
-                if(!string.IsNullOrEmpty( dtFinal.Rows[j]["avBs"].ToString()))
+                if(!string.IsNullOrEmpty( dtFinal.Rows[j]["Number8"].ToString()))
                 {
-                    string[] tstr = dtFinal.Rows[j]["avBs"].ToString().Split(';');
-                    dgv2.Rows[j].Height = Math.Max(met.IsNumeric(tstr[0]), t_setup.lb_hg);
+                    string[] tstr = dtFinal.Rows[j]["Number8"].ToString().Split(';');
+                    dgv2.Rows[j].Height = Math.Max(met.IsNumeric(tstr[0]), t_setup.Lb_hg);
                 }
                 // The last column is skipped when copying to the grid.
                 for (int i = 0; i < dtFinal.Columns.Count-1; i++)
                 {
                     dgv2[i, j].Value = dtFinal.Rows[j][i].ToString();
                 }
-                dgv2["序号", j].Value = j + 1;
-                string avs = (string)dgv2["Dia", j].Value;
+                dgv2["Number9", j].Value = j + 1;
+                string avs = (string)dgv2["Number10", j].Value;
                 // 总重量
-                dgv2["totalWe", j].Value = WeightCompute(avs.Substring(1), (string)dgv2["detNote", j].Value, met.IsNumeric((string)dgv2["Num", j].Value));
+                dgv2["Number14", j].Value = WeightCompute(avs.Substring(1), (string)dgv2["Number11", j].Value, met.IsNumeric((string)dgv2["Number13", j].Value));
             }
         }
         #endregion
@@ -186,7 +186,7 @@ namespace DataTables
             {
                 if (isRowHasText)
                 {
-                    if (dgv["FileID", i].Value != null && dgv["FileID", i].Value.ToString() != "")
+                    if (dgv["Number1", i].Value != null && dgv["Number1", i].Value.ToString() != "")
                     {
                         rows.Add(i);
                         isRowHasText = false;
@@ -194,7 +194,7 @@ namespace DataTables
                 }
                 else
                 {
-                    if (dgv["FileID", i].Value == null || dgv["FileID", i].Value.ToString() == "")
+                    if (dgv["Number1", i].Value == null || dgv["Number1", i].Value.ToString() == "")
                     {
                         rows_blank.Add(i);
                         isRowHasText = true;
@@ -213,8 +213,8 @@ namespace DataTables
                 w_its = 0;
                 for (int j = rows[i]; j < rows[i + 1]; j++)
                 {
-                    if (dgv["totalWe", j].Value != null)
-                        w_its += met.TextToNum(dgv["totalWe", j].Value.ToString());
+                    if (dgv["Number14", j].Value != null)
+                        w_its += met.TextToNum(dgv["Number14", j].Value.ToString());
                 }
                 ws.Add(w_its);
             }
@@ -223,7 +223,7 @@ namespace DataTables
                 // The i-th blank row receives the weight summed from the i-th member's range,
                 // rounded up to one decimal. This assumes every member start found has a matching
                 // blank row.
-                dgv["FileID", rows_blank[i]].Value = "WZ1共分" + met.ceiling(ws[i], 1) + "kg";
+                dgv["Number1", rows_blank[i]].Value = "WZ1共分" + met.ceiling(ws[i], 1) + "kg";
             }
         }
         #endregion
@@ -240,11 +240,11 @@ namespace DataTables
         {
             for (int i = row1; i <= row2; i++)
             {
-                if (dgv["ShapeCode", i].Value != null && dgv["ShapeCode", i].Value.ToString() != "")
+                if (dgv["Number3", i].Value != null && dgv["Number3", i].Value.ToString() != "")
                 {
-                    if (dgv["detNote", i].Value != null && dgv["detNote", i].Value.ToString().Contains("；"))
+                    if (dgv["Number11", i].Value != null && dgv["Number11", i].Value.ToString().Contains("；"))
                         continue;
-                    int r1 = met.TextToInt(dgv["ShapeCode", i].Value.ToString());
+                    int r1 = met.TextToInt(dgv["Number3", i].Value.ToString());
                     // These shape codes, among other cases, keep their height and are skipped. So
                     // are notes containing a full-width semicolon.
                     if (r1 > 4200 && r1 < 4230 && r1 != 4203 && r1 != 4204 && r1 != 4220 && r1 != 4222) continue;
@@ -260,9 +260,9 @@ namespace DataTables
                     }
                     int h1 = 44;
                     int h2 = 44;
-                    if (dgv["avBs", i].Value != null && dgv["avBs", i].Value.ToString() != "")
+                    if (dgv["Number8", i].Value != null && dgv["Number8", i].Value.ToString() != "")
                     {
-                        string[] r2d = dgv["avBs", i].Value.ToString().Split(new char[] { ';' });
+                        string[] r2d = dgv["Number8", i].Value.ToString().Split(new char[] { ';' });
                         h1 = met.TextToInt(r2d[0]);
                         if (r2d.Length > 1) h2 = met.TextToInt(r2d[1]);
                         //  高不能高于44，若高于44则该行不管
@@ -271,7 +271,7 @@ namespace DataTables
                     }
                     // Only the first height in avBs is replaced. The second height is kept, and
                     // defaults to 44 when it was missing.
-                    dgv["avBs", i].Value = rowH + ";" + h2; dgv.Rows[i].Height = rowH;
+                    dgv["Number8", i].Value = rowH + ";" + h2; dgv.Rows[i].Height = rowH;
                 }
             }
         }
@@ -290,18 +290,18 @@ namespace DataTables
             string str = "";
             while (row1 < dgv.RowCount - 1)
             {
-                if (dgv["Num", row1].Value != null)
+                if (dgv["Number13", row1].Value != null)
                 {
-                    if (int.Parse(dgv["Num", row1].Value.ToString()) < 1)
+                    if (int.Parse(dgv["Number13", row1].Value.ToString()) < 1)
                     {
                         MessageBox.Show("构件数量不够 ","提示！",MessageBoxButtons.OK ,MessageBoxIcon.Asterisk);
                         row1++;
                         continue;
                     }
-                str = dgv["ShapeCode", row1].Value.ToString();
+                str = dgv["Number3", row1].Value.ToString();
                 // Only five-digit codes that start with '2' and have a note containing a
                 // full-width semicolon are candidates for splitting.
-                if (str.Length != 5 || str[0] != '2' || !dgv["detNote", row1].Value.ToString().Contains("；"))
+                if (str.Length != 5 || str[0] != '2' || !dgv["Number11", row1].Value.ToString().Contains("；"))
                     {
                         row1++;
                         continue;
@@ -320,24 +320,24 @@ namespace DataTables
                        ,"提示！",MessageBoxButtons.YesNoCancel,MessageBoxIcon.Asterisk);
                     if (dr == DialogResult.Yes)
                     {
-                        string[] avBsStr = dgv["Spec", row1].Value.ToString().Split(new char[] { ';' });
-                        string avBs = dgv["Dia", row1].Value.ToString();
-                        string n2 = comp.Eval( dgv["CountStr", row1].Value.ToString());
-                        string w = (string)dgv["unitWe", row1].Value;
+                        string[] avBsStr = dgv["Number6", row1].Value.ToString().Split(new char[] { ';' });
+                        string avBs = dgv["Number10", row1].Value.ToString();
+                        string n2 = comp.Eval( dgv["Number12", row1].Value.ToString());
+                        string w = (string)dgv["Number16", row1].Value;
                         ArrayList result = Fenduan(avBsStr, avBs, n2, heigh1,heigh2);
                         if (result.Count > 0)
                         {
                             // The original row is kept but zeroed and greyed out, and the segment
                             // rows are inserted directly under it. Only the first inserted row
                             // inherits FileID and unitWe.
-                            dgv["CountStr", row1].Value = 0;
-                            dgv["Num", row1].Value = 0;
-                            dgv["TotalWeight", row1].Value = "";
+                            dgv["Number12", row1].Value = 0;
+                            dgv["Number13", row1].Value = 0;
+                            dgv["Number15", row1].Value = "";
                             dgv.Rows[row1].DefaultCellStyle.BackColor = Color.Gainsboro;
                             dgv.Rows.Insert(row1 + 1, result.Count);
                             ArrayListToDetailTable(dgv, result, null, row1 + 1);
-                            dgv["FileID", row1+1].Value = dgv["FileID", row1].Value;
-                            dgv["unitWe", row1+1].Value = dgv["unitWe", row1].Value;
+                            dgv["Number1", row1+1].Value = dgv["Number1", row1].Value;
+                            dgv["Number16", row1+1].Value = dgv["Number16", row1].Value;
                             // Skips past the inserted segments so they are not offered for
                             // splitting again.
                             row1 += result.Count;
@@ -350,8 +350,8 @@ namespace DataTables
                 }
                 row1++;
             }
-            // Runs ab after the scan finishes, whether or not anything was split.
-            ab.Invoke();
+            // Raises onSetDataTable after the scan finishes, whether or not anything was split.
+            onSetDataTable.Invoke();
         }
         #endregion
 

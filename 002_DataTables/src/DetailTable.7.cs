@@ -321,7 +321,7 @@ namespace DataTables
                     {
                         if (copyDgvData.Count == 0)
                             return;
-                        dgv = edit.dgvPaste(dgv, copyDgvData, t_setup.lb_hg);
+                        dgv = edit.dgvPaste(dgv, copyDgvData, t_setup.Lb_hg);
                         // The number of rows pasted comes from the cell count divided by the
                         // number of columns. This assumes copyDgvData holds whole rows.
                         GenShuGuiGeShiFouBaoLiu(curRow, copyDgvData.Count / dgv.ColumnCount);
@@ -331,13 +331,13 @@ namespace DataTables
                     }
                     else if (ItemText == "插入行")
                     {
-                        edit.dgvInsertSelectedRows(dgv, t_setup.lb_hg);
+                        edit.dgvInsertSelectedRows(dgv, t_setup.Lb_hg);
                     }
                     else if (ItemText == "插入拷贝")
                     {
                         if (copyDgvData.Count == 0)
                             return;
-                        dgv = edit.dgvInsertCopy(dgv, copyDgvData, t_setup.lb_hg);
+                        dgv = edit.dgvInsertCopy(dgv, copyDgvData, t_setup.Lb_hg);
                         GenShuGuiGeShiFouBaoLiu(curRow, copyDgvData.Count / dgv.ColumnCount);
                         copyDgvData.Clear();
                     }
@@ -399,7 +399,6 @@ namespace DataTables
                                 if (curRow + k - 1 >= dgv.RowCount - 1)
                                     continue;
                                 Length_WeightCompute(curRow + k - 1);
-                                Length_WeightCompute(k);
                             }
                             if (curCol == 1)
                             {
@@ -414,7 +413,7 @@ namespace DataTables
                     }
                     else if (ItemText == "插入行")
                     {
-                        edit.dgvInsertSelectedRows(dgv, t_setup.lb_hg);
+                        edit.dgvInsertSelectedRows(dgv, t_setup.Lb_hg);
                     }
                     else if (ItemText == "扣除一端")
                     {
@@ -424,7 +423,7 @@ namespace DataTables
                     {
                         edit.dgvDeleteSelectedColumn(dgv);
                     }
-                    else if (dgv.Columns[curCol].Name == "g_zj" && ItemText == "替换")
+                    else if (dgv.Columns[curCol].Name == "Number11" && ItemText == "替换")
                     {
                         string s = InputBox1.ShowInputBox("替换", "需要将选中格子替换为？", "x");
                         for (int k = 0; k < dgv.SelectedCells.Count; k++)
@@ -443,21 +442,21 @@ namespace DataTables
                             Length_WeightCompute(dgv.SelectedCells[k].RowIndex);
                         }
                     }
-                    else if (dgv.Columns[curCol].Name == "h_hg" && ItemText == "显示大类"
-                        && dgv["h_hg_help", curRow].Value != null && dgv["h_hg_help", curRow].Value.ToString() != "")
+                    else if (dgv.Columns[curCol].Name == "Number10" && ItemText == "显示大类"
+                        && dgv["Number10", curRow].Value != null && dgv["Number10", curRow].Value.ToString() != "")
                     {
-                        string temp1 = dgv["h_hg_help", curRow].Value.ToString();
+                        string temp1 = dgv["Number10", curRow].Value.ToString();
                         // hg_BLJB and hg_BLFL are read with ToString without a null check, so they
                         // must have values on every row that is compared.
-                        string temp2 = dgv["hg_BLJB", curRow].Value.ToString();
-                        string temp3 = dgv["hg_BLFL", curRow].Value.ToString();
+                        string temp2 = dgv["Number3", curRow].Value.ToString();
+                        string temp3 = dgv["Number16", curRow].Value.ToString();
                         // Only rows in the same category stay visible. The check box shown next to
                         // them is placed at the left edge of column 1.
                         for(int k=0;k<=dgv.RowCount-2;k++)
                         {
                             
-                            if (dgv["h_hg_help", k].Value != null && dgv["h_hg_help", k].Value.ToString() == temp1 &&
-                               dgv["hg_BLJB", k].Value.ToString() == temp2 && dgv["hg_BLFL", k].Value.ToString() == temp3)
+                            if (dgv["Number10", k].Value != null && dgv["Number10", k].Value.ToString() == temp1 &&
+                               dgv["Number3", k].Value.ToString() == temp2 && dgv["Number16", k].Value.ToString() == temp3)
                                 dgv.Rows[k].Visible = true;
                             else
                                 dgv.Rows[k].Visible = false;
@@ -477,16 +476,16 @@ namespace DataTables
         {
             // When both the format and the count/diameter settings say to keep values, the pasted
             // rows are left as they are.
-            if (t_setup.fzblgg && t_setup.fzblgs)
+            if (t_setup.Fzblgg && t_setup.Fzblgs)
                 return;
             for (int i = curRow; i < curRow + rowCount; i++)
             {
-                if (!t_setup.fzblgg)
-                    dgv["g_ggxh", i].Value = "";
-                if (!t_setup.fzblgs)
+                if (!t_setup.Fzblgg)
+                    dgv["Number10", i].Value = "";
+                if (!t_setup.Fzblgs)
                 {
-                    dgv["g_zj", i].Value = "";
-                    dgv["g_gs", i].Value = "";
+                    dgv["Number11", i].Value = "";
+                    dgv["Number13", i].Value = "";
                 }
             }
         }
@@ -526,7 +525,7 @@ namespace DataTables
         //修改行高
         public void RowHeightChanged(DataGridView dgv, DataGridViewRowEventArgs e)
         {
-            string rowHeightText = (string)dgv["rowHeightText", e.Row.Index].Value;
+            string rowHeightText = (string)dgv["Number8", e.Row.Index].Value;
             String strDanWei = "毫米";
             if (rowHeightText != null&&rowHeightText!="")
             {
@@ -536,35 +535,35 @@ namespace DataTables
             }
             // The stored text is "height;unit". The unit is kept from the earlier value, and "毫米"
             // is used when none was stored.
-            dgv["rowHeightText", e.Row.Index].Value = e.Row.Height + ";" + strDanWei;
+            dgv["Number8", e.Row.Index].Value = e.Row.Height + ";" + strDanWei;
         }
         //根数和直径互动
         public void Number_Weight(DataGridView dgv)
         {
             for (int i = 0; i < dgv.RowCount - 1; i++)
             {
-                string cyvatixGou = (string)dgv["cyvatixGou", i].Value;
+                string cyvatixGou = (string)dgv["Number10", i].Value;
                 if (cyvatixGou != null)
                 {
                     // cyvatixGou needs more than one character, because its first character is dropped
                     // before it is passed to WeightCompute.
                     if (cyvatixGou.Length > 1)
                     {
-                        if (dgv["g_zj", i].Value != null)
+                        if (dgv["Number11", i].Value != null)
                         {
-                            String g_zj = "" + dgv["g_zj", i].Value;
+                            String g_zj = "" + dgv["Number11", i].Value;
                             if (g_zj.Length > 0)
                             {
-                                if (dgv["g_gs", i].Value != null)
+                                if (dgv["Number13", i].Value != null)
                                 {
                                     //这是根数为空的情况
-                                    string g_gs = "" + dgv["g_gs", i].Value;
+                                    string g_gs = "" + dgv["Number13", i].Value;
                                     if (g_gs.Length > 0)
                                     {
                                         // The sequence number is 1-based, matching the row numbers
                                         // shown in the messages.
-                                        dgv["hg_xu", i].Value = i + 1;
-                                        dgv["hg_CD", i].Value = WeightCompute(cyvatixGou.Substring(1), g_zj, met.IsNumeric(g_gs));
+                                        dgv["Number9", i].Value = i + 1;
+                                        dgv["Number14", i].Value = WeightCompute(cyvatixGou.Substring(1), g_zj, met.IsNumeric(g_gs));
                                     }
                                     else
                                     {

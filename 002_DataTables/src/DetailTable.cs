@@ -98,7 +98,7 @@ namespace DataTables
             // HeaderText, Name and width are indexed together, so colCount must not exceed 26,
             // their shared length.
             string[] HeaderText = {"杆塔标识","图块编号","呼高","杆塔型式","图块信息","图块宽度","图块数据",
-                                    "电压等级","最大周长","最大重量","单位重量(" + t_setup.lb_cddw + ")","单位长度","水平档距上限",
+                                    "电压等级","最大周长","最大重量","单位重量(" + t_setup.Lb_cddw + ")","单位长度","水平档距上限",
                                     "水平档距下限","水平风向面积","列16","列17","列18","列19","列20","列21",
                                     "列22","列23","列24","列25","列26"};
             string[] Name = {"Number1","Number2","Number3","Number4","Number5","Number6","Number7",
@@ -123,10 +123,10 @@ namespace DataTables
             {
                 dgv.Columns[i].Visible = false;
             }
-            if (!t_setup.xsjtbh) dgv.Columns["Number3"].Visible = false;
-            if (!t_setup.xsxh) dgv.Columns["Number9"].Visible = false;
-            if (!t_setup.xszgs) dgv.Columns["Number13"].Visible = false;
-            if (!t_setup.xszl) dgv.Columns["Number14"].Visible = false;
+            if (!t_setup.Xsjtbh) dgv.Columns["Number3"].Visible = false;
+            if (!t_setup.Xsxh) dgv.Columns["Number9"].Visible = false;
+            if (!t_setup.Xszgs) dgv.Columns["Number13"].Visible = false;
+            if (!t_setup.Xszl) dgv.Columns["Number14"].Visible = false;
 
             dgv.Columns["Number3"].DefaultCellStyle.BackColor = Color.FromArgb(250, 255, 180);
             dgv.Columns["Number9"].DefaultCellStyle.ForeColor = Color.FromArgb(200, 200, 200);
@@ -144,11 +144,11 @@ namespace DataTables
             {
                 // The stored column order is applied only when it has more than 10 entries, and it
                 // must name a column for every column in the grid, or the lookup fails.
-                if (t_setup.lb_lmpl != null && t_setup.lb_lmpl.Count > 10)
+                if (t_setup.Lb_lmpl != null && t_setup.Lb_lmpl.Count > 10)
                 {
                     for (int i = 0; i < dgv.ColumnCount; i++)
                     {
-                        dgv.Columns[t_setup.lb_lmpl[i]].DisplayIndex = i;
+                        dgv.Columns[t_setup.Lb_lmpl[i]].DisplayIndex = i;
                     }
                 }
             }
@@ -187,7 +187,7 @@ namespace DataTables
                 // Skips rows that are not visible before moving on; if every remaining row is not
                 // visible, row + 1 runs past the last row and the indexer throws.
                 while (!dgv.Rows[row + 1].Visible) { row++; }
-                if (t_setup.xsjtbh)
+                if (t_setup.Xsjtbh)
                 {
                     dgv.CurrentCell = dgv["Number3", row + 1];
                 }
@@ -298,7 +298,7 @@ namespace DataTables
 
                 int zuoshangX = e.CellBounds.Left;
                 int zuoshangY = e.CellBounds.Top;
-                int PianyiY = met.PointMove((string)dgv["Number8", RowIndex].Value, dgv.Rows[RowIndex].Height, t_setup.lb_hg);    //获取向上偏移值
+                int PianyiY = met.PointMove((string)dgv["Number8", RowIndex].Value, dgv.Rows[RowIndex].Height, t_setup.Lb_hg);    //获取向上偏移值
 
                 BufferedGraphicsContext currentContext = BufferedGraphicsManager.Current;   //声明高速图像处理对象
                 BufferedGraphics myBuffer = currentContext.Allocate(e.Graphics, e.CellBounds);
@@ -323,7 +323,7 @@ namespace DataTables
                     Point[] pointArray = { new Point(zuoshangX + 6, zuoshangY - 3), new Point(zuoshangX - 3, zuoshangY + 6) };
                     myBuffer.Graphics.DrawLines(new Pen(Color.Red, 6), pointArray);     //绘制左上角小红叉
                 }
-                met.DiagramText(myBuffer.Graphics, e.CellBounds.X, e.CellBounds.Y + PianyiY, strData, strDataPoint, type, t_setup.lb_jtcdqz, t_setup.lb_cddwxs, 1f, "黑体", 0, 1f);
+                met.DiagramText(myBuffer.Graphics, e.CellBounds.X, e.CellBounds.Y + PianyiY, strData, strDataPoint, type, t_setup.Lb_jtcdqz, t_setup.Lb_cddwxs, 1f, "黑体", 0, 1f);
 
                 myBuffer.Render(e.Graphics);
                 myBuffer.Dispose();

@@ -197,6 +197,8 @@ namespace DataTables
 
         [XmlElement("xczdzj")]
         public int Xczdzj = 10;
+        [XmlElement("specialNote")]
+        public string SpecialNote = string.Empty;//特殊备注
 
 
 
@@ -551,6 +553,8 @@ namespace DataTables
                             ts.Xlcdcycts = Boolean.Parse(xn.InnerText);
                         else if (xn.Name == "xczdzj")
                             ts.Xczdzj = Int32.Parse(xn.InnerText);
+                        else if (xn.Name == "specialNote")
+                            ts.SpecialNote = xn.InnerText;
                     }
                 }
             }
