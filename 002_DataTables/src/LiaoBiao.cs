@@ -286,6 +286,47 @@ namespace DataTables
             get { return biao; }
             set { biao = value; }
         }
+        /// <summary>
+        /// 标签号（模板表），旧版二进制文件中没有
+        /// </summary>
+        [System.Runtime.Serialization.OptionalField]
+        private string bqh = "";
+        [XmlElement("bqh")]
+        public string BQH
+        {
+            get { return bqh; }
+            set { bqh = value; }
+        }
+
+        /// <summary>
+        /// 不是XML的文件抛XmlException
+        /// </summary>
+        public E_Table XmlDeserializeTable(string path)
+        {
+            using (System.Xml.XmlReader xr = System.Xml.XmlReader.Create(path))
+            {
+                XmlSerializer xs = new XmlSerializer(typeof(E_Table));
+                xr.MoveToContent();
+                return (E_Table)xs.Deserialize(xr);
+            }
+        }
+
+        public bool XmlSerializeTable(string path, E_Table t)
+        {
+            try
+            {
+                using (System.IO.FileStream fs = new System.IO.FileStream(path, System.IO.FileMode.Create))
+                {
+                    new XmlSerializer(typeof(E_Table)).Serialize(fs, t);
+                }
+                return true;
+            }
+            catch (Exception e)
+            {
+                MessageBox.Show(e.Message);
+                return false;
+            }
+        }
 
 
     }

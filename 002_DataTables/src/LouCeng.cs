@@ -30,4 +30,12 @@ namespace DataTables
             lisGouJian = new List<GouJian>();
         }                             
     }
+
+    /// <summary>
+    /// 构件，楼层的组成
+    /// </summary>
+    [Serializable]
+    public class GouJian
+    {
+    }
 }

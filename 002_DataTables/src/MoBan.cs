@@ -413,9 +413,9 @@ namespace DataTables
         /// Loads T_biao.xml from path, which must end in a separator. If loading fails with a
         /// SerializationException and a backup exists, it offers to restore from T_biao_BAK.xml.
         /// </summary>
-        public Table OpenTable(DataGridView dgv, string path)
+        public E_Table OpenTable(DataGridView dgv, string path)
         {
-            Table m = new Table();
+            E_Table m = new E_Table();
             try
             {
                 if (File.Exists(path + "T_biao.xml"))
@@ -509,7 +509,7 @@ namespace DataTables
                     MessageBox.Show("路径：" + Application.StartupPath + "\r\n" + "\\" + dir + "\r\n你指定的目录不存在.", "保存", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                     return;
                 }
-                Table m = new Table();
+                E_Table m = new E_Table();
                 m.Biao = DataGridViewToJson_mb(dgv);
                 if (m.Biao == "") return;
                 m.Bianhao = textBox_ldbh.Text;

@@ -189,11 +189,11 @@ namespace DataTables
                     e.Graphics.DrawString("第" + bh_row + "号", font_gj, DrawBrush, x + 35 - bh_width, y + 40);
 
                     //花型名称
-                    int px = met.PointMove((string)dgvPrint["col_mch", currentRow].Value, dgvPrint.Rows[currentRow].Height, t_setup.lb_hg);
+                    int px = met.PointMove((string)dgvPrint["col_mch", currentRow].Value, dgvPrint.Rows[currentRow].Height, t_setup.Lb_hg);
                     met.DrawLines(e.Graphics, new Pen(Color.Black, 2), x + 65, y + 50 + px, dgvPrint["col_ps", currentRow].Value.ToString(), 1.2F);
                     met.DiagramText(e.Graphics, x + 68, y + 50 + px,
                          (string)dgvPrint["col_jcl", currentRow].Value, (string)dgvPrint["col_zsl", currentRow].Value,
-                         (string)dgvPrint["col_gy", currentRow].Value, t_setup.lb_jtcdqz, t_setup.lb_cddwxs,
+                         (string)dgvPrint["col_gy", currentRow].Value, t_setup.Lb_jtcdqz, t_setup.Lb_cddwxs,
                          1.2F, "宋体", 1, 1.2F);
 
                     //米数单位
@@ -240,15 +240,15 @@ namespace DataTables
             Font font_sg = new Font("宋体", 12, FontStyle.Regular);
             // A position greater than 0 means '_' splits the footer into two texts. A leading '_'
             // prints the whole string as one text.
-            if (t_setup.lb_yj.IndexOf('_') > 0)
+            if (t_setup.Lb_yj.IndexOf('_') > 0)
             {
-                string[] str_yj = t_setup.lb_yj.Split('_');
+                string[] str_yj = t_setup.Lb_yj.Split('_');
                 e.Graphics.DrawString(str_yj[0], font_sg, DrawBrush, PLeft + 25, PHeigh - PBottom + 5);
                 e.Graphics.DrawString(str_yj[1], font_sg, DrawBrush, PLeft + 230, PHeigh - PBottom + 5);
             }
             else
             {
-                e.Graphics.DrawString(t_setup.lb_yj, font_sg, DrawBrush, PLeft + 25, PHeigh - PBottom + 5);
+                e.Graphics.DrawString(t_setup.Lb_yj, font_sg, DrawBrush, PLeft + 25, PHeigh - PBottom + 5);
             }
             e.Graphics.DrawString("第 " + (currentPage - 1) + " 页 / 共 " + totalPage + " 页，" + time, font_sg, DrawBrush, e.PageBounds.Width / 2 + 90, PHeigh - PBottom + 5);
          

@@ -7,8 +7,9 @@ namespace DataTables
     using System.IO;
     using System.Text.RegularExpressions;
     using System.Windows.Forms;
-    using com.google.zxing;
-    using com.google.zxing.common;
+    using ZXing;
+    using ZXing.Common;
+    using ZXing.QrCode;
     using Ediagram;
 
     public class Print_Card3 : Print_Base
@@ -29,7 +30,8 @@ namespace DataTables
 
         public override void ComputeTotalPage()
         {
-            if (base.t_setup.Lb_lpbj == "标准1")
+            // 不是"标准0_行_列"的设置按每页一个料牌
+            if (base.t_setup.Lb_lpbj == "标准1" || !Regex.IsMatch(base.t_setup.Lb_lpbj, @"标准0_\d_\d"))
             {
                 base.totalPage = base.dgvPrint.RowCount - 1;
                 base.geshu = 1;
@@ -37,14 +39,14 @@ namespace DataTables
             else
             {
                 // The first digit sets the card rows per page and the second sets the columns. For
-                // example, "标准0_2_3" gives 2 rows by 3 columns, so 6 cards per page. Group 1 is a
+                // example, "标准0_2_3" gives 2 rows by 3 columns, so 6 cards per page. Group lie is a
                 // repeated single-digit group, so its Value holds only the last digit matched.
-                string pattern = @"标准0_(?<0>\d)_(?<1>\d){1,10}";
+                string pattern = @"标准0_(?<hang>\d)_(?<lie>\d){1,10}";
                 if (Regex.IsMatch(base.t_setup.Lb_lpbj, pattern))
                 {
                     Match match = Regex.Match(base.t_setup.Lb_lpbj, pattern);
-                    this.lieshu = base.met.IsNumeric(match.Groups["1"].Value);
-                    this.hangshu = base.met.IsNumeric(match.Groups["0"].Value);
+                    this.lieshu = base.met.IsNumeric(match.Groups["lie"].Value);
+                    this.hangshu = base.met.IsNumeric(match.Groups["hang"].Value);
                     base.geshu = this.lieshu * this.hangshu;
                     // This is a ceiling division done by rounding. For example, 25 data rows at 6
                     // cards per page gives 4.17 + 0.499, which rounds to 5 pages. 24 rows gives
@@ -184,7 +186,7 @@ namespace DataTables
                     int num3;
                     double num4;
                     string str8;
-                    ByteMatrix matrix;
+                    BitMatrix matrix;
                     RectangleF rectf;
                     LaPai_String _string = (LaPai_String)this.Lp_list[i];
                     if (_string.Text == "简图")
@@ -256,14 +258,14 @@ namespace DataTables
                             text = str8 + num7 + "图号" + num8 + "图样" + str9 + "编码" + text + "重量" + Math.Round(num4) + "材料" + str3 + "工时" + str6;
                             // The code is encoded at 60 by 60 modules' worth of pixels, then
                             // stretched to the template box when drawn.
-                            matrix = new MultiFormatWriter().encode(text, BarcodeFormat.QR_CODE, 60, 60);
+                            matrix = new MultiFormatWriter().encode(text, BarcodeFormat.QR_CODE, 60, 60, new QrCodeEncodingOptions { CharacterSet = "UTF-8" }.Hints);
                             rectf = new RectangleF(x + _string.Spoint.X, y + _string.Spoint.Y, _string.Width, _string.Heigth);
                             e.Graphics.DrawImage(Print_Base.toBitmap(matrix), rectf);
                         }
                     }
                     else if (_string.Text == "小条码")
                     {
-                        base.met.DrawCode39(e.Graphics, str2, (int)_string.Spoint.X, (int)_string.Spoint.Y, 30);
+                        base.met.DrawCode39(e.Graphics, str2, x + (int)_string.Spoint.X, y + (int)_string.Spoint.Y, 30);
                     }
                     else
                     {

@@ -97,7 +97,7 @@ namespace DataTables
             for (int i = 0; i < colName.Count; i++)
             {
                 colWidth[i + 1] = met.ceiling(dgvPrint.Columns[colName[i]].Width / EssInfo.xtxsbl, 1);
-                colFont[i] = dgvPrint.Columns[colName[i]].InheritedStyle.Font;
+                colFont[i] = dgvPrint.Columns[colName[i]].InheritedStyle.Font ?? dgvPrint.DefaultCellStyle.Font;//Mono的列样式不继承表格字体
                 bgk += colWidth[i + 1];
             }
             // Centering replaces the left margin. For example, a page width of 827 and a table
@@ -458,7 +458,7 @@ namespace DataTables
                         }
 
                         //如果配置文件中没有或者复选框1未选中则加横线
-                        if (dgvPrint.Columns[j].Name != "横线不绘" || lc_gj.Contains("病历") || t_setup.Dyhfgx.Length < 2)
+                        if (colName[j] != "横线不绘" || lc_gj.Contains("病历") || t_setup.Dyhfgx.Length < 2)
                         {
                             e.Graphics.DrawLine(p, kk, a, kk + colWidth[j + 1], a);
                         }
