@@ -862,9 +862,9 @@ namespace Publics
          public int IsNumeric(string str)
          {
              int iTemp = 0;
-             if (str != null && str != "" && Regex.IsMatch(str, @"\d+(\x002e\d+)*"))
+             if (str != null && str != "" && Regex.IsMatch(str, @"\d+(\x2e\d+)*"))
              {
-                 Match match = Regex.Match(str, @"\d+(\x002e\d+)*");
+                 Match match = Regex.Match(str, @"\d+(\x2e\d+)*");
                  str = match.Value;
                  if (str.Contains("."))
                      iTemp = ceiling(float.Parse(str), 1);
@@ -937,9 +937,9 @@ namespace Publics
          public float TextToNum(string str)
          {
              float iTemp = 0.0f;
-             if (str != "" && Regex.IsMatch(str, @"\d+(\x002e\d+)*"))
+             if (str != "" && Regex.IsMatch(str, @"\d+(\x2e\d+)*"))
              {
-                 Match match = Regex.Match(str, @"\d+(\x002e\d+)*");
+                 Match match = Regex.Match(str, @"\d+(\x2e\d+)*");
                  iTemp = float.Parse(match.Value);
              }
              return iTemp;
