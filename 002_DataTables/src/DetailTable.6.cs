@@ -41,7 +41,7 @@ namespace DataTables
             string listLet = "";
             for (int j = 0; j < dt.Rows.Count; j++)
             {
-                if (dt.Rows[j]["Number15"].ToString().Length > 0 && t_setup.SpecialNote.Contains(dt.Rows[j]["Number15"].ToString()))
+                if (dt.Rows[j]["Number16"].ToString().Length > 0 && t_setup.SpecialNote.Contains(dt.Rows[j]["Number16"].ToString()))
                 {
                     // Special-note rows get group "others" with the row count as order, so sorting
                     // by lbLet and dmListTiaoLai groups them apart from the other members.
@@ -76,13 +76,13 @@ namespace DataTables
                 // The merge key is diameter, shape code, note, first three characters of Spec and
                 // the text from met.GetText; rows whose keys match after sorting are collapsed
                 // into one. Spec must have at least three characters or Substring throws.
-                dt.Rows[j]["Number15"] = dt.Rows[j]["Number10"].ToString() + dt.Rows[j]["Number3"].ToString() + dt.Rows[j]["Number11"].ToString() + dt.Rows[j]["Number6"].ToString().Substring(0, 3) + totalWeight;
+                dt.Rows[j]["Number16"] = dt.Rows[j]["Number10"].ToString() + dt.Rows[j]["Number3"].ToString() + dt.Rows[j]["Number11"].ToString() + dt.Rows[j]["Number6"].ToString().Substring(0, 3) + totalWeight;
                 //BZ2不取
                 if (dt.Rows[j]["Number6"].ToString().Contains("WZ2") || dt.Rows[j]["Number6"].ToString().Contains("BZ2"))
                 {
                     // WZ2 and BZ2 rows get their serial number appended to the key, so each stays
                     // unique and is never merged with another row.
-                    dt.Rows[j]["Number15"] += dt.Rows[j]["Number9"].ToString();
+                    dt.Rows[j]["Number16"] += dt.Rows[j]["Number9"].ToString();
                 }
 
                 #region weight and num to number
@@ -115,21 +115,21 @@ namespace DataTables
             dt.DefaultView.Sort = "lbLet,dmListTiaoLai,num1";
             DataTable dtFiltered = dt.DefaultView.ToTable();
             int listcount = dtFiltered.Rows.Count;
-            string liststr = dtFiltered.Rows[listcount - 1]["Number15"].ToString();
+            string liststr = dtFiltered.Rows[listcount - 1]["Number16"].ToString();
             int countNum = int.Parse(dtFiltered.Rows[listcount - 1]["Number13"].ToString());
             // Walks the sorted copy from the bottom up, so removing row j+1 never shifts an index
             // still to be visited. countNum carries the running sum of Num across a run of equal
             // keys, and the survivor of each run is its topmost row.
             for (int j = listcount - 2; j >= 0; j--)
             {
-                if (string.Equals(liststr,dtFiltered.Rows[j]["Number15"].ToString() ))
+                if (string.Equals(liststr,dtFiltered.Rows[j]["Number16"].ToString() ))
                 {
                     countNum = countNum + int.Parse(dtFiltered.Rows[j]["Number13"].ToString());
                     dtFiltered.Rows.RemoveAt(j + 1);
                 }
                 else
                 {
-                    liststr = dtFiltered.Rows[j]["Number15"].ToString();
+                    liststr = dtFiltered.Rows[j]["Number16"].ToString();
                     countNum = int.Parse(dtFiltered.Rows[j]["Number13"].ToString());
                 }
                 dtFiltered.Rows[j]["Number12"] = countNum;
@@ -323,7 +323,7 @@ namespace DataTables
                         string[] avBsStr = dgv["Number6", row1].Value.ToString().Split(new char[] { ';' });
                         string avBs = dgv["Number10", row1].Value.ToString();
                         string n2 = comp.Eval( dgv["Number12", row1].Value.ToString());
-                        string w = (string)dgv["Number16", row1].Value;
+                        string w = (string)dgv["Number15", row1].Value;
                         ArrayList result = Fenduan(avBsStr, avBs, n2, heigh1,heigh2);
                         if (result.Count > 0)
                         {
@@ -332,12 +332,12 @@ namespace DataTables
                             // inherits FileID and unitWe.
                             dgv["Number12", row1].Value = 0;
                             dgv["Number13", row1].Value = 0;
-                            dgv["Number15", row1].Value = "";
+                            dgv["Number16", row1].Value = "";
                             dgv.Rows[row1].DefaultCellStyle.BackColor = Color.Gainsboro;
                             dgv.Rows.Insert(row1 + 1, result.Count);
                             ArrayListToDetailTable(dgv, result, null, row1 + 1);
                             dgv["Number1", row1+1].Value = dgv["Number1", row1].Value;
-                            dgv["Number16", row1+1].Value = dgv["Number16", row1].Value;
+                            dgv["Number15", row1+1].Value = dgv["Number15", row1].Value;
                             // Skips past the inserted segments so they are not offered for
                             // splitting again.
                             row1 += result.Count;

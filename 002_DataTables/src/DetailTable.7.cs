@@ -88,18 +88,18 @@ namespace DataTables
             // temp_arr to be non-empty, otherwise temp_arr[0] throws.
             for (int k = 0; k < type[left_type] + 1; k++)
             {
-                s = s + temp_arr[k] + "";
+                s = s + temp_arr[k] + " ";
 
             }
             //如果前后有*号，那么将最前面的文字加进去
             if (left_type == 0 && (temp_fh_arr[1] == "*" || temp_fh_arr[1] == "x"))
-                s = s + temp_fh_arr[0] + "";
+                s = s + temp_fh_arr[0] + " ";
 
             //如果前面有*，那么加上*，不加空格，由直径判断必须有空格
             if (temp_fh_arr[1] == "*" || temp_fh_arr[1] == "x")
                 s = s + "*";
 
-            // The last character of s is always dropped. This needs s to be non-empty, because
+            // The last character of s (the space after the last piece) is dropped. This needs s to be non-empty, because
             // Substring with length -1 throws.
             a[2] = s.Substring(0, s.Length - 1);
             a[3] = zhijing;
@@ -140,22 +140,22 @@ namespace DataTables
                 if (mGS.Success)
                 {
                     gsStr = mGS.Groups[2].Value;
-                    ss = mGS.Groups[1].Value + "";
+                    ss = mGS.Groups[1].Value + " ";
                 }
                 else
-                    ss = temp_arr[k] + "";
+                    ss = temp_arr[k] + " ";
 
                 if (temp_fh_arr[fh_i] == "*" || temp_fh_arr[fh_i] == "x")
-                    ss = ss + temp_fh_arr[fh_i] + "";
+                    ss = ss + temp_fh_arr[fh_i] + " ";
                 //这是判断是*x还是x*
                 else if (temp_fh_arr[fh_i] == "." || temp_fh_arr[fh_i] == "，")
-                    ss += "";
+                    ss += " ";
                 if (temp_fh_arr[fh_i + 1] == "*" || temp_fh_arr[fh_i + 1] == "x")
                 {
                     if (temp_fh_arr[fh_i + 1] == "x")
-                        ss += "";
+                        ss += " ";
                     else
-                        ss = ss + temp_fh_arr[fh_i + 1] + "";
+                        ss = ss + temp_fh_arr[fh_i + 1] + " ";
 
                 }
 
@@ -229,18 +229,18 @@ namespace DataTables
                 // The closing segment joins the final type[right_type] + 1 digit pieces.
                 for (int k = temp_arr.Count - type[right_type] - 1; k < temp_arr.Count; k++)
                 {
-                    s = s + temp_arr[k] + "";
+                    s = s + temp_arr[k] + " ";
 
                 }
 
                 //如果前面有*，那么加上*，不加空格，由直径判断必须有空格
                 if (temp_fh_arr[temp_fh_arr.Count - 2] == "*" || temp_fh_arr[temp_fh_arr.Count-2] == "x")
-                    s = s + temp_fh_arr[temp_fh_arr.Count - 2] + "";
+                    s = s + temp_fh_arr[temp_fh_arr.Count - 2] + " ";
 
 
                 //如果前后有*号，那么将最后面的文字加进去
                 if (right_type == 0 && (temp_fh_arr[temp_fh_arr.Count - 1] == "*" || temp_fh_arr[temp_fh_arr.Count - 1] == "x"))
-                    s = s + temp_fh_arr[temp_fh_arr.Count - 1] + "";
+                    s = s + temp_fh_arr[temp_fh_arr.Count - 1] + " ";
 
 
                 a[2] = s.Substring(0, s.Length - 1);
@@ -423,7 +423,7 @@ namespace DataTables
                     {
                         edit.dgvDeleteSelectedColumn(dgv);
                     }
-                    else if (dgv.Columns[curCol].Name == "Number11" && ItemText == "替换")
+                    else if (dgv.Columns[curCol].Name == "Number12" && ItemText == "替换")
                     {
                         string s = InputBox1.ShowInputBox("替换", "需要将选中格子替换为？", "x");
                         for (int k = 0; k < dgv.SelectedCells.Count; k++)
@@ -484,7 +484,7 @@ namespace DataTables
                     dgv["Number10", i].Value = "";
                 if (!t_setup.Fzblgs)
                 {
-                    dgv["Number11", i].Value = "";
+                    dgv["Number12", i].Value = "";
                     dgv["Number13", i].Value = "";
                 }
             }

@@ -1022,7 +1022,7 @@ namespace Publics
                 {
                     result = ((char)(int.Parse(jb_zj.Substring(0,1))+64)).ToString()+jb_zj.Substring(1);
                 }
-                else if (Regex.IsMatch(jb_zj, @"[a-zA-Z]+$"))
+                else if (Regex.IsMatch(jb_zj, @"^[a-zA-Z]+"))
                 {
                     result = jb_zj.ToUpper();
                 }
