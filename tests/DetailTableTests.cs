@@ -58,6 +58,21 @@ public class DetailTableTests : System.IDisposable
     }
 
     [Fact]
+    public void A_range_typed_in_the_sketch_box_is_stored_in_base_units()
+    {
+        setup.Lb_cddwxs = 10;
+        dgv.Rows.Add();
+        dgv.CurrentCell = dgv["Number3", 0];
+        dgv["Number3", 0].Value = "12222";
+        table.Keys_Enter();
+        TextBox box = dgv.Controls.OfType<TextBox>().Single(b => b.Visible);
+        Assert.Equal("10", box.Text);
+        box.Text = "15~25";
+        form.ActiveControl = dgv;
+        Assert.Equal("150~250;3000;100", Cell("Number6", 0));
+    }
+
+    [Fact]
     public void A_length_range_in_metres_weighs_its_midpoint()
     {
         setup.Lb_cddw = "米";
