@@ -26,6 +26,20 @@ Public Class sForm
 
 
 
+    ''' <summary>
+    ''' 把目录装入树：子目录成枝，模板文件(*.mda)成叶，叶的Tag为文件路径
+    ''' </summary>
+    Private Sub 装入库(ByVal Node As TreeNode, ByVal Dir As DirectoryInfo)
+        For Each D As DirectoryInfo In Dir.GetDirectories()
+            Dim Sub1 As New TreeNode(D.Name, 0, 0)
+            装入库(Sub1, D)
+            Node.Nodes.Add(Sub1)
+        Next
+        For Each F As FileInfo In Dir.GetFiles("*.mda")
+            Node.Nodes.Add(New TreeNode(IO.Path.GetFileNameWithoutExtension(F.Name), 1, 1) With {.Tag = F.FullName})
+        Next
+    End Sub
+
     Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton4.Click
         Film1.TooL = New DeleteMode()
     End Sub

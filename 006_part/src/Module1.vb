@@ -1,4 +1,4 @@
-Module Module1
+Public Module Module1
     Dim FileString As String = ""
     Sub SaveFile()
         If FileString = "" Then
@@ -41,15 +41,15 @@ Module Module1
         Form1.Film1.Document.ModelSpace.Clear()
         For i As Integer = 0 To Data.Count - 1
             Dim data_ As ArrayList = Data(i)
-            If data_(0) = "Text" Then
+            If data_(0) = "cText" Then
                 Form1.Film1.Document.ModelSpace.Add(Set_cText(data_))
-            ElseIf data_(0) = "Line" Then
+            ElseIf data_(0) = "cLine" Then
                 Form1.Film1.Document.ModelSpace.Add(Set_cLine(data_))
-            ElseIf data_(0) = "LineS" Then
+            ElseIf data_(0) = "cLineS" Then
                 Form1.Film1.Document.ModelSpace.Add(Set_cLineS(data_))
-            ElseIf data_(0) = "Circle" Then
+            ElseIf data_(0) = "cCircle" Then
                 Form1.Film1.Document.ModelSpace.Add(Set_cCircle(data_))
-            ElseIf data_(0) = "Row" Then
+            ElseIf data_(0) = "cRow" Then
                 Form1.Film1.Document.ModelSpace.Add(Set_cRow(data_))
             End If
         Next
@@ -58,7 +58,7 @@ Module Module1
     End Sub
     Private Function Get_cText(ByVal tet As cText) As ArrayList
         Dim data As New ArrayList
-        data.Add("Text")
+        data.Add("cText")
         data.Add(tet.Weight)
         data.Add(tet.Color)
         data.Add(tet.Lock)
@@ -77,7 +77,7 @@ Module Module1
     End Function
     Private Function Get_cLine(ByVal tet As cLine) As ArrayList
         Dim data As New ArrayList
-        data.Add("Line")
+        data.Add("cLine")
         data.Add(tet.Weight)
         data.Add(tet.Color)
         data.Add(tet.Lock)
@@ -88,7 +88,7 @@ Module Module1
     End Function
     Private Function Get_cLineS(ByVal tet As cLineS) As ArrayList
         Dim data As New ArrayList
-        data.Add("LineS")
+        data.Add("cLineS")
         data.Add(tet.Weight)
         data.Add(tet.Color)
         data.Add(tet.Lock)
@@ -99,7 +99,7 @@ Module Module1
     End Function
     Private Function Get_cCircle(ByVal tet As cCircle) As ArrayList
         Dim data As New ArrayList
-        data.Add("Circle")
+        data.Add("cCircle")
         data.Add(tet.Weight)
         data.Add(tet.Color)
         data.Add(tet.Lock)
@@ -111,19 +111,19 @@ Module Module1
     End Function
     Private Function Get_cRow(ByVal tet As cRow) As ArrayList
         Dim data As New ArrayList
-        data.Add("Row")
+        data.Add("cRow")
         data.Add(tet.Weight)
         data.Add(tet.Color)
         data.Add(tet.Lock)
         data.Add(tet.InPoint)
         data.Add(tet.Height)
         data.Add(tet.[Name])
-        data.Add(tet.ZJ)
-        data.Add(tet.BZ)
-        data.Add(tet.SM)
+        data.Add(tet.Diameter)
+        data.Add(tet.Remark)
+        data.Add(tet.Description)
         data.Add(tet.OutPos)
         data.Add(tet.OutRow)
-        data.Add(tet.SL)
+        data.Add(tet.Quantity)
         Return data
     End Function
     Private Function Set_cText(ByVal Data As ArrayList) As cText
@@ -179,18 +179,18 @@ Module Module1
         tet.InPoint = Data(4)
         tet.Height = Data(5)
         tet.[Name] = Data(6)
-        tet.ZJ = Data(7)
-        tet.BZ = Data(8)
-        tet.SM = Data(9)
+        tet.Diameter = Data(7)
+        tet.Remark = Data(8)
+        tet.Description = Data(9)
         tet.OutPos = Data(10)
         tet.OutRow = Data(11)
-        tet.SL = Data(12)
+        tet.Quantity = Data(12)
         Return tet
     End Function
 
     Public Sub WriteArrayList(data As ArrayList)
         Try
-            Using pipeClient As New System.IO.Pipes.NamedPipeClientStream("InOutPipe", "miverseInOutPipe", IO.Pipes.PipeDirection.Out, IO.Pipes.PipeOptions.None, Security.Principal.TokenImpersonationLevel.Impersonation)
+            Using pipeClient As New System.IO.Pipes.NamedPipeClientStream(".", "TestPipe", IO.Pipes.PipeDirection.Out)
                 pipeClient.Connect(5000)
                 Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 formatter.Serialize(pipeClient, data)

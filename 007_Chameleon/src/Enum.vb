@@ -7,6 +7,11 @@ Public Enum DrawType
 	Edit
 	'敲入
 	Hit
+	'不显示、不拾取（块中的表格行）
+	Invisible = Hit
+	'选中填充
+	Selected = Edit
+	FilShap = Edit
 End Enum
 
 '文本字体样式

@@ -146,7 +146,7 @@ Partial Public Class Film
         If Me.Controls.Count > 0 Then
             For i As Integer = 0 To Me.Controls.Count - 1
                 If TypeOf (Me.Controls(i)) Is System.Windows.Forms.TextBox Then
-                    Me.Controls(i).Tag.SetTextBoxToLayout(Me.Controls(i), Me)
+                    Me.Controls(i).Tag.SetControl(Me.Controls(i), Me)
                     DrawShap()
                 End If
             Next
@@ -193,6 +193,14 @@ Partial Public Class Film
         Dim py As Single = (pf.Y - Y) * Zoom
         Return New Point(CInt(px), CInt(py))
     End Function
+
+    ''' <summary>
+    ''' 以比例nscale显示，使图上点(X, Y)位于控件中心
+    ''' </summary>
+    Public Sub SetCenterMatrix(ByVal nscale As Single, ByVal X As Single, ByVal Y As Single)
+        newMatrix = New Matrix(nscale, 0, 0, -nscale, Me.Width / 2 - X * nscale, Me.Height / 2 + Y * nscale)
+        Zoom = nscale
+    End Sub
 
     Public Sub SetCenterMatrix(ByVal minPt As PointF, ByVal maxPt As PointF)
         Dim nscale As Single = 1

@@ -216,7 +216,7 @@ Public Class Y_Text
         End Set
     End Property
 
-    <ComponentModel.Browsable(False)> _
+    <Browsable(False)> _
      ReadOnly Property StringFormat() As StringFormat
         Get
             Dim sf As New StringFormat
@@ -329,10 +329,10 @@ Public Class Y_Text
         End If
         Dim SC As PointF = cad.GetFromPoint(CX, CY)
         Dim Q As Single = 0
-        If Format(0) = TextVAlignment.RightAlign Then
+        If Format(0) = TextVAlignment.右 Then
             Q = size.Width
         End If
-        If Format(0) = TextVAlignment.CenterAlign Then
+        If Format(0) = TextVAlignment.中 Then
             Q = size.Width / 2
         End If
         control.Left = SC.X - Q
@@ -350,8 +350,8 @@ Public Class Y_Text
         text_box.BackColor = System.Drawing.Color.Black
         text_box.ForeColor = System.Drawing.Color.Red
         text_box.BorderStyle = System.Windows.Forms.BorderStyle.None
-        text_box.TextAlign = If(Format(0) = TextVAlignment.RightAlign, HorizontalAlignment.Right, _
-            If(Format(0) = TextVAlignment.CenterAlign, HorizontalAlignment.Center, HorizontalAlignment.Left))
+        text_box.TextAlign = If(Format(0) = TextVAlignment.右, HorizontalAlignment.Right, _
+            If(Format(0) = TextVAlignment.中, HorizontalAlignment.Center, HorizontalAlignment.Left))
         text_box.Multiline = Multiline
         AddHandler text_box.TextChanged, AddressOf TextBox_TextChanged
         AddHandler text_box.LostFocus, AddressOf TextBox_LostFocus
@@ -440,14 +440,14 @@ Public Class Y_Line
     Private X2 As Single
     Private Y2 As Single
 
-    <ComponentModel.Browsable(False)> _
+    <Browsable(False)> _
      Public ReadOnly Property Line() As X_LineF
         Get
             Return New X_LineF(X1, Y1, X2, Y2)
         End Get
     End Property
 
-    <ComponentModel.Browsable(False)> _
+    <Browsable(False)> _
      Public Property SPoint() As PointF
         Get
             Return New PointF(X1, Y1)
@@ -458,7 +458,7 @@ Public Class Y_Line
         End Set
     End Property
 
-    <ComponentModel.Browsable(False)> _
+    <Browsable(False)> _
      Public Property EPoint() As PointF
         Get
             Return New PointF(X2, Y2)

@@ -203,6 +203,16 @@ Public Structure X_LineF
         Return 0
     End Function
     ''' <summary>
+    ''' 线段与矩形相交：端点在矩形内，或与矩形某条边相交
+    ''' </summary>
+    Public Function isIntersect(ByVal rect As RectangleF) As Boolean
+        If rect.Contains(SPoint) Or rect.Contains(EPoint) Then Return True
+        Dim edges() As X_LineF = {New X_LineF(rect.Left, rect.Top, rect.Right, rect.Top), New X_LineF(rect.Right, rect.Top, rect.Right, rect.Bottom),
+                                  New X_LineF(rect.Right, rect.Bottom, rect.Left, rect.Bottom), New X_LineF(rect.Left, rect.Bottom, rect.Left, rect.Top)}
+        Dim line As X_LineF = Me
+        Return edges.Any(Function(edge) line.isIntersect(edge) <> 0)
+    End Function
+    ''' <summary>
     ''' 求2条线交点
     ''' </summary>
     Public Function IntersectPt(ByVal line As X_LineF) As PointF

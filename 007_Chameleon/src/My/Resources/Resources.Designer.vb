@@ -39,5 +39,23 @@ Namespace My.Resources
                 resourceCulture = value
             End Set
         End Property
+
+        '''<summary>
+        '''  新建文字的字体名
+        '''</summary>
+        Friend ReadOnly Property fontName() As String
+            Get
+                Return ResourceManager.GetString("fontName", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  量文字框宽度时补在文字后的字符
+        '''</summary>
+        Friend ReadOnly Property Width() As String
+            Get
+                Return ResourceManager.GetString("Width", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
