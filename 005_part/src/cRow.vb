@@ -173,4 +173,16 @@ Public Class cRow
         InPoint.Y += nY
         MyBase.Move(nX, nY)
     End Sub
+    ''' <summary>
+    ''' 求最大的坐标值（行的范围只取插入点）
+    ''' </summary>
+    Public Overrides Function MaxPoint() As PointF
+        Return Me.InPoint
+    End Function
+    ''' <summary>
+    ''' 求最小的坐标值
+    ''' </summary>
+    Public Overrides Function MinPoint() As PointF
+        Return Me.InPoint
+    End Function
 End Class
