@@ -1,5 +1,6 @@
 using System.Collections;
 using System.Data;
+using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using DataTables;
@@ -70,6 +71,25 @@ public class DetailTableTests : System.IDisposable
         box.Text = "15~25";
         form.ActiveControl = dgv;
         Assert.Equal("150~250;3000;100", Cell("Number6", 0));
+    }
+
+    [Fact]
+    public void The_shape_is_drawn_inside_its_cell()
+    {
+        dgv.CellPainting += (s, e) => table.dgv_CellPainting(e);
+        Add(new[] { "KL1", "100;3000;100", "1L40X4", "12222", "2", "", "" });
+        dgv.Rows[0].Height = 50;
+        form.ClientSize = new Size(900, 300);
+        Rectangle cell = dgv.GetCellDisplayRectangle(1, 0, false);
+        using (Bitmap shot = new Bitmap(dgv.Width, dgv.Height))
+        {
+            dgv.DrawToBitmap(shot, new Rectangle(0, 0, dgv.Width, dgv.Height));
+            int blue = 0;
+            for (int x = cell.Left; x < cell.Right; x++)
+                for (int y = cell.Top; y < cell.Bottom; y++)
+                    if (shot.GetPixel(x, y).ToArgb() == Color.FromArgb(0, 0, 160).ToArgb()) blue++;
+            Assert.True(blue > 150, blue + " shape pixels in the cell");
+        }
     }
 
     [Fact]

@@ -302,6 +302,8 @@ namespace DataTables
 
                 BufferedGraphicsContext currentContext = BufferedGraphicsManager.Current;   //声明高速图像处理对象
                 BufferedGraphics myBuffer = currentContext.Allocate(e.Graphics, e.CellBounds);
+                // Mono leaves the buffer at the cell's own origin; .NET has already moved it to the grid's.
+                if (myBuffer.Graphics.Transform.IsIdentity) myBuffer.Graphics.TranslateTransform(-e.CellBounds.X, -e.CellBounds.Y);
 
                 if ((e.State & DataGridViewElementStates.Selected) == DataGridViewElementStates.Selected)
                 {

@@ -153,6 +153,8 @@ namespace DataTables
                 Rectangle r2 = new Rectangle(e.CellBounds.X - 1, e.CellBounds.Y - 1, TableSetup.PWidth, e.CellBounds.Height);
                 BufferedGraphicsContext currentContext = BufferedGraphicsManager.Current;
                 BufferedGraphics myBuffer = currentContext.Allocate(e.Graphics, r1);
+                // Mono leaves the buffer at the row's own origin; .NET has already moved it to the grid's.
+                if (myBuffer.Graphics.Transform.IsIdentity) myBuffer.Graphics.TranslateTransform(-r1.X, -r1.Y);
                 SolidBrush brush1 = new SolidBrush(e.CellStyle.BackColor);
                 SolidBrush brush = new SolidBrush(GridColor);
                 Pen p = new Pen(brush, 1);
