@@ -8,13 +8,14 @@ dotnet build Rebar.slnx -nologo -v q
 # parts' data (Array\DataTable.dat ...) is copied.
 cp -u "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* build/tests/
 export MONO_IOMAP=all
-run=(timeout 1200 mono xunit.console.exe Tests.dll -parallel none)
+run=(timeout 1200 mono xunit.console.exe Tests.dll VbTests.dll -parallel none)
 [ -n "$DISPLAY" ] || run=(xvfb-run -a "${run[@]}")
 cd build/tests
 set +e
 "${run[@]}" | tee /tmp/rebar-tests.log
 rc=${PIPESTATUS[0]}
 set -e
-# The plain closing line: "N passed, N failed".
-sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/echo "$((\1-\2-\3-\4)) passed, $((\2+\3)) failed, \4 skipped"/p' /tmp/rebar-tests.log | tail -n 1 | bash
+# The plain closing line: "N passed, N failed", summed over the assemblies.
+sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/p' /tmp/rebar-tests.log \
+    | awk '{ t += $1; e += $2; f += $3; s += $4 } END { if (NR) print t-e-f-s " passed, " e+f " failed, " s " skipped" }'
 exit $rc

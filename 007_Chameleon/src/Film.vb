@@ -80,6 +80,7 @@ Partial Public Class Film
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         MyBase.OnMouseDown(e)
         OldMouse = GetMousePoint(e.X, e.Y)
+        SetMousePoint(e)
         If Me.Controls.Count > 0 Then
             ' Runs backwards because RemoveAt shifts later indices; each edit box writes its text
             ' back to the shape in its Tag before removal.
@@ -92,11 +93,28 @@ Partial Public Class Film
             Me.Focus()
         End If
         TooL.MouseDown(e)
+        DrawShap()
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         MyBase.OnMouseUp(e)
         TooL.MouseUp(e)
+        DrawShap()
+    End Sub
+
+    Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+        MyBase.OnMouseMove(e)
+        SetMousePoint(e)
+        TooL.MouseMove(e)
+        DrawShap()
+    End Sub
+
+    ''' <summary>
+    ''' 鼠标所在的图上点，和以它为中心、边长6像素的拾取框
+    ''' </summary>
+    Private Sub SetMousePoint(ByVal e As MouseEventArgs)
+        MousePoint = GetMousePoint(e.X, e.Y)
+        HitRect = New RectangleF(MousePoint.X - 3 / Zoom, MousePoint.Y - 3 / Zoom, 6 / Zoom, 6 / Zoom)
     End Sub
 
     Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
