@@ -13,6 +13,12 @@ namespace Diagram
     /// </summary>
     public class CCircle : CreateBase
     {
+        /// <summary>两次单击画出的图形：圆；矩形工具改为矩形</summary>
+        protected virtual ShapeBase NewShape()
+        {
+            return new SCircle();
+        }
+
         /// <summary>
         /// 鼠标下落事件，和直线相同
         /// </summary>
@@ -29,7 +35,7 @@ namespace Diagram
                 //添加两个相同的点，第一个静态，第二个跟着鼠标移动
                 if (count == 0)
                 {
-                    SCircle circle = new SCircle();
+                    ShapeBase circle = NewShape();
                     circle.pointList = new List<Point>();
                     circle.pointList.Add(point);
                     // The duplicate point is a placeholder that MouseMove keeps replacing with the
@@ -41,7 +47,7 @@ namespace Diagram
                 //如果已经右两个相同的点，则修改第二个点的坐标，并把count赋为0
                 else if (count == 1)
                 {
-                    SCircle circle = (SCircle)form.formShapes[form.formShapes.Count - 1];
+                    ShapeBase circle = form.formShapes[form.formShapes.Count - 1];
 
                     //如果按下鼠标的两个坐标相同，则不进行作图操作
                     if (circle.pointList[0].Equals(circle.pointList[1]))
@@ -86,7 +92,7 @@ namespace Diagram
             //在count的两种基础上，移动第二个点，更改最大化的矩形
             if (count == 1)
             {
-                SCircle circle = (SCircle)form.formShapes[form.formShapes.Count - 1];
+                ShapeBase circle = form.formShapes[form.formShapes.Count - 1];
                 circle.pointList.RemoveAt(circle.pointList.Count - 1);
                 circle.pointList.Add(point);
             }

@@ -137,15 +137,15 @@ namespace Diagram
 
             // Restore the last page from settings. A value of 0 does not raise ValueChanged, so
             // the collapsed layout is applied by hand.
-            numericUpDown1.Value = t_setup.jtsy;
-            if (t_setup.jtsy == 0) numericUpDown1_ValueChanged(null, null);
+            numericUpDown1.Value = t_setup.Jtsy;
+            if (t_setup.Jtsy == 0) numericUpDown1_ValueChanged(null, null);
             numericUpDown1.MouseWheel += new MouseEventHandler(numericUpDown1_MouseWheel);
         }
 
         private void DrawDiagram_FormClosing(object sender, FormClosingEventArgs e)
         {
             // Remember the page so the next opening shows it.
-            t_setup.jtsy = (int)numericUpDown1.Value;
+            t_setup.Jtsy = (int)numericUpDown1.Value;
         }
 
         private void huoqujiantushuju()
@@ -257,7 +257,7 @@ namespace Diagram
                     }
                     if (!wenziname.Equals(""))
                     {
-                        wenziname += "+";
+                        wenziname += ";";
                     }
 
                     // Text width is measured with the same font the overlay editor uses, so the
@@ -421,7 +421,7 @@ namespace Diagram
             if (TempPath != "")
             {
                 shapes[1] = TempPath+"+" + WenziStr;
-                shapes[2] = wenziname + "+" + dict;
+                shapes[2] = wenziname + ";" + dict;
             }
             else
             {
@@ -461,13 +461,12 @@ namespace Diagram
                 string[] oneShapeCo = null;
 
                 // A shape token is anything other than a line if it contains one of these marker
-                // letters. The first character is then stripped before the coordinates are split.
-                // For "Rect" and "Circle" this leaves the rest of the word in the first field, so
-                // the parsing must stay in step with how GetShapes writes the tokens.
-                if ((wholeShapes[i].Contains("Rect")) || (wholeShapes[i].Contains("Circle")) || (wholeShapes[i].Contains("E"))
-                    || (wholeShapes[i].Contains("J")) || (wholeShapes[i].Contains("O")) || (wholeShapes[i].Contains("T")))
+                // words or arc letters (StartP 0-3 plus 87); the marker is stripped before the
+                // coordinates are split, so the parsing must stay in step with GetShapes.
+                if ((wholeShapes[i].Contains("Rect")) || (wholeShapes[i].Contains("Circle")) || (wholeShapes[i].Contains("W"))
+                    || (wholeShapes[i].Contains("X")) || (wholeShapes[i].Contains("Y")) || (wholeShapes[i].Contains("Z")))
                 {
-                    string temp = wholeShapes[i].Substring(1);
+                    string temp = wholeShapes[i].TrimStart("RectCirlWXYZ".ToCharArray());
                     oneShapeCo = temp.Split(',');
                     if (wholeShapes[i].Contains("Rect"))
                     {
@@ -525,13 +524,13 @@ namespace Diagram
 
                 ShapeBase sb = null;
 
-                string szz = "ABCD";
-                string dict = "";
+                string szz = "^[A-Z]$";
+                string dict = @"^\d+(\.\d+)?$";
                 string wenziname = "";
 
-                // Regex.IsMatch with "ABCD" looks for that exact substring. A match makes a
-                // lettered label, and szlm_jshh takes the letter number of its first character
-                // ('A' gives 1).
+                // A single capital letter makes a lettered label, and szlm_jshh takes its letter
+                // number ('A' gives 1); a number makes the next label with that value; any other
+                // text is an input.
                 if (Regex.IsMatch(wenzi[i], szz))
                 {
                     sb = new SText();
@@ -1004,16 +1003,16 @@ namespace Diagram
                     {
                         // Thumbnails are stored coordinates divided by 1.5. Since stored values
                         // are already screen/3, this draws at half of screen scale.
-                        string[] shapeDetails = dt.Rows[Row]["厉"].ToString().Split('+');
+                        string[] shapeDetails = dt.Rows[Row]["简图配置"].ToString().Split('+');
 
                         foreach (string ss in shapeDetails)
                         {
                             if (ss == "") continue;
                             string[] details = null;
-                            if (ss.Contains("Rect") || ss.Contains("Circle") || ss.Contains("E") || ss.Contains("J")
-                                || ss.Contains("O") || ss.Contains("T"))
+                            if (ss.Contains("Rect") || ss.Contains("Circle") || ss.Contains("W") || ss.Contains("X")
+                                || ss.Contains("Y") || ss.Contains("Z"))
                             {
-                                string temp = ss.Substring(1);
+                                string temp = ss.TrimStart("RectCirlWXYZ".ToCharArray());
                                 details = temp.Split(',');
 
                                 int k = 0;
@@ -1090,9 +1089,9 @@ namespace Diagram
 
             if (e.KeyCode == Keys.Return && sqlstr.Length > 1 && sqlstr.Length < 4)
             {
-                // Reload the full library first when an earlier search has already narrowed dt
-                // below 200 rows.
-                if (dt.Rows.Count < 200) huoqujiantushuju();
+                // Load the full library first when it is not loaded yet (opened on page 0) or an
+                // earlier search has already narrowed dt below 200 rows.
+                if (dt == null || dt.Rows.Count < 200) huoqujiantushuju();
 
                 DataTable tb = dt.Clone();
 
@@ -1227,7 +1226,7 @@ namespace Diagram
             }
             else
             {
-                dgv["剪切类型", iRow].Value = "";
+                dgv["Number16", iRow].Value = "";
             }
 
             // "S" in a stored formula stands for a comma. The "^" replacement below maps stored
@@ -1236,14 +1235,14 @@ namespace Diagram
 
             wenzi = wenzi.Replace("^", @"\");
 
-            dgv["厉", iRow].Value = wenzi;
-            dgv["序号", iRow].Value = bianhao;
-            dgv["折断点", iRow].Value = huizhidian;
-            dgv["厉厉", iRow].Value = wenzizuobiao;
-            dgv["计算公式", iRow].Value = jisuangongshi;
-            dgv["备注", iRow].Value = beizhu;
-            dgv["段数", iRow].ReadOnly = true;
-            dgv["材料积", iRow].Value = iRow + 1;
+            dgv["Number6", iRow].Value = wenzi;
+            dgv["Number3", iRow].Value = bianhao;
+            dgv["Number4", iRow].Value = huizhidian;
+            dgv["Number5", iRow].Value = wenzizuobiao;
+            dgv["Number7", iRow].Value = jisuangongshi;
+            dgv["Number15", iRow].Value = beizhu;
+            dgv["Number2", iRow].ReadOnly = true;
+            dgv["Number9", iRow].Value = iRow + 1;
 
             int a = 44;
             if (jiantugao != "") a = int.Parse(jiantugao);
@@ -1252,12 +1251,12 @@ namespace Diagram
             string[] wenzi1 = ss.Split(',');
             // Each comma-separated part needs 20 pixels of row height, with at least 44. The row
             // grows only when this or the sketch height exceeds 45, and the height is also stored
-            // as "rowHeight,sketchHeight".
+            // as "rowHeight;sketchHeight".
             int b = Math.Max(44, 20 * wenzi1.Length);
             if (a > 45 || b > 45)
             {
                 dgv.Rows[iRow].Height = Math.Max(a, b);
-                dgv["材料", iRow].Value = dgv.Rows[iRow].Height + "," + a;
+                dgv["Number8", iRow].Value = dgv.Rows[iRow].Height + ";" + a;
             }
 
             if (!checkBox2.Checked) iRow++;
@@ -1338,7 +1337,7 @@ namespace Diagram
             {
                 // The filter text is placed straight into the expression, so a non-numeric number
                 // makes Select throw.
-                DataRow[] dataRow = dt.Select("图纸序号 =" + textBoxNumber.Text + "");
+                DataRow[] dataRow = dt.Select("序号 =" + textBoxNumber.Text + "");
 
                 // An existing library number below 13000 is overwritten in the .dat library after
                 // an empty confirmation. Other numbers are saved as a new .jtk file.
@@ -1858,7 +1857,7 @@ namespace Diagram
                 {
                     if (dt == null) huoqujiantushuju();
 
-                    textBoxNumber.Text = (int.Parse(dt.Compute("max(图纸序号)", "").ToString()) + 1).ToString();
+                    textBoxNumber.Text = (int.Parse(dt.Compute("max(序号)", "").ToString()) + 1).ToString();
                 }
 
                 string[] shapes = GetShapes();
@@ -1885,19 +1884,19 @@ namespace Diagram
                 if (toHeight > 45 || b > 45)
                 {
                     dgv.Rows[row].Height = Math.Max(toHeight, b);
-                    dgv["材料", row].Value = dgv.Rows[row].Height + "," + toHeight;
+                    dgv["Number8", row].Value = dgv.Rows[row].Height + ";" + toHeight;
                 }
 
                 //插入各列的值
                 shapes[2] = shapes[2].Replace("^", @"\");
-                dgv["厉", row].Value = shapes[2];
-                dgv["序号", row].Value = textBoxNumber.Text;
-                dgv["折断点", row].Value = shapes[0];
-                dgv["厉厉", row].Value = shapes[1];
-                dgv["计算公式", row].Value = textBoxFormula.Text;
-                if (textBoxRemark.Text.Length > 0) dgv["备注", row].Value = textBoxRemark.Text;
-                dgv["段数", row].ReadOnly = true;
-                dgv["材料积", row].Value = row + 1;
+                dgv["Number6", row].Value = shapes[2];
+                dgv["Number3", row].Value = textBoxNumber.Text;
+                dgv["Number4", row].Value = shapes[0];
+                dgv["Number5", row].Value = shapes[1];
+                dgv["Number7", row].Value = textBoxFormula.Text;
+                if (textBoxRemark.Text.Length > 0) dgv["Number15", row].Value = textBoxRemark.Text;
+                dgv["Number2", row].ReadOnly = true;
+                dgv["Number9", row].Value = row + 1;
 
                 // Recompute length and weight for the newly filled row.
                 DetailTable d = new DetailTable();

@@ -30,5 +30,32 @@ namespace Diagram
             // isSnapped, which also starts false.
             snapNo=-1;
         }
+
+        /// <summary>吸附到当前步距 DrawDiagram.roundCo</summary>
+        protected static int Snap(int v)
+        {
+            return (int)System.Math.Round((double)v / DrawDiagram.roundCo + 0.1, 0) * DrawDiagram.roundCo;
+        }
+
+        /// <summary>画选中时的顶点方框，捕捉的方框为蓝色</summary>
+        protected void DrawGrips(Graphics g)
+        {
+            if (pointRects == null) return;
+            g.FillRectangles(Brushes.Cyan, pointRects);
+            g.DrawRectangles(Pens.Black, pointRects);
+            if (isSnapped) g.FillRectangle(Brushes.Blue, pointRects[snapNo]);
+        }
+
+        /// <summary>path 加宽后连同顶点方框判断是否单击到，单击到则选中</summary>
+        protected bool HitPath(Point point)
+        {
+            if (path.PointCount > 0) path.Widen(new Pen(Color.Transparent, 8.0f));
+            if (pointRects != null) path.AddRectangles(pointRects);
+            path.FillMode = FillMode.Winding;
+            bool result = path.IsVisible(point);
+            if (result) isSelected = true;
+            path.Dispose();
+            return result;
+        }
     }
 }

@@ -1504,10 +1504,10 @@ namespace Publics
                 for (int i = 0; i < allLinePoints.Length; i++)                   //对坐标进行分类
                 {
                     string[] p1 = null;
-                    if (allLinePoints[i].Contains("c") || allLinePoints[i].Contains("a") || allLinePoints[i].Contains("C") || allLinePoints[i].Contains("p") || allLinePoints[i].Contains("w") || allLinePoints[i].Contains("s"))
+                    if (allLinePoints[i].Contains("Rect") || allLinePoints[i].Contains("Circle") || allLinePoints[i].Contains("W") || allLinePoints[i].Contains("X") || allLinePoints[i].Contains("Y") || allLinePoints[i].Contains("Z"))
                     {
                         //矩圆弓形
-                        string be = allLinePoints[i].Substring(1);
+                        string be = allLinePoints[i].TrimStart("RectCirlWXYZ".ToCharArray());
                         p1 = be.Split(',');
                         int sa = 0;
                         int x1 = (int)(Convert.ToInt32(p1[0]) * zoo + x);
@@ -1515,14 +1515,14 @@ namespace Publics
                         int x2 = (int)(Convert.ToInt32(p1[2]) * zoo + x);
                         int y2 = (int)(Convert.ToInt32(p1[3]) * zoo + y);
 
-                        if (allLinePoints[i].Contains("c"))//矩形
+                        if (allLinePoints[i].Contains("Rect"))//矩形
                         {
                             int w = Math.Abs(x2 - x1);
                             int h = Math.Abs(y2 - y1);
                             g.DrawRectangle(p, x1, y1, w, h);
                         }
 
-                        else if (allLinePoints[i].Contains("a"))//弧形
+                        else if (allLinePoints[i].Contains("Circle"))//圆形
                         {
                             int radius = (int)Math.Sqrt((Math.Pow((x1 - x2), 2) + Math.Pow((y1 - y2), 2)));
                             g.DrawEllipse(p, x1 - radius, y1 - radius, 2 * radius, 2 * radius);
