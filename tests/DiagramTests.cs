@@ -201,4 +201,19 @@ public class DiagramTests : IDisposable
         Assert.StartsWith("帮助文档不存在", help.Controls[0].Text);
         help.Close();
     }
+
+    [Fact]
+    public void The_detail_grid_draws_a_sketchs_rectangles_circles_and_arcs()
+    {
+        var bmp = new System.Drawing.Bitmap(100, 40);
+        using (var g = System.Drawing.Graphics.FromImage(bmp))
+        {
+            g.Clear(System.Drawing.Color.White);
+            new Publics.Methods().DrawLines(g, System.Drawing.Pens.Black, 0, 0, "Rect10,10,30,20+Circle50,15,55,15+W60,10,80,20", 1f);
+        }
+        Func<int, int, bool> ink = (x, y) => bmp.GetPixel(x, y).R < 128;
+        Assert.True(ink(10, 15) && ink(30, 15));
+        Assert.True(ink(45, 15) && !ink(45, 10));
+        Assert.True(ink(70, 20) && !ink(70, 10));
+    }
 }
