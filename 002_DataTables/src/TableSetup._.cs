@@ -71,7 +71,7 @@ namespace DataTables
         [XmlElement("tqd")]
         public string Tqd = "其他";
         [XmlElement("mgcs")]
-        public string Mgcs = "1.1";
+        public string Mgcs = "29,28,34,41";
         /// <summary>
         /// Saved with the current culture's number format and parsed with Single.Parse. If a file
         /// moves between cultures that use a different decimal mark, parsing fails.

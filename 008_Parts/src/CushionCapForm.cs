@@ -385,8 +385,9 @@ namespace Parts
         private void 拾取矩形承台数据_Click(object sender, EventArgs e)
         {
             Acad cad = new Acad();
-            // If the CAD connection fails, the fields are left unchanged.
-            if (!cad.ConnectCAD(null)) return;
+            // The main window gives this form no settings, so the pick runs on the defaults. If the
+            // CAD connection fails, the fields are left unchanged.
+            if (!cad.ConnectCAD(new GlobalSetup())) return;
             // Only the rectangular-cap fields and the name are filled, in the order name, X spec,
             // Y spec, X size, Y size.
             string[] cc = cad.shiquchengtaishuju();

@@ -887,7 +887,7 @@ namespace Parts
                 // zj and jj at that index keep the values left from an earlier click.
                 if (pj[i].Length > 5)    //钢筋序列不空
                 {
-                    this.mg[i] = met.mgcd(pj[i], t_setup.mgcs, 200);       //取得对应级别钢筋的墨根
+                    this.mg[i] = met.mgcd(pj[i], t_setup.Mgcs, 200);       //取得对应级别钢筋的墨根
                     met.gs_jb_zj_jj(pj[i], ref x, ref jb[i], ref zj[i], ref jj[i]);
                 }
             }

@@ -1003,9 +1003,9 @@ namespace Parts
 			if (Regex.IsMatch(tbdjcS, pattern))
 			{
 				Match match = Regex.Match(tbdjcS, pattern);
-				// bs takes the first number of tbdjcS and tbdjc takes the product of the two. For
-				// "6*390", bs is 6 and tbdjc is 2340.
-				bs = (float)int.Parse(match.Groups[1].Value);
+				// tbdjcS is "steps*tread width": bs takes the tread width and tbdjc the product of the
+				// two. For "6*390", bs is 390 and tbdjc is 2340.
+				bs = (float)int.Parse(match.Groups[2].Value);
 				tbdjc = (float)(int.Parse(match.Groups[1].Value) * int.Parse(match.Groups[2].Value));
 			}
 			else

@@ -4,6 +4,7 @@ using System.Drawing;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using System.Collections.Generic;
+using System.Data;
 using Publics;
 
 
@@ -34,6 +35,7 @@ namespace FoldedBeam
         internal System.Windows.Forms.Label label9;
         public GlobalSetup g_setup;
         public HoopingSetup h_setup;
+        public DataTable data;//量料行，由折梁窗口的料表取走
         Acad cad;
         Methods met;
         string jm;
@@ -431,9 +433,9 @@ namespace FoldedBeam
                         PP1jm = PP2jm;
                     }
                 } else {
-                    // The height is scaled by the combo value, so this branch needs the text to
-                    // parse as a number such as "0.5". "自动" is not handled here.
-                    JMzj[0] = met.ceiling(A[1] * float.Parse(comboBox_jmgd.Text), 5);
+                    // The height is scaled by the combo value, such as "0.5". "自动" takes 1.5 times
+                    // the height and at least 500, the usual length of a densified zone.
+                    JMzj[0] = comboBox_jmgd.Text == "自动" ? met.ceiling(Math.Max(A[1] * 1.5, 500), 5) : met.ceiling(A[1] * float.Parse(comboBox_jmgd.Text), 5);
                     JMzj[1] = JMzj[0];
                 }
             }
@@ -466,6 +468,7 @@ namespace FoldedBeam
             PP01[0] = PP01[0] + FW + 50;
             string wzs = (FZji + met.TextToInt(textBox_fjguj.Text)) + " " + Fgjcc + "A" + gjxx;
             cad.DimensionText("", wzs, PP01, g_setup.bzzg, 0);
+            if (data != null) data.Rows.Add("", Fgjcc, sa + dlsc, 4202, FZji + met.TextToInt(textBox_fjguj.Text), pj);
 
             // && binds tighter than ||. Either "自动" with a usable height of at least 450, or an
             // explicit count above zero, draws the tie note.
@@ -481,6 +484,7 @@ namespace FoldedBeam
                 // The tie note goes one text height plus 50 below the first note.
                 PP01[1] = PP01[1] - (g_setup.bzzg + 50);
                 cad.DimensionText("", lssw, PP01, g_setup.bzzg, 0);
+                if (data != null) data.Rows.Add("", met.ceiling((FW + met.gjzj(textBox_lgpj.Text) * 2), 5), met.gjjb(textBox_lgpj.Text) + met.gjzj(textBox_lgpj.Text), 10000, y0 * x0, textBox_lgpj.Text);
             }
         }
     }

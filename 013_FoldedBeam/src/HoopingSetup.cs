@@ -28,10 +28,10 @@ namespace FoldedBeam
             this.DefaultLowerCount = 25;
             this.FaceNumber = 120;
             this.AttachmentIndex = 0;
-            this.SteelType = "≤16";
-            this.CoverThickness = "150";
+            this.SteelType = "标准";
+            this.CoverThickness = "自动";
             this.StirrupCount = "3";
-            this.StirrupSpacing = "1500";
+            this.StirrupSpacing = "A6@400";
             // Dash-separated spacing sequence kept as text.
             this.SurfaceGrade = "54-60-300-600-900-1200-1500-600-900-1200-1500-600-900-1200-1500-600-900-1200-1500-600-900-1200-1500-54-60";
             this.Grade = "侧模 5@300(4)";

@@ -156,6 +156,21 @@ namespace FoldedBeam
             }
         }
         /// <summary>
+        /// 展开长度：沿各标高点逐段量取的斜长，与 DrawLine 同一展开方向
+        /// </summary>
+        public int UnfoldedLength()
+        {
+            Int32 xy = Math.Abs(p_list[1][0] - p_list[0][0]) < Math.Abs(p_list[1][1] - p_list[0][1]) ? 1 : 0;
+            double l = 0;
+            for (int i = 1; i < bg_list.Count; i++)
+            {
+                double dx = Math.Abs(bg_list[i][xy] - bg_list[i - 1][xy]);
+                double dz = (bg_list[i][2] - bg_list[i - 1][2]) * 1000;
+                l += Math.Sqrt(dx * dx + dz * dz);
+            }
+            return met.ceiling(l, 1);
+        }
+        /// <summary>
         /// 绘制悬挑上的的横向钢筋
         /// </summary>
         /// <param name="i">当前点的位置。悬挑钢筋只有偶数节点才有，应该大于0</param>

@@ -428,7 +428,7 @@ namespace Publics
         public string[] shiquchengtaishuju()
         {
             // There are five slots. The first selection fills from index 0 upward, and slots 3 and
-            // 4 are then overwritten by the two circle counts. More than five picked objects
+            // 4 are then overwritten by the two picked sizes. More than five picked objects
             // throws an index error.
             string[] Rv = new string[] { "", "", "", "", "" };
             BoFang("QUEDINGZHANTAILEFT");
@@ -459,16 +459,16 @@ namespace Publics
                 Rv[i] = str;
             }
             BoFang("QUEDINGZHANTAIRIGHT");
-            SSet = mySelectionSets("AcDbCircle", "");
+            SSet = mySelectionSets("Text", "");
             int sum = 0;
             for (int i = 0; i < SSet.Count; i++)
             {
-                // Each circle's GetNumeric value is rounded and summed to give a total count.
+                // The size texts picked are read as numbers, rounded and summed to give the size.
                 sum += (int)Math.Round((double)this.GetNumeric(SSet[i]));
             }
             Rv[3] = sum + "";
             BoFang("QUEDINGZHANTAIPREVIEW");
-            SSet = mySelectionSets("AcDbCircle", "");
+            SSet = mySelectionSets("Text", "");
             sum = 0;
             for (int i = 0; i < SSet.Count; i++)
             {

@@ -355,7 +355,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public void gs_jb_zj(string pj, ref int gs, ref string jb, ref float zj)
          {
-             const string str = @"(\d+)([吊竖顶边横连补n丫椽封封封封    ])(\d+)";
+             const string str = @"(\d*)([A-Zn])(\d+)";
              Match match = Regex.Match(pj, str);
              gs = IsNumeric(match.Groups[1].Value);
              jb = match.Groups[2].Value;
@@ -374,7 +374,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public void gs_jb_zj_jj(string pj, ref int gs, ref string jb, ref float zj, ref int jj)
          {
-             const string str = @"(\d+)([吊竖顶边横连补n丫椽封])(\d+)\+(\d+)";
+             const string str = @"(\d*)([A-Zn])(\d+)@(\d+)";
              if (Regex.IsMatch(pj, str))
              {
                  Match match = Regex.Match(pj, str);
@@ -478,7 +478,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public void gujinshuju(string pj, ref int gs, ref string jb, ref float zj, ref float jj1, ref float jj2, ref int zs)
          {
-             const string str = @"(\d+)([吊竖顶边横砼筋连补n丫椽封])(\d+)\+(\d+)\+(\d+)\+(\d+)";
+             const string str = @"(\d*)([A-Zn])(\d+)@(\d+)/?(\d*)\(?(\d*)";
              if (Regex.IsMatch(pj, str))
              {
                  Match match = Regex.Match(pj, str);
@@ -545,7 +545,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public int bjjj(string pj)
          {
-             const string str = @"吊竖横边砼筋顶(\+|-)(\d+)";
+             const string str = @"[A-Zn]\d+(@|-)(\d+)";
              Match match = Regex.Match(pj, str);
              return Int32.Parse(match.Groups["2"].Value);
          }
