@@ -237,6 +237,11 @@ Public Structure X_LineF
     ''' <summary>
     ''' 求线段长度
     ''' </summary>
+    Public ReadOnly Property Length() As Single
+        Get
+            Return GetLength()
+        End Get
+    End Property
     Public Function GetLength() As Single
         ' Math.Sqrt returns Double, which is narrowed to Single on return. For (0,0)-(3,4) the
         ' length is 5.

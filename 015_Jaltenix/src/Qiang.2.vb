@@ -1,4 +1,4 @@
-Imports Jaltenix.CadApplication.CADDraw
+Imports CadApplication.CADDraw
 Partial Public Class Qiang
     Inherits System.Windows.Forms.Form
 

@@ -14,7 +14,7 @@ Public Class ZhuForm
 
     Public 撤销器 As New Stack
     Public 还原器 As New Stack
-    Default Public Property 柱大样(Optional ByVal i As Integer = 0) As 柱大样
+    Default Public Property 柱大样(ByVal i As Integer) As 柱大样
         Get
             Return Cform.Document
         End Get

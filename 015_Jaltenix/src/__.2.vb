@@ -160,7 +160,7 @@ Public Class 设置
     ''' <summary>
     ''' 支座 is late-bound and, when passed, must expose 类型. Nothing skips the support rules.
     ''' </summary>
-    ReadOnly Property GetLae(ByVal Gjing As BiaoZhuSB.Gjing, Optional ByVal 支座 = Nothing) As Integer
+    ReadOnly Property GetLae(ByVal Gjing As BiaoZhuSB.Gjing, Optional ByVal 支座 As Object = Nothing) As Integer
         Get
             Dim abeL% = Lae(Gjing)
             Select Case Gjing.Type
@@ -193,7 +193,7 @@ Public Class 设置
     ''' i is the 1-based layer number. Layers past the end of Pan reuse its last value, and an i
     ''' below 1 is out of range.
     ''' </summary>
-    ReadOnly Property GetPan(ByVal i As Integer, ByVal 支座) As Integer
+    ReadOnly Property GetPan(ByVal i As Integer, ByVal 支座 As Object) As Integer
         Get
             Dim T% = 0
             If TypeOf 支座 Is 柱 And L5 Then
@@ -270,7 +270,7 @@ Public Class 设置
         s = Eval(s)
         Return Val(s)
     End Function
-    ReadOnly Property GetWanGou(ByVal Gjing As BiaoZhuSB.Gjing, ByVal H%, ByVal 支座) As Integer
+    ReadOnly Property GetWanGou(ByVal Gjing As BiaoZhuSB.Gjing, ByVal H%, ByVal 支座 As Object) As Integer
         Get
             ' A non-zero GetGou2 result takes precedence. Only 0 falls through to the formulas
             ' below.
@@ -306,7 +306,7 @@ Public Class 设置
             Return gou
         End Get
     End Property
-    ReadOnly Property GetGou2(ByVal Gjing As BiaoZhuSB.Gjing, ByVal 支座) As Integer
+    ReadOnly Property GetGou2(ByVal Gjing As BiaoZhuSB.Gjing, ByVal 支座 As Object) As Integer
         Get
             Dim gou% = 0
             ' This applies only when 梁分析.集注.isJL is set. Otherwise the result is 0 and GetWanGou
