@@ -62,6 +62,19 @@ Public Structure X_LineF
         Me.Y2 = Me.Y2 + y
     End Sub
 
+    Public Sub Offset(ByVal x As Single, ByVal y As Single)
+        Move(x, y)
+    End Sub
+    ''' <summary>
+    ''' 平行线：向左（沿线方向看）偏移 d，d 为负向右
+    ''' </summary>
+    Public Function Offset(ByVal d As Single) As X_LineF
+        Dim L As X_LineF = Me
+        Dim len As Single = GetLength()
+        If len > 0 Then L.Move(-(Y2 - Y1) / len * d, (X2 - X1) / len * d)
+        Return L
+    End Function
+
     ''' <summary>
     ''' 平行
     ''' </summary>

@@ -91,7 +91,9 @@ End Class
 Public Class GLine
     Inherits CADDraw.BaseShape
     Public Line As X_Line
-
+    Public Sub New(ByVal nX1 As Single, ByVal nY1 As Single, ByVal nX2 As Single, ByVal nY2 As Single)
+        Line = New X_Line(nX1, nY1, nX2, nY2)
+    End Sub
 
     Public Overrides Sub Move(ByVal mox As Single, ByVal moy As Single)
         Line.X1 = Line.X1 + mox

@@ -9,6 +9,12 @@ Public Class J_Line
     Sub New(ByVal L As X_Line)
         Line = L
     End Sub
+    Sub New(ByVal S As PointF, ByVal E As PointF)
+        Line = New X_Line(S, E)
+    End Sub
+    Sub New(ByVal nX1 As Single, ByVal nY1 As Single, ByVal nX2 As Single, ByVal nY2 As Single)
+        Line = New X_Line(nX1, nY1, nX2, nY2)
+    End Sub
     Public Property X1 As Single
         Get
             X1 = Line.X1

@@ -117,7 +117,7 @@ Public Class QZhu
         End If
     End Sub
     Public Overrides Sub Draw(ByVal g As Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
-        Dim PS = LineS(zoom)
+        Dim PS = LineS.PointArray(zoom)
         g.DrawPolygon(Pens.LightCyan, PS)
         Select Case Show
             Case CadApplication.CADDraw.DisplayMode.NoRmAL

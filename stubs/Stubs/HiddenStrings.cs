@@ -25,3 +25,12 @@ namespace dradatra.CSShareDateStatic
         public static string Language(string key) { return key; }
     }
 }
+
+// The VB parts' lookup of the same hidden strings (015 Property.vb): the same stand-in.
+namespace 管理设置
+{
+    public static class 管理设置
+    {
+        public static string Ushn1vyok(int id) { return q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(id); }
+    }
+}

@@ -10,7 +10,7 @@ Namespace Global.CadApplication.CADDraw
         Inherits Chameleon.Film
         Private _Layers As Layers
         Public Shadows Document As List(Of BaseShape)
-        Public SeleBaseShape(1) As BaseShape
+        Public SeleBaseShape(1) As Object
         Public BaseShape As BaseShape
         Public CADTU As Object
         Public DrawObject As Object

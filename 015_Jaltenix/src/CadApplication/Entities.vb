@@ -100,6 +100,16 @@ Namespace Global.CadApplication.CADDraw
                 EndPoint = value
             End Set
         End Property
+        Public ReadOnly Property Width As Single
+            Get
+                Return Rectangle.Width
+            End Get
+        End Property
+        Public ReadOnly Property Height As Single
+            Get
+                Return Rectangle.Height
+            End Get
+        End Property
         Public ReadOnly Property Rectangle As RectangleF
             Get
                 Dim S = StartPoint, E = EndPoint
@@ -149,6 +159,22 @@ Namespace Global.CadApplication.CADDraw
         Public Sub New(ByVal S As PointF, ByVal E As PointF)
             Line = New X_Line(S, E)
         End Sub
+        Public Property StartPoint As PointF
+            Get
+                Return Line.SPoint
+            End Get
+            Set(ByVal value As PointF)
+                Line.SPoint = value
+            End Set
+        End Property
+        Public Property EndPoint As PointF
+            Get
+                Return Line.EPoint
+            End Get
+            Set(ByVal value As PointF)
+                Line.EPoint = value
+            End Set
+        End Property
         Public Overrides Sub Draw(ByVal g As Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
             g.DrawLine(New Pen(If(Black, Color.Black, If(Show = DisplayMode.Select, Color.Red, PenColor)), Weight * zoom), Line.X1 * zoom, Line.Y1 * zoom, Line.X2 * zoom, Line.Y2 * zoom)
         End Sub
@@ -173,6 +199,7 @@ Namespace Global.CadApplication.CADDraw
         Public _Text As String = ""
         Public Height As Single
         Public Angle As Single
+        Public ObliqueAngle As Single
         Public FontName As String = "宋体"
         Public TextAlign As Integer
         Public InsertionPoint As PointF

@@ -10,6 +10,12 @@ Namespace Global.CadApplication
         Public Function GetLength(ByVal p1 As PointF, ByVal p2 As PointF) As Single
             Return GetLength(p1.X, p1.Y, p2.X, p2.Y)
         End Function
+        Public Function GetLeng(ByVal p1 As PointF, ByVal p2 As PointF) As Single
+            Return GetLength(p1, p2)
+        End Function
+        Public Function Distance(ByVal p1 As PointF, ByVal p2 As PointF) As Single
+            Return GetLength(p1, p2)
+        End Function
         '点在线段上
         Public Function isAbove(ByVal L As X_Line, ByVal pt As PointF) As Boolean
             Return L.isAbove(pt)

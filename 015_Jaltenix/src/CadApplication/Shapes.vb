@@ -15,6 +15,30 @@ Namespace Global.CadApplication.CADDraw
         内定点
         默认
         非显示
+        预显示
+        非编辑
+        选中显示
+        标准
+        Visible
+        Hidden
+        Hide
+        HighLight
+        DarkenAndHighLight
+        Deselect
+        DontDisplay
+        D_Break
+        EditA
+        EditB
+        Entity
+        SimEntity
+        Magnify
+        NoMode
+        [Nothing]
+        ShortShow
+        Thin
+        Virtual1
+        Virtual2
+        Virtual3
     End Enum
 
     Public Enum MouseStyle
@@ -23,6 +47,9 @@ Namespace Global.CadApplication.CADDraw
         PerssLeftDraw
         Picture
         Msg_9
+        十
+        删除
+        三键鼠标
     End Enum
 
     ''' <summary>

@@ -1,0 +1,81 @@
+Imports CadApplication
+Imports CadApplication.CADDraw
+Imports Jaltenix
+
+''' <summary>015's drawing library: the geometry and the canvas that every Jaltenix window rests on.</summary>
+Public Class JaltenixTests
+    <Fact>
+    Public Sub Geometry_meets_crosses_offsets_and_reads_labels()
+        Dim a As New Chameleon.X_LineF(0, 0, 100, 0), b As New Chameleon.X_LineF(50, -50, 50, 50)
+        Assert.Equal(1, Geometry.isIntersect(a, b))
+        Assert.Equal(New PointF(50, 0), Geometry.IntersectPt(a, b))
+        Assert.Equal(50.0F, Geometry.GetLength(New PointF(0, 0), New PointF(30, 40)))
+        Dim up = a.Offset(20)
+        Assert.Equal(New PointF(0, 20), up.SPoint)
+        Assert.Equal(100.0F, up.Length)
+        Assert.True(New GLine(0, 0, 100, 100).IntersectsWith(New RectangleF(48, 48, 4, 4)))
+        Assert.False(New J_Line(0, 0, 100, 0).IntersectsWith(New RectangleF(48, 5, 4, 4)))
+        '框只在边上被拾取，框内不拾取
+        Dim box As New C_Box(New PointF(100, 100), New PointF(0, 0))
+        Assert.Equal(New RectangleF(0, 0, 100, 100), box.Rectangle)
+        Assert.True(box.IntersectsWith(New RectangleF(-3, 47, 6, 6)))
+        Assert.False(box.IntersectsWith(New RectangleF(47, 47, 6, 6)))
+        Dim bd As New BiaoZhuSB.ZhuBdao("-0.05~3.55"), gj As New BiaoZhuSB.Gujing("C8@100/200")
+        Assert.Equal({-50L, 3550L}, {bd.Sb, bd.Eb})
+        Assert.Equal({8, 100, 200}, {gj.ZJ, gj.J1, gj.J2})
+        Assert.Equal(25, New BiaoZhuSB.Jb_Zj("C25").ZJ)
+    End Sub
+
+    <Fact>
+    Public Sub The_canvas_draws_picks_moves_and_deletes_shapes_on_its_layers()
+        Dim cad As New CAD_Draw With {.Dock = DockStyle.Fill}
+        Dim form As New Form With {.Width = 600, .Height = 500}
+        form.Controls.Add(cad)
+        form.Show()
+        Dim line As New GLine(0, 0, 200, 0), box As New C_Box(New PointF(100, 100), New PointF(300, 200))
+        Dim hidden As New Layer From {New GLine(0, 50, 200, 50)}
+        hidden.Show = False
+        cad.Layers = New Layers From {{"线", New Layer From {line}}, {"框", New Layer From {box}}, {"隐", hidden}}
+        cad.SetCenterMatrix(1, 150, 100)
+        Dim tool As New ToolBase
+        cad.BaseTool = tool
+        '拾取：线、框的角点（子图形），隐藏层上的线不拾取
+        Ui.Mouse(cad, "OnMouseMove", MouseButtons.None, 150, 0)
+        tool.Pickup()
+        Assert.Same(line, cad.SeleBaseShape(0))
+        Assert.Equal(DisplayMode.Select, line.Show)
+        tool.LayersSelectUp()
+        Assert.Equal(DisplayMode.Normal, line.Show)
+        Ui.Mouse(cad, "OnMouseMove", MouseButtons.None, 300, 200)
+        tool.Pickup()
+        Assert.Same(box, cad.SeleBaseShape(0))
+        Assert.Same(box.Controls(1), cad.SeleBaseShape(1))
+        Ui.Mouse(cad, "OnMouseMove", MouseButtons.None, 100, 50)
+        tool.LayersSelectUp()
+        tool.Pickup()
+        Assert.Null(cad.SeleBaseShape(0))
+        '移动角点改框的大小；删除
+        Dim sized = 0
+        AddHandler box.onSizeChanged, Sub(s) sized += 1
+        CType(box.Controls(1), C_PointF).Move(50, 100)
+        Assert.Equal(New RectangleF(100, 100, 250, 200), box.Rectangle)
+        Assert.Equal(1, sized)
+        cad.Layers.Delete(line)
+        Assert.Empty(cad.Layers("线"))
+        '画：框画在图上它的位置，隐藏层不画
+        Dim bmp As New Bitmap(400, 400)
+        Using g = Graphics.FromImage(bmp)
+            cad.Layers.Draw(g, 1)
+        End Using
+        Assert.Equal(Color.White.ToArgb, bmp.GetPixel(200, 100).ToArgb)
+        Assert.Equal(0, bmp.GetPixel(100, 50).ToArgb)
+        '滚轮放大时鼠标下的图上点不动
+        Dim at = cad.GetFromPoint(120, 80)
+        GetType(Control).GetMethod("OnMouseWheel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cad, {New MouseEventArgs(MouseButtons.None, 0, at.X, at.Y, 120)})
+        Assert.Equal(1.25F, cad.Zoom)
+        Dim back = cad.GetMousePoint(at.X, at.Y)
+        Assert.InRange(back.X, 119, 121)
+        Assert.InRange(back.Y, 79, 81)
+        form.Close()
+    End Sub
+End Class
