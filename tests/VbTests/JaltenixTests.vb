@@ -69,6 +69,10 @@ Public Class JaltenixTests
         End Using
         Assert.Equal(Color.White.ToArgb, bmp.GetPixel(200, 100).ToArgb)
         Assert.Equal(0, bmp.GetPixel(100, 50).ToArgb)
+        Dim wall As New J_LineS
+        wall.PointS.AddRange({New PointF(0, 300), New PointF(300, 300)})
+        wall.Draw(Graphics.FromImage(bmp), 1)
+        Assert.NotEqual(0, bmp.GetPixel(150, 300).ToArgb)
         '滚轮放大时鼠标下的图上点不动
         Dim at = cad.GetFromPoint(120, 80)
         GetType(Control).GetMethod("OnMouseWheel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cad, {New MouseEventArgs(MouseButtons.None, 0, at.X, at.Y, 120)})

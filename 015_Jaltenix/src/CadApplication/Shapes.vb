@@ -2,6 +2,7 @@ Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 Namespace Global.CadApplication.CADDraw
+    ''' <summary>显示方式。各图形的文件给同一方式起了不同的名字：平常即 Thin、Entity，选中即 Virtual1、EditA，不显示即 Nothing</summary>
     Public Enum DisplayMode
         Normal
         Edit
@@ -27,16 +28,16 @@ Namespace Global.CadApplication.CADDraw
         Deselect
         DontDisplay
         D_Break
-        EditA
-        EditB
-        Entity
+        EditA = [Select]
+        EditB = Edit
+        Entity = Normal
         SimEntity
         Magnify
         NoMode
-        [Nothing]
+        [Nothing] = NoShow
         ShortShow
-        Thin
-        Virtual1
+        Thin = Normal
+        Virtual1 = [Select]
         Virtual2
         Virtual3
     End Enum
