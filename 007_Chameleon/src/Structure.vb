@@ -23,6 +23,10 @@ Public Structure X_LineF
     Public Sub New(ByVal nX1 As Single, ByVal nY1 As Single, ByVal nX2 As Single, ByVal nY2 As Single)
         Call Me.Initialize(nX1, nY1, nX2, nY2)
     End Sub
+    'CAD 的点 {x, y, z}
+    Public Sub New(ByVal pt1 As Double(), ByVal pt2 As Double())
+        Call Me.Initialize(pt1(0), pt1(1), pt2(0), pt2(1))
+    End Sub
     Private Sub Initialize(ByVal nX1 As Single, ByVal nY1 As Single, ByVal nX2 As Single, ByVal nY2 As Single)
         Me.X1 = nX1 : Me.Y1 = nY1
         Me.X2 = nX2 : Me.Y2 = nY2
@@ -73,6 +77,26 @@ Public Structure X_LineF
         Dim len As Single = GetLength()
         If len > 0 Then L.Move(-(Y2 - Y1) / len * d, (X2 - X1) / len * d)
         Return L
+    End Function
+
+    ''' <summary>
+    ''' 可合并：L 的两端离本线（延长线）不过 d，且沿线与本段重叠或相隔不过 d
+    ''' </summary>
+    Public Function isMerge(ByVal L As X_LineF, ByVal d As Single) As Boolean
+        Dim len As Single = GetLength()
+        If len = 0 Then Return False
+        Dim ux As Single = (X2 - X1) / len, uy As Single = (Y2 - Y1) / len
+        If Math.Abs((L.X1 - X1) * uy - (L.Y1 - Y1) * ux) > d Or Math.Abs((L.X2 - X1) * uy - (L.Y2 - Y1) * ux) > d Then Return False
+        Dim t1 As Single = (L.X1 - X1) * ux + (L.Y1 - Y1) * uy, t2 As Single = (L.X2 - X1) * ux + (L.Y2 - Y1) * uy
+        Return Math.Max(t1, t2) >= -d And Math.Min(t1, t2) <= len + d
+    End Function
+    ''' <summary>
+    ''' 合并：两段四个端点沿本线方向的最前、最后两点
+    ''' </summary>
+    Public Function Merge(ByVal L As X_LineF) As X_LineF
+        Dim ux As Single = X2 - X1, uy As Single = Y2 - Y1, x0 As Single = X1, y0 As Single = Y1
+        Dim pts = New PointF() {SPoint, EPoint, L.SPoint, L.EPoint}.OrderBy(Function(p) (p.X - x0) * ux + (p.Y - y0) * uy)
+        Return New X_LineF(pts.First, pts.Last)
     End Function
 
     ''' <summary>

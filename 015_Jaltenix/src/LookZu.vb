@@ -32,9 +32,9 @@ Public Class LookZu
         YY = ZY - CY
         For I As Integer = 0 To ZU.Count - 1
             ' GGujin and GLagou items keep their own Y and are not shifted.
-            If TypeOf ZU(I) Is GGujin Or TypeOf ZU(I) Is GLagou Then
+            If TypeOf ZU.Item(I) Is GGujin Or TypeOf ZU.Item(I) Is GLagou Then
             Else
-                ZU(I).Move(0, YY)
+                ZU.Item(I).Move(0, YY)
             End If
         Next
 

@@ -18,7 +18,7 @@ Public Class 柱大样 : Inherits List(Of CadApplication.CADDraw.BaseShape)
     Public ReadOnly Property QZhu As List(Of PointF)
         Get
             ' A fresh list is built because GetPath removes items from the list it is given.
-            Dim lins = LineS.Select(Function(L) L.Line()).ToList
+            Dim lins = LineS.Select(Function(L) L.Line).ToList
             Return GetPath(lins)
         End Get
     End Property

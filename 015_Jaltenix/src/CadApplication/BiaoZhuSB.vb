@@ -43,15 +43,20 @@ Namespace Global
                 J1 = Val(m.Groups("J1").Value)
                 J2 = If(m.Groups("J2").Success, Val(m.Groups("J2").Value), J1)
             End Sub
+            Public ReadOnly Property Text As String
+                Get
+                    Return Text3
+                End Get
+            End Property
         End Class
 
-        ''' <summary>柱段标高：起~止（米），Sb、Eb 为毫米</summary>
+        ''' <summary>柱段标高：起~止或起,止（米），Sb、Eb 为毫米</summary>
         <Serializable()>
         Public Class ZhuBdao
             Public Text As String = "", Sb As Long, Eb As Long
             Public Sub New(ByVal t As String)
                 Text = If(t, "").Trim()
-                Dim m = Regex.Match(Text, "(?<S>-?\d+(\.\d+)?)\s*[~～]\s*(?<E>-?\d+(\.\d+)?)")
+                Dim m = Regex.Match(Text, "(?<S>-?\d+(\.\d+)?)\s*[~～,，]\s*(?<E>-?\d+(\.\d+)?)")
                 If Not m.Success Then Return
                 Sb = Math.Round(Val(m.Groups("S").Value) * 1000)
                 Eb = Math.Round(Val(m.Groups("E").Value) * 1000)

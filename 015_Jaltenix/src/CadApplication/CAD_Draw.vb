@@ -76,6 +76,12 @@ Namespace Global.CadApplication.CADDraw
             RaiseEvent onSetControl(Me)
         End Sub
 
+        ''' <summary>以比例 z 显示，图上点 (x, y) 在控件左下角</summary>
+        Public Sub SetNewMatrix(ByVal z As Single, ByVal x As Single, ByVal y As Single)
+            SetCenterMatrix(z, x + Width / 2 / z, y + Height / 2 / z)
+            RaiseEvent onSetControl(Me)
+        End Sub
+
         '滚轮以鼠标所在点为中心缩放，中键拖动平移
         Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
             MyBase.OnMouseWheel(e)
@@ -125,30 +131,45 @@ Namespace Global.CadApplication.CADDraw
 
         ''' <summary>选中 HitRect 下的图形：先找子图形（顶点、标注），再找图形本身；层可拾取且显示时才找</summary>
         Public Shadows Sub Pickup()
+            If CAD_Draw.Layers Is Nothing Then Return
+            For Each L As Layer In CAD_Draw.Layers.Values.Reverse()
+                If L.Show And L.IsPickup AndAlso PickIn(L) Then Return
+            Next
+        End Sub
+
+        ''' <summary>在 Document（柱大样等）里选中 HitRect 下的图形</summary>
+        Public Sub SelectOut()
+            If CAD_Draw.Document IsNot Nothing Then PickIn(CAD_Draw.Document)
+        End Sub
+
+        Private Function PickIn(ByVal list As List(Of BaseShape)) As Boolean
             With CAD_Draw
-                If .Layers Is Nothing Then Return
-                For Each L As Layer In .Layers.Values.Reverse()
-                    If Not L.Show Or Not L.IsPickup Then Continue For
-                    For i = L.Count - 1 To 0 Step -1
-                        Dim s = L(i)
-                        If s.Show = DisplayMode.NoShow Then Continue For
-                        If s.Controls IsNot Nothing Then
-                            For Each c In s.Controls
-                                If c.IntersectsWith(.HitRect) Then
-                                    .SeleBaseShape(0) = s : .SeleBaseShape(1) = c
-                                    s.Show = DisplayMode.Select : c.Show = DisplayMode.Select
-                                    Return
-                                End If
-                            Next
-                        End If
-                        If s.IntersectsWith(.HitRect) Then
-                            .SeleBaseShape(0) = s : .SeleBaseShape(1) = Nothing
-                            s.Show = DisplayMode.Select
-                            Return
-                        End If
-                    Next
+                For i = list.Count - 1 To 0 Step -1
+                    Dim s = list(i)
+                    If s.Show = DisplayMode.NoShow Then Continue For
+                    If s.Controls IsNot Nothing Then
+                        For Each c In s.Controls
+                            If c.IntersectsWith(.HitRect) Then
+                                .SeleBaseShape(0) = s : .SeleBaseShape(1) = c
+                                s.Show = DisplayMode.Select : c.Show = DisplayMode.Select
+                                Return True
+                            End If
+                        Next
+                    End If
+                    If s.IntersectsWith(.HitRect) Then
+                        .SeleBaseShape(0) = s : .SeleBaseShape(1) = Nothing
+                        s.Show = DisplayMode.Select
+                        Return True
+                    End If
                 Next
             End With
+            Return False
+        End Function
+
+        ''' <summary>清除 Document 与图层中的选择</summary>
+        Public Shadows Sub SelectUp()
+            LayersSelectUp()
+            If CAD_Draw.Document IsNot Nothing Then Layers.SelectUp(CAD_Draw.Document)
         End Sub
 
         ''' <summary>清除选择，选中的图形回到正常显示</summary>

@@ -28,6 +28,9 @@ Namespace Global.CadApplication
         Public Function CrossProduct(ByVal L As X_Line, ByVal pt As PointF) As Integer
             Return L.CrossProduct(pt)
         End Function
+        Public Function CrossProduct2(ByVal L As X_Line, ByVal pt As PointF) As Integer
+            Return L.CrossProduct(pt)
+        End Function
         Public Function RecentlyPt(ByVal L As X_Line, ByVal pt As PointF) As PointF
             Return L.RecentlyPt(pt)
         End Function
@@ -37,6 +40,10 @@ Namespace Global.CadApplication
         '1-相交 2-共线相交 0-不相交
         Public Function isIntersect(ByVal L1 As X_Line, ByVal L2 As X_Line) As Integer
             Return L1.isIntersect(L2)
+        End Function
+        '两段交叉（不算共线）
+        Public Function isIntersect2(ByVal L1 As X_Line, ByVal L2 As X_Line) As Boolean
+            Return L1.isIntersect(L2) = 1
         End Function
         Public Function isIntersect(ByVal L As X_Line, ByVal rect As RectangleF) As Boolean
             Return L.isIntersect(rect)

@@ -124,11 +124,14 @@ Namespace Global.CadApplication.CADDraw
         ''' <summary>选中的图形及子图形回到正常显示</summary>
         Public Sub SelectUp()
             For Each L In Values
-                For Each s In L
-                    If s.Show = DisplayMode.Select Then s.Show = DisplayMode.Normal
-                    For Each c In s.Controls
-                        If c.Show = DisplayMode.Select Then c.Show = DisplayMode.Normal
-                    Next
+                SelectUp(L)
+            Next
+        End Sub
+        Public Shared Sub SelectUp(ByVal list As List(Of BaseShape))
+            For Each s In list
+                If s.Show = DisplayMode.Select Then s.Show = DisplayMode.Normal
+                For Each c In s.Controls
+                    If c.Show = DisplayMode.Select Then c.Show = DisplayMode.Normal
                 Next
             Next
         End Sub
