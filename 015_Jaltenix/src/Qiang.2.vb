@@ -9,7 +9,7 @@ Partial Public Class Qiang
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
 
-    Dim Cform As CadApplication.CADDraw.CAD_Draw
+    Dim Cform As New CadApplication.CADDraw.CAD_Draw
     Dim 层集 As QandZTuS, FileString As String
 
     Dim Set3 As Boolean, SetValDGV As Boolean

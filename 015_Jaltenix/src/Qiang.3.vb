@@ -57,7 +57,7 @@ Partial Public Class Qiang
                             If (Not QJ.设置 Is Nothing) AndAlso (QJ.设置.IDname.Text <> "") Then JJ = JJ & vbCrLf & QJ.设置.IDname.Text
                             ' The whole description is one string, so identical columns in a group
                             ' collapse later under Distinct and are counted.
-                            DJ.Item(DJNAME).Add(QJDXI.Item(ZTF) & JJ)
+                            DJ.Item(DJNAME).Add(QJDXI.Row(ZTF) & JJ)
                         End If
                     End If
                 Next

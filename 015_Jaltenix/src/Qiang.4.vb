@@ -244,7 +244,7 @@ Partial Public Class Qiang
         End If
     End Sub
 
-    Private Sub ToolStripButton10_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripButton10.Click
         Dim A As New XueForm
         A.ShowDialog()
     End Sub

@@ -24,7 +24,7 @@ Partial Public Class Qiang
     Friend WithEvents 设置ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 复制楼层ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
-    Private Sub Qiang_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Qiang_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ZuShen.NewSZ()
         SplitContainer1.Panel2.Controls.Add(Cform)
         Cform.Dock = DockStyle.Fill
@@ -55,7 +55,57 @@ Partial Public Class Qiang
             梁分析.MsgRadio("请先创建或打开图纸")
         End If
     End Sub
-    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' 从 CAD 拾取本层的图：选中的直线、多段线、文字（Update = True）带着 CAD 图层名放进 Pub_layer 层，
+    ''' 替换上次拾取的；画布移到图的中心。什么也没选时原图不变。
+    ''' </summary>
+    Private Sub 拾取图()
+        If Not AutoCADopen.连接CAD() Then Exit Sub
+        Try
+            ' A set of this name left from an earlier pick is removed first.
+            AutoCADopen.AcadDet.SelectionSets("拾取图").Delete()
+        Catch ex As Exception
+        End Try
+        Dim SelSet As Object = AutoCADopen.AcadDet.SelectionSets.Add("拾取图")
+        SelSet.SelectOnScreen()
+        AutoCADopen.MinCAD()
+        Dim L As New CadApplication.CADDraw.Layer, Ps As New List(Of PointF)
+        For i = 0 To SelSet.Count - 1
+            Dim en As Object = SelSet.Item(i), s As BaseShape = Nothing
+            Select Case en.EntityName
+                Case "AcDbLine"
+                    Dim J As New J_Line(en.StartPoint(0), en.StartPoint(1), en.EndPoint(0), en.EndPoint(1))
+                    Ps.AddRange({J.SPoint, J.EPoint})
+                    s = J
+                Case "AcDbPolyline"
+                    Dim J As New J_LineS(en.Coordinates)
+                    J.Closed = J.Closed Or en.Closed
+                    Ps.AddRange(J.PointS)
+                    s = J
+                Case "AcDbText"
+                    Dim T As New CAD_Text(AutoCADopen.转符(en.TextString), en.Height, en.Rotation * 180 / Math.PI, Color.White.ToArgb, 0, "", 0)
+                    T.InsertionPoint = New PointF(en.InsertionPoint(0), en.InsertionPoint(1))
+                    T.Update = True
+                    Ps.Add(T.InsertionPoint)
+                    s = T
+            End Select
+            If s IsNot Nothing Then
+                s.Layer = en.Layer
+                L.Add(s)
+            End If
+        Next
+        SelSet.Delete()
+        If L.Count = 0 Then Exit Sub
+        Cform.Layers(Pub_layer) = L
+        Cform.SetCenterMatrix(New PointF(Ps.Min(Function(p) p.X), Ps.Min(Function(p) p.Y)), New PointF(Ps.Max(Function(p) p.X), Ps.Max(Function(p) p.Y)))
+    End Sub
+    ''' <summary>文字是柱的编号：含本层的识别标记（Data(2)，如 Z），且在柱旁（QZhu.isNameText）</summary>
+    Private Function XGTextAndZhu(ByVal Zhu As QZhu, ByVal Tet As CAD_Text) As Boolean
+        Return InStr(Tet.Text, CType(Cform.Layers, QandZTu).Data(2).Value, CompareMethod.Text) > 0 AndAlso Zhu.isNameText(Tet)
+    End Function
+    '下层柱所在的图层
+    Const 柱表 As String = QandZTu.柱标注
+    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton3.Click
         If Cform.Layers IsNot Nothing Then
             Cform.BaseTool = New QiangTooL3(Cform)
         Else

@@ -541,7 +541,7 @@ Public Class ZhuForm
             If p1 Is Nothing Then Exit Sub
             Dim p2 = AutoCADopen.GetPoint(p1, "指定第二点")
             If p2 Is Nothing Then Exit Sub
-            Dim L1 = New X_Line(p1, p2)
+            Dim L1 = New X_Line(p1(0), p1(1), p2(0), p2(1))
             Dim len1 As Integer = L1.Length
             TopMost = False
             Dim len2 As Integer = Val(InputBox("请输入两点间的长度", "输入", "", -1, -1))

@@ -219,6 +219,8 @@ Public Class QandZTu
     Public Height As Long = 3000
     Public BaoG As Long = 0
     Public Data As New List(Of S_Value)
+    '图层名：柱标注放编好号的柱（QZhu），柱大样放柱区域（放置区域）
+    Public Const 柱标注 As String = "柱标注", 柱大样 As String = "柱区域"
     Public Sub New()
         Add("柱", New CadApplication.CADDraw.Layer)
         Add("柱名", New CadApplication.CADDraw.Layer)

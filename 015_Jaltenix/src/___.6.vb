@@ -147,7 +147,7 @@ Public Class 放置标记
     End Sub
     Public Overrides Sub MouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
         If 标记 IsNot Nothing Then
-            标记.Point = CAD_Draw.MousePoint()
+            标记.Point = CAD_Draw.MousePoint
             标记.Move(0, 0)
         End If
     End Sub
@@ -240,7 +240,7 @@ Public Class ZhuTooL2
         Me.CAD_Draw = e
         cad_draw.Mstyle = MouseStyle.删除
         cad_draw.EditeString = "选择框选第一点"
-        cad_draw.Cursor = Cursor十
+        cad_draw.Cursor = 梁分析.Cursor十
         cad_draw.光标1 = cad_draw.Cursor
         If cad_draw.CADTU IsNot Nothing Then
             cad_draw.Document.Remove(cad_draw.CADTU)
@@ -313,7 +313,7 @@ Public Class ZhuTooL3
         Me.CAD_Draw = e
         cad_draw.Mstyle = MouseStyle.删除
         cad_draw.EditeString = ""
-        cad_draw.Cursor = Cursor十
+        cad_draw.Cursor = 梁分析.Cursor十
         cad_draw.光标1 = cad_draw.Cursor
         If cad_draw.CADTU IsNot Nothing Then
             cad_draw.Document.Remove(cad_draw.CADTU)
@@ -526,7 +526,7 @@ Public Class ZhuTooL5
         Me.CAD_Draw = e
         cad_draw.Mstyle = MouseStyle.删除
         cad_draw.EditeString = ""
-        cad_draw.Cursor = Cursor十
+        cad_draw.Cursor = 梁分析.Cursor十
         cad_draw.光标1 = cad_draw.Cursor
     End Sub
 

@@ -191,6 +191,13 @@ Module 柱模块
         End If
     End Sub
 
+    ''' <summary>框的四条边作为边线加入柱大样（与已有边线相接的并入）</summary>
+    Public Sub AddGLine(Cform As CADDraw.CAD_Draw, ByVal R As RectangleF)
+        For Each L In {New GLine(R.Left, R.Top, R.Right, R.Top), New GLine(R.Right, R.Top, R.Right, R.Bottom), New GLine(R.Right, R.Bottom, R.Left, R.Bottom), New GLine(R.Left, R.Bottom, R.Left, R.Top)}
+            Add边线(Cform, L)
+        Next
+    End Sub
+
     Public Sub 切除边线(Cform As CADDraw.CAD_Draw)
         ' VB evaluates the loop bound once, so lines added inside this loop are not visited here.
         For i = 0 To Cform.Document.Count - 1

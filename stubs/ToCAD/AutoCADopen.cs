@@ -24,6 +24,8 @@ public static class AutoCADopen
         return true;
     }
     public static void MinCAD() { Apption.MinWindow(); }
+    /// <summary>Gives the window back the focus after a pick; the in-memory drawing never takes it, so there is nothing to do.</summary>
+    public static bool SetForegroundWindow(IntPtr hWnd) { return hWnd != IntPtr.Zero; }
 
     /// <summary>The picked point {x, y, z}; Nothing when the pick is cancelled.</summary>
     public static object GetPoint(string prompt) { return GetPoint(null, prompt); }
@@ -146,6 +148,9 @@ public class AcadEntity
     public double Length { get { return e.Length; } }
     public string Layer { get { return e.Layer; } }
     public string TextString { get { return e.TextString; } }
+    public double[] InsertionPoint { get { return e.InsertionPoint; } }
+    public double Height { get { return e.Height; } }
+    public double Rotation { get { return e.Rotation; } }
     /// <summary>A segment's start and end width (a polyline here has one width).</summary>
     public void GetWidth(int i, ref double start, ref double end) { start = end = e.ConstantWidth; }
     /// <summary>Read by its callers as GetWidth: above 1 the polyline is a wide one.</summary>

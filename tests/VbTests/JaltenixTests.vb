@@ -127,4 +127,60 @@ Public Class JaltenixTests
         ZuShen.NewSZ()
         Assert.Equal({30, 60}, {ZuShen.BF, ZuShen.FindL})
     End Sub
+
+    ''' <summary>柱 → 平面图 as 010 opens it: New Qiang, its onSetDataTable joined, 设置路径 set, shown.</summary>
+    Private Function OpenQiang() As Qiang
+        Dim q As New Qiang()
+        AddHandler q.onSetDataTable, Sub(d) Assert.NotNull(d)
+        梁分析.设置路径 = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
+        q.Show()
+        Return q
+    End Function
+
+    <Fact>
+    Public Sub The_column_plan_opens_with_its_canvas_and_makes_a_floor()
+        Dim q = OpenQiang()
+        Dim cad = Assert.Single(CType(Ui.Member(q, "SplitContainer1"), SplitContainer).Panel2.Controls.OfType(Of CAD_Draw))
+        Assert.Equal(DockStyle.Fill, cad.Dock)
+        Assert.IsType(Of QiangTooL1)(cad.BaseTool)
+        Dim floors As DataGridView = Ui.Member(q, "DataGridView1")
+        Assert.Equal(0, floors.RowCount)
+        Ui.ClickItem(q, "新建楼层ToolStripMenuItem")
+        Assert.Equal({"柱", "0", "3"}, {floors(0, 0).Value, floors(1, 0).Value, floors(2, 0).Value}.Select(Function(v) CStr(v)))
+        Assert.IsType(Of QandZTu)(floors.Rows(0).Tag)
+        q.Close()
+    End Sub
+
+    <Fact>
+    Public Sub The_floor_drawing_is_picked_from_CAD_onto_the_canvas()
+        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
+        IO.File.WriteAllLines(dir & "/d.txt", {"AcDbPolyline" & vbTab & "layer=COLU" & vbTab & "points=10000,20000 10600,20000 10600,20600 10000,20600" & vbTab & "closed=1",
+            "AcDbLine" & vbTab & "layer=AXIS" & vbTab & "from=9000,20300" & vbTab & "to=12000,20300", "AcDbText" & vbTab & "layer=TEXT" & vbTab & "at=10700,20700" & vbTab & "height=300" & vbTab & "text=KZ1 %%c25", "AcDbCircle" & vbTab & "center=0,0" & vbTab & "radius=5"})
+        IO.File.WriteAllLines(dir & "/p.txt", {"select all"})
+        Environment.SetEnvironmentVariable("TOCAD_DRAWING", dir & "/d.txt")
+        Environment.SetEnvironmentVariable("TOCAD_PICKS", dir & "/p.txt")
+        Dim q = OpenQiang()
+        Dim cad As CAD_Draw = Ui.Member(q, "Cform")
+        Ui.ClickItem(q, "新建楼层ToolStripMenuItem")
+        Dim floors As DataGridView = Ui.Member(q, "DataGridView1")
+        floors.Rows(0).Selected = True
+        '选楼层：画布换成这一层（其后读 QandZTu.中标筋 的一步尚缺，issue 15）
+        Record.Exception(Sub() GetType(DataGridView).GetMethod("OnRowHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(floors, {New DataGridViewCellMouseEventArgs(-1, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))}))
+        Assert.Same(floors.Rows(0).Tag, cad.Layers)
+        Ui.ClickItem(q, "ToolStripButton1")
+        Dim L = cad.Layers(Wb_bangzhu.Pub_layer)
+        Assert.Equal({"COLU", "AXIS", "TEXT"}, L.Select(Function(s) s.Layer))
+        Assert.True(CType(L(0), J_LineS).Closed)
+        Dim t = CType(L(2), CAD_Text)
+        Assert.Equal({"KZ1 Φ25", "True"}, {t.Text, CStr(t.Update)})
+        '画布以 1:50 显示图的中心
+        Assert.Equal(0.02F, cad.Zoom)
+        Dim c = cad.GetMousePoint(cad.Width / 2, cad.Height / 2)
+        Assert.InRange(c.X, 10490, 10510)
+        Assert.InRange(c.Y, 20340, 20360)
+        '再拾取而什么也没选：原图不变
+        Ui.ClickItem(q, "ToolStripButton1")
+        Assert.Same(L, cad.Layers(Wb_bangzhu.Pub_layer))
+        q.Close()
+    End Sub
 End Class

@@ -17,6 +17,8 @@ Namespace Global.CadApplication.CADDraw
         Public MStyle As MouseStyle
         Public EditeString As String = ""
         Public 光标1 As Cursor
+        ''' <summary>上次鼠标所在的图上点；上次画出的图上范围</summary>
+        Public OldMouse As PointF, drawRegionRect As RectangleF
         Public Event onDrawEnd(ByVal g As Graphics, ByVal zoom As Single)
         Public Event onSetControl(ByVal Cad As Object)
         Private PanAt As Point
@@ -62,12 +64,20 @@ Namespace Global.CadApplication.CADDraw
         Public Shadows Sub DrawShap()
             If bGrp Is Nothing Then Return
             MyBase.DrawShap()
+            drawRegionRect = RectangleF.FromLTRB(GetMousePoint(0, 0).X, GetMousePoint(0, Height).Y, GetMousePoint(Width, 0).X, GetMousePoint(0, 0).Y)
             If EditeString <> "" AndAlso Width > 50 AndAlso Height > 50 Then
                 bGrp.Graphics.ResetTransform()
                 bGrp.Graphics.DrawString(EditeString, Font, Brushes.Yellow, 4, Height - Font.Height - 4)
                 bGrp.Render()
             End If
         End Sub
+
+        ''' <summary>一个像素是多少图上单位</summary>
+        Public ReadOnly Property ZoomNum As Single
+            Get
+                Return 1 / Zoom
+            End Get
+        End Property
 
         ''' <summary>以比例 z 显示，控件中心所对的图上点不动</summary>
         Public Sub SetNewMatrix(ByVal z As Single)
@@ -108,6 +118,7 @@ Namespace Global.CadApplication.CADDraw
                 SetControl()
                 RaiseEvent onSetControl(Me)
             Else
+                OldMouse = MousePoint
                 MyBase.OnMouseMove(e)
             End If
             DrawShap()
