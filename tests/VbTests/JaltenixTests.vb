@@ -183,4 +183,37 @@ Public Class JaltenixTests
         Assert.Same(L, cad.Layers(Wb_bangzhu.Pub_layer))
         q.Close()
     End Sub
+
+    <Fact>
+    Public Sub Beam_labels_give_name_section_and_bars_by_row()
+        Assert.Equal("KL1(2A)", BiaoZhuSB.Get_Lname("KL1(2A) 300x600" & vbCrLf & "C8@100/200(2)"))
+        Assert.Equal("KL2(3)", BiaoZhuSB.Get_Lname("KL2(3)300X700"))
+        Dim jm As New BiaoZhuSB.Jiemian(BiaoZhuSB.CText_3("３００×７００/５００"))
+        Assert.Equal({300, 700, 700, 500}, {jm.W, jm.H, jm.H1, jm.H2})
+        '下部筋 2/4：第一排（最下）4 根；截面、G 腰筋不算
+        Dim dn As New BiaoZhuSB.GjingP("300x600" & vbCrLf & "6c25 2/4" & vbCrLf & "G4C12", True)
+        Assert.Equal(6, dn.Sum)
+        Assert.Equal(4, dn.GetN(1).SL)
+        Assert.Null(dn.GetN(1))
+        Assert.Equal(1, dn.Count)
+        '上;下 两部，上部第一个数是第一排
+        Dim up As New BiaoZhuSB.GjingP("2C25+2C22 2/2;4C25", False)
+        Assert.Equal("2C25", up.GetN(1).Text)
+        Assert.Equal("2C22", up.GetN(2).Text)
+        Assert.Equal(4, up(True).GetN(1).SL)
+    End Sub
+
+    <Fact>
+    Public Sub Formulas_raft_specs_and_slope_planes()
+        Assert.Equal("290", ZGDI.Formula.Eval("(600-20)/2"))
+        Assert.Equal({"yes", "no"}, {ZGDI.Formula.Eval2("600-100>=450"), ZGDI.Formula.Eval2("300<250")})
+        Assert.Equal("C14", ZGDI.SHandle.GetGG("C14@200"))
+        Assert.Equal({14, 200}, {ZGDI.SHandle.GetZj("C14@200"), ZGDI.SHandle.GetSpa("C14@200")})
+        Assert.Equal("", ZGDI.SHandle.GetGG("@@@@"))
+        '坡面 x + z = 0
+        Dim pl As New My_DirectX.Plane(New My_DirectX.Point3(0, 0, 0), New My_DirectX.Point3(100, 0, -100), New My_DirectX.Point3(0, 100, 0))
+        Assert.Equal(New My_DirectX.Point3(50, 50, -50), pl.InPoint(New My_DirectX.Line3(50, 50, 100, 50, 50, 0)).Value)
+        Assert.Null(pl.InPoint(New My_DirectX.Line3(0, 0, 0, 0, 100, 0)))
+        Assert.Equal(70.71F, pl.Length(New My_DirectX.Point3(0, 0, 100)), 2)
+    End Sub
 End Class
