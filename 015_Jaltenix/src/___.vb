@@ -64,7 +64,7 @@ Partial Public Class 梁分析
             ' The loop ends only when the group's Count reaches zero. Rows are tried upward from
             ' 1, and empty rows are skipped.
             While 支座(i)(0).Count <> 0
-                Dim tmp = 支座(i)(0).psnum(psnum)
+                Dim tmp = 支座(i)(0).GetN(psnum)
                 If tmp Is Nothing Then
                     psnum += 1
                     Continue While
