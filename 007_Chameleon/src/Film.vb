@@ -132,7 +132,7 @@ Partial Public Class Film
         DrawShap()
     End Sub
 
-    Public Sub DrawShap()
+    Public Overridable Sub DrawShap()
         If Me.Width > 50 And Me.Height > 50 Then
             ' Clear runs before the transform is set, so the whole buffer is wiped.
             bGrp.Graphics.Clear(Me.BackColor)

@@ -61,7 +61,7 @@ Namespace Global.CadApplication.CADDraw
             RaiseEvent onDrawEnd(g, z)
         End Sub
 
-        Public Shadows Sub DrawShap()
+        Public Overrides Sub DrawShap()
             If bGrp Is Nothing Then Return
             MyBase.DrawShap()
             drawRegionRect = RectangleF.FromLTRB(GetMousePoint(0, 0).X, GetMousePoint(0, Height).Y, GetMousePoint(Width, 0).X, GetMousePoint(0, 0).Y)
@@ -107,7 +107,6 @@ Namespace Global.CadApplication.CADDraw
             PanAt = e.Location
             If e.Button = MouseButtons.Middle Then Return
             MyBase.OnMouseDown(e)
-            DrawShap()
         End Sub
 
         Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
@@ -117,16 +116,11 @@ Namespace Global.CadApplication.CADDraw
                 PanAt = e.Location
                 SetControl()
                 RaiseEvent onSetControl(Me)
+                DrawShap()
             Else
                 OldMouse = MousePoint
                 MyBase.OnMouseMove(e)
             End If
-            DrawShap()
-        End Sub
-
-        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
-            MyBase.OnMouseUp(e)
-            DrawShap()
         End Sub
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
