@@ -66,18 +66,24 @@ Sub New(ByVal p)
         Next
         Return Mirror_Ps
     End Function
+    ''' <summary>顶点乘以 Z 的画布点</summary>
+    Public ReadOnly Property PointArray(ByVal Z As Single) As PointF()
+        Get
+            Return Controls.OfType(Of C_PointF).Select(Function(p) New PointF(p.X * Z, p.Y * Z)).ToArray
+        End Get
+    End Property
     Public ReadOnly Property MaxPoint As PointF
         Get
             ' Max and Min work per axis, so the corner need not be a vertex. An empty list throws.
-            Dim x As Single = Me.Controls.Max(Function(pt As C_PointF) pt.X)
-            Dim y As Single = Me.Controls.Max(Function(pt As C_PointF) pt.Y)
+            Dim x As Single = Me.Controls.OfType(Of C_PointF).Max(Function(pt As C_PointF) pt.X)
+            Dim y As Single = Me.Controls.OfType(Of C_PointF).Max(Function(pt As C_PointF) pt.Y)
             Return New PointF(x, y)
         End Get
     End Property
     Public ReadOnly Property MinPoint As PointF
         Get
-            Dim x As Single = Me.Controls.Min(Function(pt As C_PointF) pt.X)
-            Dim y As Single = Me.Controls.Min(Function(pt As C_PointF) pt.Y)
+            Dim x As Single = Me.Controls.OfType(Of C_PointF).Min(Function(pt As C_PointF) pt.X)
+            Dim y As Single = Me.Controls.OfType(Of C_PointF).Min(Function(pt As C_PointF) pt.Y)
             Return New PointF(x, y)
         End Get
     End Property

@@ -154,7 +154,7 @@ Partial Public Class 跨
 
         tView1.FUCase = AddressOf BiaoZhuSB.CText_2
         Controls.Add(tView1)
-        Controls.Add(New CAD_Text(w, 140, 0, "100", 1, "UNREADABLE_2", 0))
+        Controls.Add(New CAD_Text(CStr(w), 140, 0, "100", 1, "UNREADABLE_2", 0))
         CType(Controls(3), CAD_Text).PenColor = Drawing.Color.Fuchsia
 
         Dim gj As New CAD_Text("", 140, 0, "100", 1, "UNREADABLE_3", 0)

@@ -38,6 +38,19 @@ public static class AutoCADopen
         try { return new AcadEntity(Utility.GetEntity(prompt), "AcDb"); } catch (COMException) { return null; }
     }
 
+    /// <summary>Writes a text into the drawing at (x, y), height h, rotation r (radians); align 2 is right-aligned.</summary>
+    public static void AcadDrawText(string s, double x, double y, double h, double r, int align)
+    {
+        var e = Document.AddText(s, new[] { x, y, 0.0 }, h);
+        e.Rotation = r;
+        if (align == 2) e.Alignment = Entity.acAlignment.acAlignmentRight;
+    }
+    /// <summary>转符 backwards, for writing into CAD: Φ ° ± and the grade letter between digits (4C25) as control codes.</summary>
+    public static string 转符2(string s)
+    {
+        s = System.Text.RegularExpressions.Regex.Replace(s, "(?<=\\d)[A-D](?=\\d)", m => "%%13" + (m.Value[0] - 'A'));
+        return s.Replace("Φ", "%%c").Replace("°", "%%d").Replace("±", "%%p");
+    }
     /// <summary>CAD's control codes in a text: %%130-%%133 the bar grades A-D, %%c Φ, %%d °, %%p ±.</summary>
     public static string 转符(string s)
     {

@@ -256,8 +256,10 @@ Namespace Global.CadApplication.CADDraw
         End Function
 
         Public Overrides Sub Draw(ByVal g As Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
+            RaiseEvent FistDrawText(Me)
             If _Text = "" Or Height * zoom < 0.5 Then Return
             Dim c = If(Black, Color.Black, If(Show = DisplayMode.Select, Color.Red, PenColor))
+            If Format(1) = 1 Then g.DrawEllipse(New Pen(c, 0), (InsertionPoint.X - Height) * zoom, (InsertionPoint.Y - Height / 2) * zoom, Height * 2 * zoom, Height * 2 * zoom)
             Dim st = g.Save()
             g.TranslateTransform(InsertionPoint.X * zoom, InsertionPoint.Y * zoom)
             g.RotateTransform(Angle)
@@ -279,7 +281,7 @@ Namespace Global.CadApplication.CADDraw
 
         ''' <summary>就地编辑的文本框：Tag 是本文字，失去焦点时写回</summary>
         Public Function GetTextBox() As TextBox
-            Dim tb As New TextBox With {.Tag = Me, .Text = _Text, .BackColor = Color.Black, .ForeColor = Color.Red, .BorderStyle = BorderStyle.None}
+            Dim tb As New TextBox With {.Tag = Me, .Text = _Text, .BackColor = Color.Black, .ForeColor = Color.Red, .BorderStyle = BorderStyle.None, .Multiline = Multiline}
             AddHandler tb.LostFocus, Sub(s As Object, e As EventArgs)
                                          Text = tb.Text
                                          tb.Dispose()

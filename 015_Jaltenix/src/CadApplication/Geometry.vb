@@ -13,6 +13,7 @@ Namespace Global.CadApplication
         Public Function GetLeng(ByVal p1 As PointF, ByVal p2 As PointF) As Single
             Return GetLength(p1, p2)
         End Function
+        <System.Runtime.CompilerServices.Extension()>
         Public Function Distance(ByVal p1 As PointF, ByVal p2 As PointF) As Single
             Return GetLength(p1, p2)
         End Function
