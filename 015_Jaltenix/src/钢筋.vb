@@ -56,10 +56,10 @@ End Module
             Return Gjing.ZJ
         End Get
     End Property
-    ''' <summary>筋的标注，如 2C25</summary>
+    ''' <summary>筋的标注，如 2C25（分束后是这一束的根数）</summary>
     Public ReadOnly Property BGjing As String
         Get
-            Return Gjing.Text
+            Return Gjing.SL & Gjing.JB & Gjing.ZJ
         End Get
     End Property
     ''' <summary>加一个接头；替换时先去掉原有的</summary>
