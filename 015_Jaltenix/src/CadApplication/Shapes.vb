@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 Namespace Global.CadApplication.CADDraw
-    ''' <summary>显示方式。各图形的文件给同一方式起了不同的名字：平常即 Thin、Entity，选中即 Virtual1、EditA，不显示即 Nothing</summary>
+    ''' <summary>显示方式。各图形的文件给同一方式起了不同的名字：平常即 Thin、Entity、Visible，选中即 Virtual1、EditA，不显示即 Nothing</summary>
     Public Enum DisplayMode
         Normal
         Edit
@@ -20,7 +20,6 @@ Namespace Global.CadApplication.CADDraw
         非编辑
         选中显示
         标准
-        Visible
         Hidden
         Hide
         HighLight
@@ -37,6 +36,7 @@ Namespace Global.CadApplication.CADDraw
         [Nothing] = NoShow
         ShortShow
         Thin = Normal
+        Visible = Normal
         Virtual1 = [Select]
         Virtual2
         Virtual3
