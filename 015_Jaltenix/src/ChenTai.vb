@@ -120,6 +120,11 @@ Imports CadApplication.CADDraw
 
     End Sub
 
+    '在图上点 (x, y) 居中写字，高 h
+    Private Sub DrawText(ByVal g As Graphics, ByVal zoom As Single, ByVal s As String, ByVal x As Single, ByVal y As Single, ByVal h As Single, ByVal c As Color)
+        ZGDI.ZGDI.DrawString(g, s, x * zoom, y * zoom, h * zoom, c, 0, 1, 1)
+    End Sub
+
     Public Overrides Function IntersectsWith(rect As System.Drawing.RectangleF) As Boolean
         Dim X1 As Single = MinPoint.X
         Dim X2 As Single = MaxPoint.X

@@ -304,8 +304,8 @@ Public Class FaBanFil
     ''' <summary>
     ''' Order matters. _GPath is rebuilt first because 计算1 tests midpoints against GPath. The first
     ''' pair of layers (02, 03) is laid with Spa(0) and Spa(1), then trimmed by pits and then by
-    ''' caps. The second pair (04, 05) follows with Spa(2) and Spa(3). Layers 02 to 05 are cleared
-    ''' only by the GPath setter; the steps here add to them.
+    ''' caps. The second pair (04, 05) follows with Spa(2) and Spa(3). Layers 02 to 07 are cleared
+    ''' first, so a second run lays the grids afresh.
     ''' </summary>
     Public Sub 计算()
 
@@ -313,6 +313,10 @@ Public Class FaBanFil
 
             Layers("06筏板锚固X").Clear()
             Layers("07筏板锚固Y").Clear()
+            Layers("02筏板外边土方").Clear()
+            Layers("03筏板内边土方").Clear()
+            Layers("04筏板X钢筋").Clear()
+            Layers("05筏板Y钢筋").Clear()
 
             Dim lst As New List(Of X_Line)
             For i = 0 To Layers("01筏板多段线").Count - 1
@@ -427,7 +431,7 @@ Public Class FaBanFil
 
         For n As Integer = 0 To JsList.Count - 1
             If Not JsList(n).WellBox2 Is Nothing Then
-                Dim GP As Region = JsList(n).Region(5)
+                Dim GP As GraphicsPath = JsList(n).Region(5)
                 Dim lst As List(Of X_Line) = JsList(n).WellBox2.LineS
                 For i As Integer = 0 To lst.Count - 1
                     For k As Integer = 0 To Layers("02筏板外边土方").Count - 1

@@ -394,7 +394,8 @@ Imports ZGDI
             Return Nothing
         End Get
     End Property
-    Public ReadOnly Property Region(ByVal i As Integer) As Region
+    ''' <summary>A path rather than a Region: Mono's libgdiplus aborts on Region.IsVisible over a region this large.</summary>
+    Public ReadOnly Property Region(ByVal i As Integer) As GraphicsPath
         Get
             Dim Xa1 As Single = WellBox2.X1, Xa2 As Single = WellBox1.X1, Xa4 As Single = WellBox1.X2, Xa3 As Single = WellBox2.X2
             Dim Ya1 As Single = WellBox2.Y1, Ya2 As Single = WellBox1.Y1, Ya4 As Single = WellBox1.Y2, Ya3 As Single = WellBox2.Y2
@@ -419,7 +420,7 @@ Imports ZGDI
                     PX = New PointF() {New PointF(Xa1, Ya1), New PointF(Xa3, Ya1), New PointF(Xa3, Ya3), New PointF(Xa1, Ya3)}
             End Select
             GP.AddPolygon(PX)
-            Return New Region(GP)
+            Return GP
         End Get
     End Property
     ''' <summary>

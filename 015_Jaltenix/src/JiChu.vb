@@ -8,7 +8,7 @@ Public Class JiChu
         Try
             ' Any failure to read or deserialize the settings file replaces the settings with
             ' defaults and writes them back.
-            Dim readStream As New IO.FileStream(设置路径 & "\筏板.set", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+            Dim readStream As New IO.FileStream(梁分析.设置路径 & "\筏板.set", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             筏设 = formatter.Deserialize(readStream)
             readStream.Close()
@@ -21,7 +21,7 @@ Public Class JiChu
 
     Public Shared Sub Serva_SZ()
         ' FileMode.Create overwrites any existing settings file.
-        Dim writeStream As New IO.FileStream(设置路径 & "\筏板.set", IO.FileMode.Create)
+        Dim writeStream As New IO.FileStream(梁分析.设置路径 & "\筏板.set", IO.FileMode.Create)
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
         formatter.Serialize(writeStream, 筏设)
 
@@ -72,7 +72,7 @@ Public Class JiChu
                     FaBanForm.ProgressBar1.PerformStep()
                     Select Case SelSet.Item(图元).ObjectName
                         Case "AcDbLine"                                                                                        '如果是线
-                            Dim item As New J_Line(SelSet.Item(图元).StartPoint, SelSet.Item(图元).EndPoint)                '==========将line取出,别转换成J_内容
+                            Dim item As New J_Line(SelSet.Item(图元).StartPoint(0), SelSet.Item(图元).StartPoint(1), SelSet.Item(图元).EndPoint(0), SelSet.Item(图元).EndPoint(1))                '==========将line取出,别转换成J_内容
                             item.Layer = SelSet.Item(图元).Layer
                             item.LayerID = 10
 
@@ -191,7 +191,7 @@ Public Class JiChu
 
         End If
 
-        B.Color = DTK
+        B.PenColor = DTK
 
 
     End Sub
@@ -224,10 +224,10 @@ Public Class JiChu
                 For j = r + 1 To List2.Count - 1
                     Dim item As Object = List2(j)
                     If Not item Is Nothing Then
-                        ' Merging happens only when T gives 2. The merged result stays in slot r,
+                        ' Merging happens only when isIntersect gives 2 (collinear, overlapping). The merged result stays in slot r,
                         ' so later segments are tested against the grown line and chains of
                         ' segments fold into one.
-                        If item_L.T(item) = 2 Then
+                        If item_L.isIntersect(item) = 2 Then
                             Dim sfxS As Single = Math.Min(Math.Min(item_L.X1, item_L.X2), Math.Min(item.X1, item.X2))
                             Dim efxE As Single = Math.Max(Math.Max(item_L.X1, item_L.X2), Math.Max(item.X1, item.X2))
 
@@ -304,7 +304,7 @@ Public Class JiChu
 
                 Dim re = Ls.First(Function(f) f(1) = minY)
                 Dim item = LineS(re(2))
-                If minX > 0 Then
+                If minY > 0 Then
                     FPath.Add(item.EPoint)
                     FPath.Add(item.SPoint)
                 Else
@@ -374,7 +374,7 @@ Public Class JiChu
     End Function
     Public Shared Function Copy筏筋(ByVal fj As 筏筋) As Object
         Dim g As BiaoZhuSB.Gjing
-        g = DepthClone(fj.Gjing)           '复制目标对象
+        g = 梁分析.DepthClone(fj.Gjing)           '复制目标对象
         Dim NewFj As New 筏筋(g)
         NewFj.Point1.nX = fj.Point1.X
         NewFj.Point1.nY = fj.Point1.Y
@@ -402,7 +402,7 @@ Public Class JiChu
                     K2.LayerID = k.LayerID
                     ' Each joint is rebuilt from its plain fields and deep-cloned. Its Gjing is
                     ' then pointed at the new bar so it never refers back to fj.
-                    Dim item As 筏接 = DepthClone(K2)
+                    Dim item As 筏接 = 梁分析.DepthClone(K2)
                     item.Gjing = NewFj
                     NewFj.CopyAddJeTou(item)
                 End If

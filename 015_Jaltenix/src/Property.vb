@@ -39,3 +39,11 @@ Public Class S_Value
     End Sub
 
 End Class
+''' <summary>
+''' 筏板边的板样式（DialogFSZ）：TType 上、BType 下，先是样式号（0 无、1 单法兰、2 双法兰、3 单V、4 双V），其后是其尺寸
+''' </summary>
+<Serializable()>
+Public Class FaBaiType
+    Public TType As Object() = {0}
+    Public BType As Object() = {0}
+End Class

@@ -38,6 +38,14 @@ public static class AutoCADopen
         try { return new AcadEntity(Utility.GetEntity(prompt), "AcDb"); } catch (COMException) { return null; }
     }
 
+    /// <summary>Writes a text at (x, y) of that height and colour index; align 0 left, 1 centre, 2 right (the drawing keeps left and right).</summary>
+    public static void AcadDrawText(string text, double x, double y, double height, int color, int align)
+    {
+        Entity t = Document.AddText(text, new[] { x, y, 0.0 }, height);
+        t.Color = color;
+        if (align == 2) t.Alignment = Entity.acAlignment.acAlignmentRight;
+    }
+
     /// <summary>CAD's control codes in a text: %%130-%%133 the bar grades A-D, %%c Φ, %%d °, %%p ±.</summary>
     public static string 转符(string s)
     {
@@ -54,6 +62,8 @@ public class AcadDocument
     public AcadSets SelectionSets = new AcadSets("AcDb");
     public AcadSets Layouts = new AcadSets("McDb");
     public AcadUtility Utility = new AcadUtility();
+    /// <summary>The drawing's layers by name (JiChu reads a layer's TrueColor).</summary>
+    public AcadLayers Layers = new AcadLayers();
 
     public void SendCommand(string cmd)
     {
@@ -133,6 +143,24 @@ public class AcadSelection
     }
 }
 
+public class AcadLayers
+{
+    public AcadLayer Item(string name) { return new AcadLayer { TrueColor = new AcadColor(ToCAD.Layers.Add(name).Color) }; }
+}
+public class AcadLayer { public AcadColor TrueColor; }
+
+/// <summary>A colour index as its red, green and blue: 1-7 the standard colours, 256 (by layer) and 0 (by block) all 0.</summary>
+public class AcadColor
+{
+    static readonly int[] rgb = { 0, 0xFF0000, 0xFFFF00, 0x00FF00, 0x00FFFF, 0x0000FF, 0xFF00FF, 0xFFFFFF };
+    public int Red, Green, Blue;
+    public AcadColor(int index)
+    {
+        int c = index > 0 && index < 8 ? rgb[index] : index == 0 || index == 256 ? 0 : 0xFFFFFF;
+        Red = c >> 16; Green = (c >> 8) & 0xFF; Blue = c & 0xFF;
+    }
+}
+
 /// <summary>One drawing object as the wrapper's callers read it.</summary>
 public class AcadEntity
 {
@@ -147,6 +175,8 @@ public class AcadEntity
     public double Thickness { get { return e.Thickness; } }
     public double Length { get { return e.Length; } }
     public string Layer { get { return e.Layer; } }
+    public string ObjectName { get { return e.ObjectName; } }
+    public AcadColor TrueColor { get { return new AcadColor(e.Color); } }
     public string TextString { get { return e.TextString; } }
     public double[] InsertionPoint { get { return e.InsertionPoint; } }
     public double Height { get { return e.Height; } }
@@ -155,4 +185,6 @@ public class AcadEntity
     public void GetWidth(int i, ref double start, ref double end) { start = end = e.ConstantWidth; }
     /// <summary>Read by its callers as GetWidth: above 1 the polyline is a wide one.</summary>
     public void GetBulge(int i, ref double start, ref double end) { GetWidth(i, ref start, ref end); }
+    /// <summary>Read by JiChu as GetWidth too: the polyline's width.</summary>
+    public void offset(int i, ref double start, ref double end) { GetWidth(i, ref start, ref end); }
 }

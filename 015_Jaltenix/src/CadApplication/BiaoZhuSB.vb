@@ -23,7 +23,7 @@ Namespace Global
             Public Text As String = "", SL As Integer, JB As String = "", ZJ As Integer
             '排：1 为最外一排；GetValue：来处的标记（"G" 构造腰筋、"下部"...）
             Public Pai As Integer = 1, GetValue As String = ""
-            Public Sub New(ByVal t As String)
+            Public Sub New(ByVal t As String, Optional ByVal Check As Boolean = False)
                 Text = If(t, "").Trim()
                 Dim m = Regex.Match(Text, "(?<SL>\d*)(?<JB>[A-Za-z]+)(?<ZJ>\d+)")
                 SL = Val(m.Groups("SL").Value)

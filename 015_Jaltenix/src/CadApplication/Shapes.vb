@@ -100,6 +100,8 @@ Namespace Global.CadApplication.CADDraw
         Inherits List(Of BaseShape)
         Public Show As Boolean = True
         Public IsPickup As Boolean = True
+        '可被删除工具清空（井壳层由 JsList 生成，不可）
+        Public IsDelete As Boolean = True
     End Class
 
     ''' <summary>一张图纸：按名称排序的图层</summary>
