@@ -38,12 +38,12 @@ public static class AutoCADopen
         try { return new AcadEntity(Utility.GetEntity(prompt), "AcDb"); } catch (COMException) { return null; }
     }
 
-    /// <summary>Writes a text into the drawing at (x, y), height h, rotation r (radians); align 2 is right-aligned.</summary>
-    public static void AcadDrawText(string s, double x, double y, double h, double r, int align)
+    /// <summary>Writes a text at (x, y) of that height and colour index; align 0 left, 1 centre, 2 right (the drawing keeps left and right).</summary>
+    public static void AcadDrawText(string text, double x, double y, double height, int color, int align)
     {
-        var e = Document.AddText(s, new[] { x, y, 0.0 }, h);
-        e.Rotation = r;
-        if (align == 2) e.Alignment = Entity.acAlignment.acAlignmentRight;
+        Entity t = Document.AddText(text, new[] { x, y, 0.0 }, height);
+        t.Color = color;
+        if (align == 2) t.Alignment = Entity.acAlignment.acAlignmentRight;
     }
     /// <summary>转符 backwards, for writing into CAD: Φ ° ± and the grade letter between digits (4C25) as control codes.</summary>
     public static string 转符2(string s)
@@ -51,6 +51,7 @@ public static class AutoCADopen
         s = System.Text.RegularExpressions.Regex.Replace(s, "(?<=\\d)[A-D](?=\\d)", m => "%%13" + (m.Value[0] - 'A'));
         return s.Replace("Φ", "%%c").Replace("°", "%%d").Replace("±", "%%p");
     }
+
     /// <summary>CAD's control codes in a text: %%130-%%133 the bar grades A-D, %%c Φ, %%d °, %%p ±.</summary>
     public static string 转符(string s)
     {
@@ -67,6 +68,8 @@ public class AcadDocument
     public AcadSets SelectionSets = new AcadSets("AcDb");
     public AcadSets Layouts = new AcadSets("McDb");
     public AcadUtility Utility = new AcadUtility();
+    /// <summary>The drawing's layers by name (JiChu reads a layer's TrueColor).</summary>
+    public AcadLayers Layers = new AcadLayers();
 
     public void SendCommand(string cmd)
     {
@@ -146,6 +149,24 @@ public class AcadSelection
     }
 }
 
+public class AcadLayers
+{
+    public AcadLayer Item(string name) { return new AcadLayer { TrueColor = new AcadColor(ToCAD.Layers.Add(name).Color) }; }
+}
+public class AcadLayer { public AcadColor TrueColor; }
+
+/// <summary>A colour index as its red, green and blue: 1-7 the standard colours, 256 (by layer) and 0 (by block) all 0.</summary>
+public class AcadColor
+{
+    static readonly int[] rgb = { 0, 0xFF0000, 0xFFFF00, 0x00FF00, 0x00FFFF, 0x0000FF, 0xFF00FF, 0xFFFFFF };
+    public int Red, Green, Blue;
+    public AcadColor(int index)
+    {
+        int c = index > 0 && index < 8 ? rgb[index] : index == 0 || index == 256 ? 0 : 0xFFFFFF;
+        Red = c >> 16; Green = (c >> 8) & 0xFF; Blue = c & 0xFF;
+    }
+}
+
 /// <summary>One drawing object as the wrapper's callers read it.</summary>
 public class AcadEntity
 {
@@ -160,6 +181,8 @@ public class AcadEntity
     public double Thickness { get { return e.Thickness; } }
     public double Length { get { return e.Length; } }
     public string Layer { get { return e.Layer; } }
+    public string ObjectName { get { return e.ObjectName; } }
+    public AcadColor TrueColor { get { return new AcadColor(e.Color); } }
     public string TextString { get { return e.TextString; } }
     public double[] InsertionPoint { get { return e.InsertionPoint; } }
     public double Height { get { return e.Height; } }
@@ -168,4 +191,6 @@ public class AcadEntity
     public void GetWidth(int i, ref double start, ref double end) { start = end = e.ConstantWidth; }
     /// <summary>Read by its callers as GetWidth: above 1 the polyline is a wide one.</summary>
     public void GetBulge(int i, ref double start, ref double end) { GetWidth(i, ref start, ref end); }
+    /// <summary>Read by JiChu as GetWidth too: the polyline's width.</summary>
+    public void offset(int i, ref double start, ref double end) { GetWidth(i, ref start, ref end); }
 }
