@@ -31,6 +31,8 @@ namespace ToCAD
         internal static readonly List<Layer> LayerList = new List<Layer>();
         internal static readonly List<TextStyle> Styles = new List<TextStyle>();
         internal static readonly Queue<string> Picks = new Queue<string>();
+        /// <summary>The command lines sent to CAD (Document.SendCommand), in order; none of them runs here.</summary>
+        public static readonly List<string> Commands = new List<string>();
         internal static string CurrentLayer = "0";
         internal static string CurrentStyle = "Standard";
         static string loaded;
@@ -52,7 +54,7 @@ namespace ToCAD
             string picks = Environment.GetEnvironmentVariable("TOCAD_PICKS") ?? "";
             if (loaded == drawing + "|" + picks) return;
             loaded = drawing + "|" + picks;
-            Entities.Clear(); LayerList.Clear(); Styles.Clear(); Picks.Clear();
+            Entities.Clear(); LayerList.Clear(); Styles.Clear(); Picks.Clear(); Commands.Clear();
             CurrentLayer = "0";
             Layers.Add("0");
             if (drawing != "" && File.Exists(drawing)) Parse(File.ReadAllLines(drawing, Encoding.UTF8));
@@ -65,7 +67,7 @@ namespace ToCAD
         /// One entity a line: its ObjectName, then tab-separated key=value fields. Keys: layer, color,
         /// at, height, rotation, text, style, from, to, center, radius, start, end (radians), points
         /// (x,y x,y ...), closed, width, thickness, textat, override, scale. "LAYER\tname=..\tcolor=.."
-        /// declares a layer.
+        /// declares a layer (on=0: turned off).
         /// </summary>
         internal static void Parse(IEnumerable<string> lines)
         {
@@ -84,6 +86,7 @@ namespace ToCAD
                 {
                     Layer l = Layers.Add(kv["name"]);
                     if (kv.TryGetValue("color", out v)) l.Color = int.Parse(v, Inv);
+                    if (kv.TryGetValue("on", out v)) l.LayerOn = v != "0";
                     continue;
                 }
                 var e = new Entity(f[0].Trim());
@@ -117,7 +120,7 @@ namespace ToCAD
         public static string Write()
         {
             var sb = new StringBuilder();
-            foreach (Layer l in LayerList) sb.Append("LAYER\tname=" + l.Name + "\tcolor=" + l.Color + "\n");
+            foreach (Layer l in LayerList) sb.Append("LAYER\tname=" + l.Name + "\tcolor=" + l.Color + (l.LayerOn ? "" : "\ton=0") + "\n");
             foreach (Entity e in Entities)
             {
                 sb.Append(e.ObjectName + "\tlayer=" + e.Layer + "\tcolor=" + e.Color);
@@ -213,6 +216,7 @@ namespace ToCAD
     public static class Document
     {
         public static void ActiveLayer(string name) { Layers.Add(name); Drawing.CurrentLayer = name; }
+        public static void SendCommand(string cmd) { Drawing.Commands.Add(cmd); }
         public static void ActiveTextStyle(string name) { AddTextStyle(name); Drawing.CurrentStyle = name; }
         public static TextStyle AddTextStyle(string name)
         {
@@ -279,7 +283,7 @@ namespace ToCAD
 
         /// <summary>
         /// Group 0 filters by entity type: a comma list of DXF names (TEXT, LINE, ...), ObjectNames
-        /// (AcDbText, ...) or the wrapper's Chinese names (文本, 直线, 圆弧, 实体); a word that names
+        /// (AcDbText, ...; AcDbEntity: any) or the wrapper's Chinese names (文本, 直线, 圆弧, 实体); a word that names
         /// no type leaves the type free. Group 8 filters by layer.
         /// </summary>
         public void SelectOnScreen(short[] dxfCodes, object[] values)
@@ -320,7 +324,7 @@ namespace ToCAD
                 case "POINT": return new[] { "AcDbPoint" };
                 case "INSERT": return new[] { "AcDbBlockReference", "AcDbMInsertBlock" };
                 case "DIMENSION": return new[] { "AcDbRotatedDimension", "AcDbAlignedDimension", "AcDbDimension" };
-                case "*": case "实体": return new[] { "*" };
+                case "*": case "实体": case "ACDBENTITY": return new[] { "*" };
             }
             return t.Trim().StartsWith("AcDb") ? new[] { t.Trim() } : null;
         }
