@@ -197,6 +197,8 @@ namespace Publics
                                     {
                                         alttext.RemoveAt(i2);
                                         alttext.RemoveAt(i);
+                                        // The head's own pass is gone, so it is counted here.
+                                        progressBar1.Value++;
                                     }
                                     else
                                     {
@@ -204,7 +206,6 @@ namespace Publics
                                         alttext.RemoveAt(i2);
                                         i--;
                                     }
-                                    progressBar1.Value++;
                                     // This moves back so the loop index lands on the entry that
                                     // shifted into the removed slot.
                                     i--;
@@ -219,8 +220,8 @@ namespace Publics
                     System.Windows.Forms.MessageBox.Show(e.Message);
                 }
                 label1.Text = "总共 " + progressBar1.Maximum + " 个。已处理 " + progressBar1.Value;
-                // Progress advances once per outer pass and once more per merge. Value can
-                // therefore reach Maximum but is not bounded further by the shown code.
+                // Progress advances once per outer pass, and once more for a merged head that
+                // lay after its tail, so each text counts once and Value ends at Maximum.
                 progressBar1.Value++;
             }
             label1.Text = "处理完成";

@@ -1040,7 +1040,7 @@ namespace Publics
             int n = strSource.Length;
 
             string strDecode = "";
-            string strValue = @"0123456789*ABCDEFGHIJKLMNOPQRSTUVWXYZ";
+            string strValue = @"0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ";
             string[] strEncodeTab = new string[]{ "NNNWWNWNN" // 0
                                                     ,"WNNWNNNNW" // 1
                                                     ,"NNWWNNNNW" // 2
@@ -1102,11 +1102,11 @@ namespace Publics
                 }
                 strDecode = string.Format("{0}0{1}", strDecode, strEncodeTab[strValue.IndexOf(strSource[i])]);
             }
-            strDecode = string.Format("NWNWWNWNN0{0}NWNWWNWNN", strDecode);
+            strDecode = string.Format("NWNNWNWNN{0}0NWNNWNWNN", strDecode);
             int m = strDecode.Length;
             for (i = 0; i < m; i++)
             {
-                int iBarWidth = strDecode[i] == '1' ? BWRatio : BarWidht; ;
+                int iBarWidth = strDecode[i] == 'W' ? BWRatio : BarWidht; ;
 
 
                 g.FillRectangle(i % 2 == 0 ? Brushes.Black : Brushes.White, x, y, iBarWidth, BarCodeHeight);
