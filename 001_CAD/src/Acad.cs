@@ -150,6 +150,13 @@ namespace CAD
             return ToCAD.Utility.GetPoint(info);
         }
         /// <summary>
+        /// 发送命令行
+        /// </summary>
+        public static void 发送命令(string cmd)
+        {
+            ToCAD.Document.SendCommand(cmd);
+        }
+        /// <summary>
         /// 拾取文字
         /// </summary>
         public static string 拾取文字(string info, int sqhwzys = -1)

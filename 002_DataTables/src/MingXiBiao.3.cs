@@ -278,6 +278,18 @@ namespace DataTables
             return bhs; 
         }
 
-        
+        /// <summary>
+        /// 料表一行写入CAD的命令参数：该行各可见列(表名工程名称除外)的值，各以空格开头；
+        /// 值中的空格去掉，因为命令行中空格结束一项
+        /// </summary>
+        public string TableToCAD(DataGridView dgv, int row)
+        {
+            string cmd = "";
+            foreach (DataGridViewColumn col in dgv.Columns)
+            {
+                if (col.Visible && col.Name != "工程名称") cmd += " " + (dgv[col.Index, row].Value + "").Replace(" ", "");
+            }
+            return cmd;
+        }
     }
 }

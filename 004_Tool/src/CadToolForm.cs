@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using System.IO;
 using Publics;
 using DataTables;
-using Basict;
 
 
 namespace Tool
@@ -94,7 +93,7 @@ namespace Tool
                     }
                     str += "\r\n";
                 }
-                wenbenkuang ob = new wenbenkuang(str);
+                wenbenkuangForm ob = new wenbenkuangForm(str);
                 ob.Show();
             }
         }
@@ -276,10 +275,10 @@ namespace Tool
             else
             {
                 Methods mm = new Methods();
-                if (Basict.CADopen.连接CAD())
+                if (CAD.Acad.连接CAD())
                 {
-                    DataTables.MingXiBiao aa = new DataTables.MingXiBiao();
-                    double[] dian1 = (double[])Basict.CADopen.GetPoint("请点选插入点位置!");
+                    MingXiBiao aa = new MingXiBiao();
+                    double[] dian1 = CAD.Acad.获取坐标("请点选插入点位置!");
                     string cmd0 = "cmddefine" + " ";
                     cmd0 += "ie";
                     string cmd = "DelMingXiBiao" + " " + "TableToCADPro" + " " + sectionName;
@@ -289,7 +288,7 @@ namespace Tool
                         // The insertion point is sent as "x,y,0" ahead of the table command. The
                         // trailing space ends the last token.
                         cmd0 = cmd0 + " " + dian1[0] + "," + dian1[1] + ",0" + " " + cmd + " ";
-                        Basict.CADopen.Command(cmd0); 
+                        CAD.Acad.发送命令(cmd0);
                     }
                 }
             }
@@ -319,9 +318,9 @@ namespace Tool
                 }
             }
             string cmd = "ExtractAttText" + " ";
-            if (Basict.CADopen.连接CAD())
+            if (CAD.Acad.连接CAD())
             {
-                Basict.CADopen.Command(cmd); ;
+                CAD.Acad.发送命令(cmd);
             }
         }
 
@@ -468,6 +467,7 @@ namespace Tool
             this.梁支座布筋.Text = "梁支座布筋";
             this.梁支座布筋.UseVisualStyleBackColor = true;
             this.梁支座布筋.Click += new System.EventHandler(this.梁支座布筋_Click);
+            this.梁支座布筋.MouseLeave += new System.EventHandler(this.柱筋根数核对_MouseLeave);
             this.梁支座布筋.MouseMove += new System.Windows.Forms.MouseEventHandler(this.柱筋根数核对_MouseMove);
             // 
             // 提取属性文字
@@ -481,6 +481,7 @@ namespace Tool
             this.提取属性文字.Text = "提取属性文字";
             this.提取属性文字.UseVisualStyleBackColor = true;
             this.提取属性文字.Click += new System.EventHandler(this.提取属性文字_Click);
+            this.提取属性文字.MouseLeave += new System.EventHandler(this.柱筋根数核对_MouseLeave);
             this.提取属性文字.MouseMove += new System.Windows.Forms.MouseEventHandler(this.柱筋根数核对_MouseMove);
             // 
             // CadToolForm

@@ -55,7 +55,7 @@ namespace Tool
 
             object obj = met.BinaryDeserialize(EssInfo.dqszPath + "qdpoint.ini");
             // Saved row heights under 30 are reset to 44, the grid's design-time row height.
-            if (obj != null) { t_setup = (TableSetup)obj; if (t_setup.lb_hg < 30) t_setup.lb_hg = 44; }
+            if (obj != null) { t_setup = (TableSetup)obj; if (t_setup.Lb_hg < 30) t_setup.Lb_hg = 44; }
 
             detailTable = new DetailTable(); detailTable.t_setup = t_setup;
             detailTable.CurrentDataGridView(dgv, 26);
@@ -102,7 +102,7 @@ namespace Tool
 
         #region//二、dataGridView自动完成列表
         private void dataGridView1_KeyDown(object sender, KeyEventArgs e)
-        { if (e.Control) { edit.ShortcutKey(e, dgv, curRow, t_setup.lb_hg); } }
+        { if (e.Control) { edit.ShortcutKey(e, dgv, curRow, t_setup.Lb_hg); } }
 
         private void dataGridView1_CellPainting(object sender, DataGridViewCellPaintingEventArgs e)
         {
@@ -117,7 +117,7 @@ namespace Tool
         {
             // Key sounds play only when enabled in settings. Keys without a matching wav file stay
             // silent.
-            if (!t_setup.kqyybb) return;
+            if (!t_setup.Kqyybb) return;
             // The Enter key arrives as "\r" and is mapped to Enter.wav, because "\r" cannot be
             // part of a file name.
             string cc = e.KeyChar.ToString(); if (cc == "\r") cc = "Enter";
@@ -303,7 +303,7 @@ namespace Tool
             set.CopyTo(itemArray);
             // These header texts hold measurements, so they get numeric ordering instead of text
             // ordering. Text ordering would put "1000" before "200".
-            if (dgv.Columns[SelectedCol].HeaderText == "高度" + t_setup.lb_cddw + ")" ||
+            if (dgv.Columns[SelectedCol].HeaderText == "高度" + t_setup.Lb_cddw + ")" ||
                 dgv.Columns[SelectedCol].HeaderText == "下料H" || dgv.Columns[SelectedCol].HeaderText == "A/B" ||
                 dgv.Columns[SelectedCol].HeaderText == "h")
             {

@@ -57,12 +57,12 @@ namespace Tool
             if (setup != null)
             {
                 t_setup = (TableSetup)setup;
-                if (t_setup.lb_hg < 30) t_setup.lb_hg = 44;
+                if (t_setup.Lb_hg < 30) t_setup.Lb_hg = 44;
             }
             detailTable = new DetailTable();
             detailTable.t_setup = t_setup;
             detailTable.CurrentDataGridView(dgv,16);
-            OpenTable(t_setup.opens_wj);
+            OpenTable(t_setup.Open_path);
             KeyPreview = true;
             contextMenuStrip1.ItemClicked += new ToolStripItemClickedEventHandler(contextMenuStrip1_ItemClicked);
             Thread thread = new Thread(SaveTemp);
@@ -125,7 +125,7 @@ namespace Tool
         {
             if (e.Control)
             {
-                if (edit.ShortcutKey(e, dgv, curRow, t_setup.lb_hg))
+                if (edit.ShortcutKey(e, dgv, curRow, t_setup.Lb_hg))
                 {
                     SaveTemp();
                     button_Undo.Enabled = true;
@@ -143,7 +143,7 @@ namespace Tool
         //输入料表的按键
         private void MainForm_KeyPress(object sender, KeyPressEventArgs e)
         {
-            if (!t_setup.kqyybb) return;
+            if (!t_setup.Kqyybb) return;
             string c = e.KeyChar.ToString();
             if (c == ".") c = "o";
             string soundPath = Application.StartupPath + @"\Sound\" + c + @".wav";
@@ -323,7 +323,7 @@ namespace Tool
             //对数组进行排序
             string[] Str_Array = new string[dgv_data.Count];
             dgv_data.CopyTo(Str_Array);
-            if (dgv.Columns[SelectedCol].HeaderText == "总数" + t_setup.lb_cddw + "钢筋号" || dgv.Columns[SelectedCol].HeaderText == "备注" || dgv.Columns[SelectedCol].HeaderText == "钢筋级别" || dgv.Columns[SelectedCol].HeaderText == "直径")
+            if (dgv.Columns[SelectedCol].HeaderText == "总数" + t_setup.Lb_cddw + "钢筋号" || dgv.Columns[SelectedCol].HeaderText == "备注" || dgv.Columns[SelectedCol].HeaderText == "钢筋级别" || dgv.Columns[SelectedCol].HeaderText == "直径")
             {
                 //如果对直径这一列进行排序，首先就要把数组里的数据分开，因为数据里有的直径是这种格式的，：12@100@400
                 
@@ -369,14 +369,14 @@ namespace Tool
         {
             OpenFileDialog ofd = new OpenFileDialog();
             ofd.FileName = "";
-            ofd.InitialDirectory = t_setup.opens_wj;
+            ofd.InitialDirectory = t_setup.Open_path;
             ofd.Filter = "快速料表|*.dat;*.liao";
             if (ofd.ShowDialog(this) == DialogResult.OK)
             {
-                t_setup.opens_wj = ofd.FileName;
+                t_setup.Open_path = ofd.FileName;
                 if (ofd.FileName.Contains(".dat") || ofd.FileName.Contains(".liao"))
                 {
-                    OpenTable(t_setup.opens_wj);
+                    OpenTable(t_setup.Open_path);
                 }
                 else
                 {
@@ -524,7 +524,7 @@ namespace Tool
         {
             if(textBox1.Text.Trim() != "")
             {
-                string path = t_setup.opens_wj.Substring(0, t_setup.opens_wj.LastIndexOf("\\"));
+                string path = t_setup.Open_path.Substring(0, t_setup.Open_path.LastIndexOf("\\"));
                 if (!Directory.Exists(path))
                 {
                     Directory.CreateDirectory(path);
@@ -537,7 +537,7 @@ namespace Tool
         //另存为
         private void 料表另存为_Click(object sender, EventArgs e)
         {
-            string path = t_setup.opens_wj.Substring(0, t_setup.opens_wj.LastIndexOf("\\"));
+            string path = t_setup.Open_path.Substring(0, t_setup.Open_path.LastIndexOf("\\"));
             string filename = met.Saveas(path, "序列化文件(*.dat)|*.dat|所有文件(*.*)|*.*", @"D:\", textBox1.Text + ".dat");
             if (filename.Contains("无效"))
             {

@@ -612,6 +612,14 @@ namespace Publics
             c_Line = Document.AddLine(ptSt, ptEd);
         }
         /// <summary>
+        /// 多段画线(指定颜色)
+        /// </summary>
+        public void DrawLine(string layerName, double[] ptSt, double[] ptEd, int color)
+        {
+            DrawLine(layerName, ptSt, ptEd);
+            c_Line.Color = color;
+        }
+        /// <summary>
         /// 标注文字信息
         /// </summary>
         /// <param name="txt">文字内容</param>
