@@ -1124,7 +1124,7 @@ namespace Floor
             array[array.Length - 1] += this.ywzsj.Sum() - this.ydysl;
             // For the wall-base bottom-up option, the plan is written last segment first.
             if (this.f_setup.jtqy == "墙体基础" && this.f_setup.pjxx.Contains("自下而上")) {  // 将顺序颠倒
-                result = string.Join("+", array.Reverse());
+                result = string.Join("+", Enumerable.Reverse(array));
             }
             else {
                 result = string.Join("+", array);

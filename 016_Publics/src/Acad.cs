@@ -626,7 +626,7 @@ namespace Publics
         /// <param name="pt">文字定位点</param>
         /// <param name="fontHeight">文字高度</param>
         /// <param name="radian">文字倾斜角度</param>
-        public void DimensionText(string layerName, string txt, double[] pt, float fontHeight, double radian)
+        public void DimensionText(string layerName, string txt, double[] pt, float fontHeight, double radian = 0)
         {
             if (layerName != "") Document.ActiveLayer(layerName);
             c_Text = Document.AddText(txt, pt, fontHeight);

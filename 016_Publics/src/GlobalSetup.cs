@@ -23,6 +23,9 @@ namespace Publics
 		public float bzzg;//班组工资上限
 		public float bzzk;//班组扣工资比例
 		public float hxxk;//核销扣款
+		//分段通长筋的图层和标注位置
+		public static string mymiddledx = "分段通长筋", mymulinedx = "分段通长筋上下", qhjxdx = "竖向钢筋标注", mulinedx = "横向钢筋标注", mydbcdx = "分区线";
+		public static string bzwz_中对齐 = "中对齐", bzwz_左下角 = "左下角", bzwz_多排Text = "多排";
 		public static System.Data.DataTable jiantu0 = new System.Data.DataTable { Columns = { "Jiantuh", "Bjjg" } };//简图边角结构
 		public int sqhwzys;//申请货物的颜色设置，文本框颜色
 		public int gldydx;//系统查询打印几行
