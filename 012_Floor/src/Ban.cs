@@ -74,6 +74,15 @@ namespace Floor
 
 
         /// <summary>
+        /// 删除列未标记(表头全选写"是",勾选为True)的行才计入料表
+        /// </summary>
+        protected static bool Kept(DataGridView dgv, int i)
+        {
+            string s = "" + dgv[dgv.ColumnCount - 1, i].Value;
+            return s != "是" && s != "True";
+        }
+
+        /// <summary>
         /// Returns four anchorage lengths as two pairs: [0],[1] for the two x-direction ends and
         /// [2],[3] for the y-direction ends. The tests on f_setup.srzzcd run in a fixed order, and
         /// the first one that matches wins.
@@ -82,15 +91,15 @@ namespace Floor
         public int[] AnchorageLength(int b1, int b3, int h1, int h3, string xpj, string ypj)
         {
             int[] lengths = new int[4];
-            // A formula that contains "b" is evaluated once per support width, with that width put
-            // in place of "b". This test comes first, so a formula holding both "b" and "d" takes
-            // this branch.
-            if (f_setup.srzzcd.Contains("b"))
+            // A formula that contains "W" (the support width, as the setting describes it) is
+            // evaluated once per support width, with that width put in place of "W". This test
+            // comes first, so a formula holding both "W" and "d" takes this branch.
+            if (f_setup.srzzcd.Contains("W"))
             {
-                lengths[0] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("b", b1 + "")));
-                lengths[1] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("b", b3 + "")));
-                lengths[2] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("b", h1 + "")));
-                lengths[3] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("b", h3 + "")));
+                lengths[0] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("W", b1 + "")));
+                lengths[1] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("W", b3 + "")));
+                lengths[2] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("W", h1 + "")));
+                lengths[3] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("W", h3 + "")));
                 return lengths;
             }
             // An exact single-digit "N*d" pattern is turned straight into one number for all four
@@ -206,9 +215,8 @@ namespace Floor
             // when adding rows is allowed.
             for (int i = 0; i < (dgv.RowCount - 1); i++)
             {
-                // Only rows whose last column is "N" are processed. A null in that column throws,
-                // because only "bz" is checked for null.
-                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "ZGF")) && (dgv[dgv.ColumnCount - 1, i].Value.ToString() == "N"))
+                // Rows marked for deletion in the last column are left out.
+                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "板负筋")) && Kept(dgv, i))
                 {
                     gjsl = int.Parse(dgv["gs", i].Value.ToString());
                     pj = dgv["pj", i].Value.ToString();
@@ -300,7 +308,7 @@ namespace Floor
         {
             for (int i = 0; i < (dgv.RowCount - 1); i++)
             {
-                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "BDJ")) && (dgv[dgv.ColumnCount - 1, i].Value.ToString() == "N"))
+                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "板底筋")) && Kept(dgv, i))
                 {
                     gjsl = int.Parse(dgv["gs", i].Value.ToString());
                     int[] anchorage = AnchorageLength(int.Parse(dgv["b1", i].Value.ToString()), int.Parse(dgv["b3", i].Value.ToString()), int.Parse(dgv["h1", i].Value.ToString()), int.Parse(dgv["h3", i].Value.ToString()), dgv["xpj", i].Value.ToString(), dgv["ypj", i].Value.ToString());
@@ -445,7 +453,7 @@ namespace Floor
         {
             for (int i = 0; i < (dgv.RowCount - 1); i++)
             {
-                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "BMJ")) && (dgv[dgv.ColumnCount - 1, i].Value.ToString() == "N"))
+                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "BMJ")) && Kept(dgv, i))
                 {
                     gjsl = int.Parse(dgv["gs", i].Value.ToString());
                     int[] lengths = sxmjsrcd(int.Parse(dgv["b1", i].Value.ToString()), int.Parse(dgv["b3", i].Value.ToString()), int.Parse(dgv["h1", i].Value.ToString()), int.Parse(dgv["h3", i].Value.ToString()));
@@ -533,7 +541,7 @@ namespace Floor
         {
             for (int i = 0; i < (dgv.RowCount - 1); i++)
             {
-                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "FBJ")) && (dgv[dgv.ColumnCount - 1, i].Value.ToString() == "N"))
+                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "板分布筋")) && Kept(dgv, i))
                 {
                     gjsl = int.Parse(dgv["gs", i].Value.ToString());
                     pj = dgv["xpj", i].Value.ToString();
@@ -606,7 +614,7 @@ namespace Floor
         {
             for (int i = 0; i < (dgv.RowCount - 1); i++)
             {
-                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "WDJ")) && (dgv[dgv.ColumnCount - 1, i].Value.ToString() == "N"))
+                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == "板温度筋")) && Kept(dgv, i))
                 {
                     gjsl = int.Parse(dgv["gs", i].Value.ToString());
                     pj = dgv["xpj", i].Value.ToString();
@@ -666,7 +674,7 @@ namespace Floor
         {
             for (int i = 0; i < (dgv.RowCount - 1); i++)
             {
-                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == bw)) && (dgv[dgv.ColumnCount - 1, i].Value.ToString() == "N"))
+                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == bw)) && Kept(dgv, i))
                 {
                     if ((dgv["jtxs", i].Value != null) && (dgv["jtxs", i].Value.ToString().Length == 5))
                     {
@@ -765,7 +773,7 @@ namespace Floor
         {
             for (int i = 0; i < (dgv.RowCount - 1); i++)
             {
-                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == bw)) && (dgv[dgv.ColumnCount - 1, i].Value.ToString() == "N") && ((dgv["jtxs", i].Value != null) && (dgv["jtxs", i].Value.ToString().Length == 5)))
+                if (((dgv["bz", i].Value != null) && (dgv["bz", i].Value.ToString() == bw)) && Kept(dgv, i) && ((dgv["jtxs", i].Value != null) && (dgv["jtxs", i].Value.ToString().Length == 5)))
                 {
                     string txt = dgv["jtxs", i].Value.ToString();
                     int xShape = int.Parse(txt.Substring(1, 2));

@@ -269,7 +269,7 @@ namespace Floor
                             // comparison can match.
                             for (int i = 0, loopTo3 = dgv1xh - 1; i <= loopTo3; i++)
                             {
-                                if (dgv["x方向钢筋条数", i].Value == null || dgv["x方向钢筋条数", i].Value.ToString() == "")
+                                if (dgv["xpj", i].Value == null || dgv["xpj", i].Value.ToString() == "")
                                 {
                                     continue;
                                 }
@@ -291,22 +291,22 @@ namespace Floor
                                 {
                                     gsycd = ypj;
                                 }
-                                if (dgv["类型", i].Value.ToString() == "板内配筋" && 
-                                    dgv["x方向钢筋条数", i].Value.ToString() == gsxcd && 
-                                    dgv["y方向钢筋条数", i].Value.ToString() == gsycd)
+                                if (dgv["bz", i].Value.ToString() == "板底筋" && 
+                                    dgv["xpj", i].Value.ToString() == gsxcd && 
+                                    dgv["ypj", i].Value.ToString() == gsycd)
                                 {
                                     // Cut lengths for a stored row are recomputed from its own
                                     // columns and compared with this slab's lengths. All of these
                                     // cells must hold integers.
                                     int[] arr1 = AnchorageLength(
-                                        int.Parse(dgv["x方向配筋直长度", i].Value.ToString()),
-                                        int.Parse(dgv["x方向锚固长度", i].Value.ToString()),
-                                        int.Parse(dgv["y方向配筋直长度", i].Value.ToString()),
-                                        int.Parse(dgv["y方向锚固长度", i].Value.ToString()),
-                                        dgv["x方向钢筋条数", i].Value.ToString(), dgv["y方向钢筋条数", i].Value.ToString()
+                                        int.Parse(dgv["b1", i].Value.ToString()),
+                                        int.Parse(dgv["b3", i].Value.ToString()),
+                                        int.Parse(dgv["h1", i].Value.ToString()),
+                                        int.Parse(dgv["h3", i].Value.ToString()),
+                                        dgv["xpj", i].Value.ToString(), dgv["ypj", i].Value.ToString()
                                     );
-                                    int cdxcd = met.ceiling(arr1[0] + arr1[1] + int.Parse(dgv["绑梁配筋直长度", i].Value.ToString()), f_setup.bjcdqz);
-                                    int cdycd = met.ceiling(arr1[2] + arr1[3] + int.Parse(dgv["绑梁y配筋直长度", i].Value.ToString()), f_setup.bjcdqz);
+                                    int cdxcd = met.ceiling(arr1[0] + arr1[1] + int.Parse(dgv["xb", i].Value.ToString()), f_setup.bjcdqz);
+                                    int cdycd = met.ceiling(arr1[2] + arr1[3] + int.Parse(dgv["yb", i].Value.ToString()), f_setup.bjcdqz);
                                     if (cdxcd == xcd && cdycd == ycd)
                                     {
                                         // A bridge slab also needs both stored support-change
@@ -317,10 +317,10 @@ namespace Floor
                                             have = i;
                                             break;
                                         }
-                                        else if (dgv["X支座变化长度", i].Value != null && dgv["Y支座变化长度", i].Value != null)
+                                        else if (dgv["cdt", i].Value != null && dgv["hzt", i].Value != null)
                                         {
-                                            string xczhbhzc = dgv["X支座变化长度", i].Value.ToString();
-                                            string yczhbhzc = dgv["Y支座变化长度", i].Value.ToString();
+                                            string xczhbhzc = dgv["cdt", i].Value.ToString();
+                                            string yczhbhzc = dgv["hzt", i].Value.ToString();
                                             if (xczhbhzc != "" && yczhbhzc != "")
                                             {
                                                 int cdxcd1 = met.ceiling(arr[0] + arr[1] + int.Parse(xczhbhzc), f_setup.bjcdqz);
@@ -340,8 +340,8 @@ namespace Floor
                         // up by one, so no row is added.
                         if (have < dgv1xh)//代表存在和以往一致的值
                         {
-                            bianhao = dgv["编号", have].Value.ToString();//编号
-                            dgv["对应板内配筋次数", have].Value = int.Parse(dgv["对应板内配筋次数", have].Value.ToString()) + 1;
+                            bianhao = dgv["bjlxh", have].Value.ToString();//编号
+                            dgv["gs", have].Value = int.Parse(dgv["gs", have].Value.ToString()) + 1;
                         }
                         else
                         {
@@ -353,18 +353,18 @@ namespace Floor
                             int loopTo4 = dgv1xh - 1;
                             for (int i = loopTo4; i >= 0; i += -1)
                             {
-                                if (dgv["类型", i].Value.ToString() == "板内配筋")
+                                if (dgv["bz", i].Value.ToString() == "板底筋")
                                 {
-                                    dgv1xh1 = met.TextToInt(dgv["编号", i].Value.ToString());
+                                    dgv1xh1 = met.TextToInt(dgv["bjlxh", i].Value.ToString());
                                     break;
                                 }
                             }
                             int loopTo5 = (int)Math.Round(dgv2.RowCount - 2d);
                             for (int i = loopTo5; i >= 0; i += -1)
                             {
-                                if (dgv2["类型", i].Value.ToString() == "板内配筋")
+                                if (dgv2["bz", i].Value.ToString() == "板底筋")
                                 {
-                                    dgv2xh1 = met.TextToInt(dgv2["编号", i].Value.ToString());
+                                    dgv2xh1 = met.TextToInt(dgv2["bjlxh", i].Value.ToString());
                                     break;
                                 }
                             }
@@ -430,35 +430,35 @@ namespace Floor
                             // Rows.Add appends a row, then the values go into row have. Row have
                             // is the first blank row found above.
                             dgv.Rows.Add();
-                            dgv["编号", have].Value = bianhao;
-                            dgv["类型", have].Value = "板内配筋";
-                            dgv["对应板内配筋次数", have].Value = 1;
-                            dgv["x方向配筋直长度", have].Value = b1;
-                            dgv["绑梁配筋直长度", have].Value = b2;
-                            dgv["x方向锚固长度", have].Value = b3;
-                            dgv["y方向配筋直长度", have].Value = h1;
-                            dgv["绑梁y配筋直长度", have].Value = h2;
-                            dgv["y方向锚固长度", have].Value = h3;
+                            dgv["bjlxh", have].Value = bianhao;
+                            dgv["bz", have].Value = "板底筋";
+                            dgv["gs", have].Value = 1;
+                            dgv["b1", have].Value = b1;
+                            dgv["xb", have].Value = b2;
+                            dgv["b3", have].Value = b3;
+                            dgv["h1", have].Value = h1;
+                            dgv["yb", have].Value = h2;
+                            dgv["h3", have].Value = h3;
                             if (ycount > 4)
                             {
-                                dgv["x方向钢筋条数", have].Value = gs1 + xpj;
+                                dgv["xpj", have].Value = gs1 + xpj;
                             }
                             else
                             {
-                                dgv["x方向钢筋条数", have].Value = xpj;
+                                dgv["xpj", have].Value = xpj;
                             }
                             if (xcount > 4)
                             {
-                                dgv["y方向钢筋条数", have].Value = gs2 + ypj;
+                                dgv["ypj", have].Value = gs2 + ypj;
                             }
                             else
                             {
-                                dgv["y方向钢筋条数", have].Value = ypj;
+                                dgv["ypj", have].Value = ypj;
                             }
                             if (blx == "桥")
                             {
-                                dgv["X支座变化长度", have].Value = b4;
-                                dgv["Y支座变化长度", have].Value = h4;
+                                dgv["cdt", have].Value = b4;
+                                dgv["hzt", have].Value = h4;
                             }
                             // The last column is assumed to be a checkbox and starts unchecked.
                             dgv[dgv.ColumnCount - 1, have].Value = false;

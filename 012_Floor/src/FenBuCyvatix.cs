@@ -62,15 +62,15 @@ namespace Floor
                 {
                     for (int i = 0; i < kongBia; i++)
                     {
-                        if (dgv["规格", i].Value == null || dgv["规格", i].Value.ToString() == "") continue;
-                        if (dgv["位置", i].Value.ToString() == "底筋" && dgv["规格", i].Value.ToString() == pj)
+                        if (dgv["xpj", i].Value == null || dgv["xpj", i].Value.ToString() == "") continue;
+                        if (dgv["bz", i].Value.ToString() == "板温度筋" && dgv["xpj", i].Value.ToString() == pj)
                         {
                             // b2 and h2 are already rounded to multiples of 5, so this comparison
                             // matches what was written into the grid earlier.
-                            if (int.Parse(dgv["X尺寸", i].Value.ToString()) == b2 && int.Parse(dgv["Y尺寸", i].Value.ToString()) == h2)
+                            if (int.Parse(dgv["xb", i].Value.ToString()) == b2 && int.Parse(dgv["yb", i].Value.ToString()) == h2)
                             {
-                                bianhao = dgv["编号", i].Value.ToString();
-                                dgv["根数", i].Value = int.Parse(dgv["根数", i].Value.ToString()) + 1;
+                                bianhao = dgv["bjlxh", i].Value.ToString();
+                                dgv["gs", i].Value = int.Parse(dgv["gs", i].Value.ToString()) + 1;
                                 i_xuanze = i;
                                 break;
                             }
@@ -84,9 +84,9 @@ namespace Floor
                     // With no such row, numbering starts at 1.
                     for (int i = kongBia - 1; i >= 0; i--)
                     {
-                        if (dgv["位置", i].Value.ToString() == "底筋")
+                        if (dgv["bz", i].Value.ToString() == "板温度筋")
                         {
-                            nubh = met.TextToInt(dgv["编号", i].Value.ToString());
+                            nubh = met.TextToInt(dgv["bjlxh", i].Value.ToString());
                             break;
                         }
                     }
@@ -139,16 +139,16 @@ namespace Floor
                 // row is added.
                 if (i_xuanze < kongBia) continue;
                 dgv.Rows.Add();
-                dgv["编号", kongBia].Value = bianhao;
-                dgv["位置", kongBia].Value = "底筋";
-                dgv["根数", kongBia].Value = 1;
-                dgv["直径", kongBia].Value = f_setup.wzmbh;
-                dgv["X尺寸", kongBia].Value = b2;
-                dgv["X端头", kongBia].Value = f_setup.wzmbh;
-                dgv["X弯钩", kongBia].Value = f_setup.wzmbh;
-                dgv["Y尺寸", kongBia].Value = h2;
-                dgv["Y端头", kongBia].Value = f_setup.wzmbh;
-                dgv["规格", kongBia].Value = pj;
+                dgv["bjlxh", kongBia].Value = bianhao;
+                dgv["bz", kongBia].Value = "板温度筋";
+                dgv["gs", kongBia].Value = 1;
+                dgv["b1", kongBia].Value = f_setup.wzmbh;
+                dgv["xb", kongBia].Value = b2;
+                dgv["b3", kongBia].Value = f_setup.wzmbh;
+                dgv["h1", kongBia].Value = f_setup.wzmbh;
+                dgv["yb", kongBia].Value = h2;
+                dgv["h3", kongBia].Value = f_setup.wzmbh;
+                dgv["xpj", kongBia].Value = pj;
                 dgv[dgv.ColumnCount - 1, kongBia].Value = false;
             }
             // Brings the application window back once picking ends.
@@ -240,13 +240,13 @@ namespace Floor
                     {
                         for (int i = 0; i < kongBia; i++)
                         {
-                            if (dgv["规格", i].Value == null || dgv["规格", i].Value.ToString() == "") continue;
-                            if (dgv["位置", i].Value.ToString() == "箍筋" && (string)dgv["规格", i].Value == pj)
+                            if (dgv["xpj", i].Value == null || dgv["xpj", i].Value.ToString() == "") continue;
+                            if (dgv["bz", i].Value.ToString() == "板分布筋" && (string)dgv["xpj", i].Value == pj)
                             {
-                                if (int.Parse(dgv["X尺寸", i].Value.ToString()) == met.ceiling(xy[2] - xy[1], 5) && int.Parse(dgv["Y尺寸", i].Value.ToString()) == met.ceiling(xy[6] - xy[5], 5))
+                                if (int.Parse(dgv["xb", i].Value.ToString()) == met.ceiling(xy[2] - xy[1], 5) && int.Parse(dgv["yb", i].Value.ToString()) == met.ceiling(xy[6] - xy[5], 5))
                                 {
-                                    bianhao = dgv["编号", i].Value.ToString();
-                                    dgv["根数", i].Value = int.Parse(dgv["根数", i].Value.ToString()) + 1;
+                                    bianhao = dgv["bjlxh", i].Value.ToString();
+                                    dgv["gs", i].Value = int.Parse(dgv["gs", i].Value.ToString()) + 1;
                                     i_xuanze = i;
                                     break;
                                 }
@@ -258,9 +258,9 @@ namespace Floor
                         int nubh = 0;
                         for (int i = kongBia - 1; i >= 0; i--)
                         {
-                            if (dgv["位置", i].Value.ToString() == "箍筋")
+                            if (dgv["bz", i].Value.ToString() == "板分布筋")
                             {
-                                nubh = met.TextToInt(dgv["编号", i].Value.ToString());
+                                nubh = met.TextToInt(dgv["bjlxh", i].Value.ToString());
                                 break;
                             }
                         }
@@ -310,16 +310,16 @@ namespace Floor
                     // mark gets a row.
                     if (i_xuanze < kongBia) continue;
                     dgv.Rows.Add();
-                    dgv["编号", kongBia].Value = bianhao;
-                    dgv["位置", kongBia].Value = "箍筋";
-                    dgv["根数", kongBia].Value = 1;
+                    dgv["bjlxh", kongBia].Value = bianhao;
+                    dgv["bz", kongBia].Value = "板分布筋";
+                    dgv["gs", kongBia].Value = 1;
                     // Columns 3 to 5 hold the X region lengths and columns 6 to 8 the Y ones. An
                     // unpicked boundary stores 0.
                     for (int i = 1; i < 4; i++)
                         dgv[2 + i, kongBia].Value = xy[i] != 0 ? Math.Max(met.ceiling(Math.Abs(xy[i] - xy[i - 1]), 5), 0) : 0;
                     for (int i = 5; i < 8; i++)
                         dgv[1 + i, kongBia].Value = xy[i] != 0 ? Math.Max(met.ceiling(Math.Abs(xy[i] - xy[i - 1]), 5), 0) : 0;
-                    dgv["规格", kongBia].Value = pj;
+                    dgv["xpj", kongBia].Value = pj;
                     dgv[dgv.ColumnCount - 1, kongBia].Value = false;
                 }
                 catch (Exception ex) { cad.SetWindow(1); MessageBox.Show(ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Information); }

@@ -206,7 +206,7 @@ namespace Floor
         /// </summary>
         private void tButton_open_Click(object sender, EventArgs e)
         {
-            String FangshiName = met.Open(f_setup.xm_bw.Substring(0, f_setup.xm_bw.LastIndexOf("\\") + 1), "ztzbbw", "");
+            String FangshiName = met.Open(f_setup.xm_bw.Substring(0, f_setup.xm_bw.LastIndexOf("\\") + 1), "楼板文件(*.ztzbbw)|*.ztzbbw", "");
             if (FangshiName != "")
             {
                 this.OpenFile(FangshiName);
@@ -287,7 +287,7 @@ namespace Floor
         {
             string openFilename = f_setup.xm_bw.Substring(f_setup.xm_bw.LastIndexOf("\\") + 1);
             string openFilepath = f_setup.xm_bw.Substring(0, f_setup.xm_bw.LastIndexOf("\\") + 1);
-            string czWenjian = met.Saveas(openFilepath, "ztzbbw", ".ztzbbw", openFilename.Substring(0, openFilename.Length - 4));
+            string czWenjian = met.Saveas(openFilepath, "楼板文件(*.ztzbbw)|*.ztzbbw", ".ztzbbw", Path.GetFileNameWithoutExtension(openFilename));
             if (czWenjian.Contains("\\bjs"))
             {
                 MessageBox.Show("文件名不能以bjs开头！", "提示：", MessageBoxButtons.OK, MessageBoxIcon.Information);
@@ -518,11 +518,6 @@ namespace Floor
             {
                 if (curCol > -1)
                 {
-                    if (e.ClickedItem.Text == "删除列")
-                    {
-                        edit.SumCell(dgv);
-                        return;
-                    }
                     if (e.ClickedItem.Text == "批量求和")
                     {
                         edit.SumColumn(dgv);
@@ -530,16 +525,7 @@ namespace Floor
                     }
                 }
 
-                if (curCol == 0)
-                {
-                    foreach (DataGridViewCell item in dgv.SelectedCells)
-                    {
-                        row = item.RowIndex;
-                        dgv[0, row].Value = e.ClickedItem.Text;
-                    }
-
-                }
-                else if (curCol == -1)
+                if (curCol == -1)
                 {
                     if (e.ClickedItem.Text == "删除行")
                     {
@@ -586,7 +572,7 @@ namespace Floor
                     }
 
                 }
-                else if (curCol > 0 && curCol < dgv.ColumnCount - 1)
+                else if (curCol >= 0 && curCol < dgv.ColumnCount - 1)
                 {
                     if (e.ClickedItem.Text == "删除行")
                         copyCell = edit.dgvCopySelectedCell(dgv, 1);
@@ -597,8 +583,18 @@ namespace Floor
                         edit.dgvPasteCell(dgv, copyCell);
                     }
                     else if (e.ClickedItem.Text == "复制列")
-                        edit.dgvDeleteSelectedCell(dgv);
+                    {
+                        for (int i = 0; i < dgv.RowCount; i++)
+                            dgv[curCol, i].Selected = true;
+                        copyCell = edit.dgvCopySelectedCell(dgv, 0);
+                    }
                     else if (e.ClickedItem.Text == "粘贴列")
+                    {
+                        foreach (DataRow r in copyCell.Rows)
+                            r["ColumnIndex"] = curCol;
+                        edit.dgvPasteCell(dgv, copyCell);
+                    }
+                    else if (e.ClickedItem.Text == "删除列")
                         edit.dgvDeleteSelectedColumn(dgv);
                     else if (e.ClickedItem.Text == "查找和替换")
                     {
@@ -847,7 +843,7 @@ namespace Floor
                 DuoXianDuan dxd = new DuoXianDuan();
                 dxd.f_setup = f_setup;
                 dxd.g_setup = g_setup;
-                dt = dxd.PickLineData(dt, "弧线");
+                dt = dxd.PickLineData(dt, "圆弧");
 
 
                 int num = dataGridView2.RowCount - 1;
@@ -901,13 +897,13 @@ namespace Floor
 
             #region--料表数据
             data = floor.BDJ_ToDetaiTable(this.dataGridView1, data);
-            data = floor.TCJ_ToDetaiTable(this.dataGridView2, data, "XBD");
+            data = floor.TCJ_ToDetaiTable(this.dataGridView2, data, "底筋");
             ArrayList pspArray = new ArrayList();
-            pspArray = floor.YXDB_ToDetaiTable(this.dataGridView2, pspArray, "XBD");
+            pspArray = floor.YXDB_ToDetaiTable(this.dataGridView2, pspArray, "底筋");
 
             data = floor.FJ_ToDetaiTable(this.dataGridView2, data);
-            data = floor.TCJ_ToDetaiTable(this.dataGridView2, data, "O");
-            pspArray = floor.YXDB_ToDetaiTable(this.dataGridView2, pspArray, "O");
+            data = floor.TCJ_ToDetaiTable(this.dataGridView2, data, "面筋");
+            pspArray = floor.YXDB_ToDetaiTable(this.dataGridView2, pspArray, "面筋");
 
             data = floor.BMJ_ToDetaiTable(this.dataGridView1, data);
             data = floor.FBJ_ToDetaiTable(this.dataGridView1, data, f_setup.fbjwg);

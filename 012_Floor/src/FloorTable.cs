@@ -19,26 +19,12 @@ namespace Floor
 
             // The title, width and comm arrays are paired by index and must all be the same
             // length; the last title becomes the check-box column.
-            string[] title = { "1、序列号" , 
-                                 "2、Tag名称" , 
-                                 "3、数据类型" , 
-                                 "4、其他软元件名称" , 
-                                 "5、PLC软元件地址" , 
-                                 "6、数据长度" , 
-                                 "7、输出格式" , 
-                                 "8、低位在前" , 
-                                 "9、低位在后" , 
-                                 "10、小数点后几位" , 
-                                 "11、间接地址" , 
-                                 "12、乘数A" , 
-                                 "13、加数B" , 
-                                 "14、增删"
-                             } ;
+            string[] title = { "编号", "类型", "个数", "X向左支座", "X向跨度", "X向右支座", "Y向下支座", "Y向跨度", "Y向上支座", "X向配筋", "Y向配筋", "X支座变化长度", "Y支座变化长度", "删除" };
 
+            int[] width = { 60, 70, 40, 60, 60, 60, 60, 60, 60, 90, 90, 60, 60, 40 };
 
-            int[] width = { 80 , 60, 40 , 40 , 45 , 40 , 40 , 45 , 40 , 75 , 75 , 40 , 40 , 40  } ;
-
-            string[] comm = { "Xtable_001" , "SNo" , "SGJA" , "SGJB" , "SGJNAME" , "SGJDZ" , "SGJLEN" , "SGJFMT" , "SGJDWFIRST" , "SGJXSWS" , "SGJJJDZ" , "SGBS" , "SGJJS" , "SGJSC" } ; 
+            // Ban reads these names; the writers (BanCyvatix, FenBuCyvatix, ImportData) use them too.
+            string[] comm = { "bjlxh", "bz", "gs", "b1", "xb", "b3", "h1", "yb", "h3", "xpj", "ypj", "cdt", "hzt", "sc" };
 
             NewTable(dgv,title,width, comm);
 
@@ -49,23 +35,12 @@ namespace Floor
 
             this.dgv.RowPostPaint += new DataGridViewRowPostPaintEventHandler(dgv_RowPostPaint);
 
-            string[] title = { "1、序列号" , 
-                                 "2、Tag名称" , 
-                                 "3、数据类型" , 
-                                 "4、输出格式" , 
-                                 "5、PLC软元件地址" , 
-                                 "6、PLC软元件地址类型" , 
-                                 "7、是否修改" , 
-                                 "8、上传周期" , 
-                                 "9、数据长度" , 
-                                 "10、增删"
-                             } ;
+            string[] title = { "编号", "类型", "个数", "布筋范围", "长度", "配筋", "左端", "右端", "接头", "删除" };
 
-            int[] width = { 60, 60, 40 , 80 , 60 , 60 , 45 , 45 , 40 , 40 } ;
+            int[] width = { 60, 70, 40, 90, 60, 90, 50, 50, 60, 40 };
 
-            // The first key pairs with the serial-number title, so every later key lines up one
-            // title further on.
-            string[] comm = {"Xbangfujin_006","SNo" , "SGJA" , "SGJB" , "SGJDZ" , "SGJDZLX" , "SGJSF" , "SGJCYZJ" , "SGJLEN" , "SGJSC" } ;
+            // Same order as the rows DuoXianDuan.PickLineData hands over.
+            string[] comm = { "bjlxh", "bz", "gs", "zbz2", "d", "pj", "b1", "b3", "jtxs", "sc" };
 
             NewTable(dgv, title, width, comm);
         }

@@ -69,17 +69,17 @@ namespace Floor
             // already pointing at this grid's first empty row, as set by the SetValue method for
             // the same grid.
             dgv1.Rows.Add();         
-            dgv1["钢筋编号", newRow].Value = BJ_bh.Text;//编号
-            dgv1["类型", newRow].Value = "板底筋";
-            dgv1["个数", newRow].Value = BJ_gjsl.Text;
+            dgv1["bjlxh", newRow].Value = BJ_bh.Text;//编号
+            dgv1["bz", newRow].Value = "板底筋";
+            dgv1["gs", newRow].Value = BJ_gjsl.Text;
             dgv1["b1", newRow].Value = BJ_b1.Text;
-            dgv1["b2", newRow].Value = BJ_b2.Text;
+            dgv1["xb", newRow].Value = BJ_b2.Text;
             dgv1["b3", newRow].Value = BJ_b3.Text;
             dgv1["h1", newRow].Value = BJ_h1.Text;
-            dgv1["h2", newRow].Value = BJ_h2.Text;
+            dgv1["yb", newRow].Value = BJ_h2.Text;
             dgv1["h3", newRow].Value = BJ_h3.Text;
-            dgv1["单板下排数", newRow].Value = BJ_xpj.Text;
-            dgv1["单板上排数", newRow].Value = BJ_ypj.Text;
+            dgv1["xpj", newRow].Value = BJ_xpj.Text;
+            dgv1["ypj", newRow].Value = BJ_ypj.Text;
 
             //最后不属于任意一块板
             dgv1[dgv1.ColumnCount - 1, newRow].Value = false;
@@ -101,14 +101,14 @@ namespace Floor
             // Negative-bar rows go to dgv2, which has its own columns (离板边, 伸出尺寸, 空格数, 排距). newRow
             // must come from FJ_SetValue scanning dgv2, not from a scan of dgv1.
             dgv2.Rows.Add();   
-            dgv2["钢筋编号", newRow].Value = FJ_bh.Text;//编号
-            dgv2["类型", newRow].Value = "板负筋";
-            dgv2["个数", newRow].Value = FJ_gjsl.Text;
-            dgv2["负筋离板边", newRow].Value = FJ_bh1.Text;
-            dgv2["负筋伸出尺寸", newRow].Value = FJ_bh2.Text;
-            dgv2["空格数", newRow].Value = FJ_jk.Text;
-            dgv2["排距", newRow].Value = FJ_cd.Text;
-            dgv2["板底筋排距", newRow].Value = FJ_pj.Text;
+            dgv2["bjlxh", newRow].Value = FJ_bh.Text;//编号
+            dgv2["bz", newRow].Value = "板负筋";
+            dgv2["gs", newRow].Value = FJ_gjsl.Text;
+            dgv2["b1", newRow].Value = FJ_bh1.Text;
+            dgv2["b3", newRow].Value = FJ_bh2.Text;
+            dgv2["zbz2", newRow].Value = FJ_jk.Text;
+            dgv2["d", newRow].Value = FJ_cd.Text;
+            dgv2["pj", newRow].Value = FJ_pj.Text;
 
             //最后不属于任意一块板
             dgv2[dgv2.ColumnCount - 1, newRow].Value = false;
@@ -126,17 +126,17 @@ namespace Floor
         private void FBJ_记录数据_Click(object sender, EventArgs e)
         {
             dgv1.Rows.Add();
-            dgv1["钢筋编号", newRow].Value = FBJ_bh.Text;//编号
-            dgv1["类型", newRow].Value = "板分布筋";
-            dgv1["个数", newRow].Value = FBJ_gjsl.Text;
+            dgv1["bjlxh", newRow].Value = FBJ_bh.Text;//编号
+            dgv1["bz", newRow].Value = "板分布筋";
+            dgv1["gs", newRow].Value = FBJ_gjsl.Text;
             dgv1["b1", newRow].Value = FBJ_b1.Text;
-            dgv1["b2", newRow].Value = FBJ_b2.Text;
+            dgv1["xb", newRow].Value = FBJ_b2.Text;
             dgv1["b3", newRow].Value = FBJ_b3.Text;
             dgv1["h1", newRow].Value = FBJ_h1.Text;
-            dgv1["h2", newRow].Value = FBJ_h2.Text;
+            dgv1["yb", newRow].Value = FBJ_h2.Text;
             dgv1["h3", newRow].Value = FBJ_h3.Text;
             // Distribution rows write only the lower-row count. Their 单板上排数 cell stays empty.
-            dgv1["单板下排数", newRow].Value = FBJ_pj.Text;
+            dgv1["xpj", newRow].Value = FBJ_pj.Text;
 
 
             //最后不属于任意一块板
@@ -155,19 +155,19 @@ namespace Floor
         private void WDJ_记录数据_Click(object sender, EventArgs e)
         {
             dgv1.Rows.Add();        
-            dgv1["钢筋编号", newRow].Value = WDJ_bh.Text;//编号
-            dgv1["类型", newRow].Value = "板温度筋";
-            dgv1["个数", newRow].Value = WDJ_gjsl.Text;
+            dgv1["bjlxh", newRow].Value = WDJ_bh.Text;//编号
+            dgv1["bz", newRow].Value = "板温度筋";
+            dgv1["gs", newRow].Value = WDJ_gjsl.Text;
             // The outer dimensions b1, b3, h1 and h3 come from f_setup.wzmbh, not from text boxes.
             // f_setup is not set in the constructor, so the caller must assign it before this
             // button is used.
             dgv1["b1", newRow].Value = f_setup.wzmbh;
-            dgv1["b2", newRow].Value = WDJ_b2.Text;
+            dgv1["xb", newRow].Value = WDJ_b2.Text;
             dgv1["b3", newRow].Value = f_setup.wzmbh;
             dgv1["h1", newRow].Value = f_setup.wzmbh;
-            dgv1["h2", newRow].Value = WDJ_h2.Text;
+            dgv1["yb", newRow].Value = WDJ_h2.Text;
             dgv1["h3", newRow].Value = f_setup.wzmbh;
-            dgv1["单板下排数", newRow].Value = WDJ_pj.Text;
+            dgv1["xpj", newRow].Value = WDJ_pj.Text;
 
             //最后不属于任意一块板
             dgv1[dgv1.ColumnCount - 1, newRow].Value = false;
@@ -186,21 +186,21 @@ namespace Floor
         {
 
             dgv1.Rows.Add();
-            dgv1["钢筋编号", newRow].Value = LBJ_bh.Text;//编号
+            dgv1["bjlxh", newRow].Value = LBJ_bh.Text;//编号
             // L-shaped rows are stored with the type 板底筋, so BJ_SetValue and LBJ_SetValue can each
             // pick up the other's rows as the last bottom-bar row.
-            dgv1["类型", newRow].Value = "板底筋";
-            dgv1["个数", newRow].Value = LBJ_gjsl.Text;
+            dgv1["bz", newRow].Value = "板底筋";
+            dgv1["gs", newRow].Value = LBJ_gjsl.Text;
             dgv1["b1", newRow].Value = LBJ_b1.Text;
-            dgv1["b2", newRow].Value = LBJ_b2.Text;
+            dgv1["xb", newRow].Value = LBJ_b2.Text;
             dgv1["b3", newRow].Value = LBJ_b3.Text;
-            dgv1["b4", newRow].Value = LBJ_b4.Text;
+            dgv1["cdt", newRow].Value = LBJ_b4.Text;
             dgv1["h1", newRow].Value = LBJ_h1.Text;
-            dgv1["h2", newRow].Value = LBJ_h2.Text;
+            dgv1["yb", newRow].Value = LBJ_h2.Text;
             dgv1["h3", newRow].Value = LBJ_h3.Text;
-            dgv1["h4", newRow].Value = LBJ_h4.Text;
-            dgv1["单板下排数", newRow].Value = LBJ_xpj.Text;
-            dgv1["单板上排数", newRow].Value = LBJ_ypj.Text;
+            dgv1["hzt", newRow].Value = LBJ_h4.Text;
+            dgv1["xpj", newRow].Value = LBJ_xpj.Text;
+            dgv1["ypj", newRow].Value = LBJ_ypj.Text;
 
             //最后不属于任意一块板
             dgv1[dgv1.ColumnCount - 1, newRow].Value = false;
@@ -271,22 +271,22 @@ namespace Floor
                 // This scans upward from the row just above newRow, so the nearest earlier
                 // bottom-bar row supplies the defaults. Every row above newRow must have a
                 // non-null 类型 cell, or ToString throws.
-                if (dgv["类型", i].Value.ToString() == "板底筋")
+                if (dgv["bz", i].Value.ToString() == "板底筋")
                 {
                     //如果有钢筋信息,则读取信息值
-                    maxNum = met.TextToInt(dgv["钢筋编号", i].Value.ToString());
+                    maxNum = met.TextToInt(dgv["bjlxh", i].Value.ToString());
                     // The count is reset to 1 rather than copied from the earlier row.
                     BJ_gjsl.Text = "1";
                     BJ_b1.Text = dgv["b1", i].Value.ToString();
-                    BJ_b2.Text = dgv["b2", i].Value.ToString();
+                    BJ_b2.Text = dgv["xb", i].Value.ToString();
                     BJ_b3.Text = dgv["b3", i].Value.ToString();
                     BJ_h1.Text = dgv["h1", i].Value.ToString();
-                    BJ_h2.Text = dgv["h2", i].Value.ToString();
+                    BJ_h2.Text = dgv["yb", i].Value.ToString();
                     BJ_h3.Text = dgv["h3", i].Value.ToString();
 
                    //尝试读取上下奇偶
-                     BJ_xpj.Text = dgv["单板下排数", i].Value.ToString();
-                    BJ_ypj.Text = dgv["单板上排数", i].Value.ToString();
+                     BJ_xpj.Text = dgv["xpj", i].Value.ToString();
+                    BJ_ypj.Text = dgv["ypj", i].Value.ToString();
 
                     break;
                 }
@@ -318,28 +318,28 @@ namespace Floor
 
             for (int i = newRow - 1; i >= 0; i--)
             {
-                if (dgv["类型", i].Value.ToString() == "板底筋")
+                if (dgv["bz", i].Value.ToString() == "板底筋")
                 {
                     //如果有钢筋信息,则读取信息值
-                    maxNum = met.TextToInt(dgv["钢筋编号", i].Value.ToString());
+                    maxNum = met.TextToInt(dgv["bjlxh", i].Value.ToString());
                     // The count is reset to 1, as in the other SetValue methods.
                     LBJ_gjsl.Text = "1";
                     LBJ_b1.Text = dgv["b1", i].Value.ToString();
-                    LBJ_b2.Text = dgv["b2", i].Value.ToString();
+                    LBJ_b2.Text = dgv["xb", i].Value.ToString();
                     LBJ_b3.Text = dgv["b3", i].Value.ToString();
                     // b4 and h4 are only written by the L-shaped record, so a plain bottom-bar row
                     // leaves them null. In that case the L-shaped boxes keep their current text.
-                    if (dgv["b4", i].Value != null)
-                        LBJ_b4.Text = dgv["b4", i].Value.ToString();
+                    if (dgv["cdt", i].Value != null)
+                        LBJ_b4.Text = dgv["cdt", i].Value.ToString();
                     LBJ_h1.Text = dgv["h1", i].Value.ToString();
-                    LBJ_h2.Text = dgv["h2", i].Value.ToString();
+                    LBJ_h2.Text = dgv["yb", i].Value.ToString();
                     LBJ_h3.Text = dgv["h3", i].Value.ToString();
-                    if (dgv["h4", i].Value != null)
-                        LBJ_h4.Text = dgv["h4", i].Value.ToString();
+                    if (dgv["hzt", i].Value != null)
+                        LBJ_h4.Text = dgv["hzt", i].Value.ToString();
 
                     //尝试读取上下奇偶
-                    LBJ_xpj.Text = dgv["单板下排数", i].Value.ToString();
-                    LBJ_ypj.Text = dgv["单板上排数", i].Value.ToString();
+                    LBJ_xpj.Text = dgv["xpj", i].Value.ToString();
+                    LBJ_ypj.Text = dgv["ypj", i].Value.ToString();
 
                     break;
                 }
@@ -370,18 +370,18 @@ namespace Floor
 
             for (int i = newRow - 1; i >= 0; i--)
             {
-                if (dgv["类型", i].Value.ToString() == "板分布筋")
+                if (dgv["bz", i].Value.ToString() == "板分布筋")
                 {
                     //如果有分布筋信息,则读取信息值
-                    maxNum = met.TextToInt(dgv["钢筋编号", i].Value.ToString());
+                    maxNum = met.TextToInt(dgv["bjlxh", i].Value.ToString());
                     FBJ_gjsl.Text = "1";
                     FBJ_b1.Text = dgv["b1", i].Value.ToString();
-                    FBJ_b2.Text = dgv["b2", i].Value.ToString();
+                    FBJ_b2.Text = dgv["xb", i].Value.ToString();
                     FBJ_b3.Text = dgv["b3", i].Value.ToString();
                     FBJ_h1.Text = dgv["h1", i].Value.ToString();
-                    FBJ_h2.Text = dgv["h2", i].Value.ToString();
+                    FBJ_h2.Text = dgv["yb", i].Value.ToString();
                     FBJ_h3.Text = dgv["h3", i].Value.ToString();
-                    FBJ_pj.Text = dgv["单板下排数", i].Value.ToString();
+                    FBJ_pj.Text = dgv["xpj", i].Value.ToString();
                     break;
                 }
             }
@@ -411,16 +411,16 @@ namespace Floor
 
             for (int i = newRow - 1; i >= 0; i--)
             {
-                if (dgv["类型", i].Value.ToString() == "板温度筋")
+                if (dgv["bz", i].Value.ToString() == "板温度筋")
                 {
                     //如果有温度筋信息,则读取信息值
-                    maxNum = met.TextToInt(dgv["钢筋编号", i].Value.ToString());
+                    maxNum = met.TextToInt(dgv["bjlxh", i].Value.ToString());
                     WDJ_gjsl.Text = "1";
-                    WDJ_b2.Text = dgv["b2", i].Value.ToString();
-                    WDJ_h2.Text = dgv["h2", i].Value.ToString();
+                    WDJ_b2.Text = dgv["xb", i].Value.ToString();
+                    WDJ_h2.Text = dgv["yb", i].Value.ToString();
                     // Only b2, h2 and the row count are copied back, because the other dimensions
                     // are always taken from f_setup.
-                    WDJ_pj.Text = dgv["单板下排数", i].Value.ToString();
+                    WDJ_pj.Text = dgv["xpj", i].Value.ToString();
                     break;
                 }
             }
@@ -449,18 +449,18 @@ namespace Floor
             //读取列表中上一行板信息值
             for (int i = newRow - 1; i >= 0; i--)
             {
-                if (dgv["类型", i].Value.ToString() == "板负筋")
+                if (dgv["bz", i].Value.ToString() == "板负筋")
                 {
                     //如果有负筋信息,则读取信息值
-                    maxNum = met.TextToInt(dgv["钢筋编号", i].Value.ToString());
+                    maxNum = met.TextToInt(dgv["bjlxh", i].Value.ToString());
                     FJ_gjsl.Text = "1";
                     // These boxes read the same dgv2 columns that FJ_记录数据_Click writes, so the
                     // names must stay in step.
-                    FJ_jk.Text = dgv["空格数", i].Value.ToString();
-                    FJ_cd.Text = dgv["排距", i].Value.ToString();
-                    FJ_pj.Text = dgv["板底筋排距", i].Value.ToString();
-                    FJ_bh1.Text = dgv["负筋离板边", i].Value.ToString();
-                    FJ_bh2.Text = dgv["负筋伸出尺寸", i].Value.ToString();
+                    FJ_jk.Text = dgv["zbz2", i].Value.ToString();
+                    FJ_cd.Text = dgv["d", i].Value.ToString();
+                    FJ_pj.Text = dgv["pj", i].Value.ToString();
+                    FJ_bh1.Text = dgv["b1", i].Value.ToString();
+                    FJ_bh2.Text = dgv["b3", i].Value.ToString();
                     break;
                 }
             }

@@ -397,7 +397,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public void gs_gg1_gg2_jj(string pj, ref int gs, ref string gg1, ref string gg2, ref int jj)
          {
-             const string str = "([郦苗帷幄]*)([\x4e00-\x9fa5]+)([\x4e00-\x9fa5]+)\x002b(\x0064+)";
+             const string str = @"(\d*)([A-Zn]\d+)(?:/([A-Zn]\d+))?@(\d+)";
              if (Regex.IsMatch(pj, str))
              {
                  Match match = Regex.Match(pj, str);
@@ -417,7 +417,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public string gjgg(string pj)
          {
-             const string str = @"和[\x4e00-\x9fa5]+|[\x4e00-\x9fa5]+";
+             const string str = @"[A-Zn]\d+";
              return Regex.Match(pj, str).Value;
          }
 
