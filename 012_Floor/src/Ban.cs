@@ -255,9 +255,9 @@ namespace Floor
                     for (int j = 0; j < rowCount; j++)
                     {
                         DataRow row = dt.NewRow();
-                        // Length text is "b1*length*b3", and an end is left out when its width is
+                        // Length text is "b1;length;b3" (the detail table's data items), and an end is left out when its width is
                         // not positive.
-                        row[1] = ((b1 > 0 ? (b1 + "*") : "") + dgv["d", i].Value.ToString()) + ((b3 > 0) ? ("*" + b3) : "");
+                        row[1] = ((b1 > 0 ? (b1 + ";") : "") + dgv["d", i].Value.ToString()) + ((b3 > 0) ? (";" + b3) : "");
                         row[3] = dybh;
                         if (j == 0)
                         {
@@ -491,7 +491,7 @@ namespace Floor
                             for (int k = 0; k < rowCount; k++)
                             {
                                 DataRow row = dt.NewRow();
-                                row[1] = (((b1 > 0 ? (b1 + "*") : "") + cd) + ((b3 > 0) ? ("*" + b3) : ""));
+                                row[1] = (((b1 > 0 ? (b1 + ";") : "") + cd) + ((b3 > 0) ? (";" + b3) : ""));
                                 row[3] = dybh;
                                 if (k == 0)
                                 {
@@ -630,7 +630,7 @@ namespace Floor
                     xgs = (int)Math.Round((double)((int.Parse(dgv["yb", i].Value.ToString()) / jj) - (1f - g_setup.gssrsz)));
                     DataRow row = dt.NewRow();
                     row[0] = dgv["bjlxh", i].Value.ToString();
-                    row[1] = ((b1 > 0 ? (b1 + "*") : "") + xcd) + ((b3 > 0) ? ("*" + b3) : "");
+                    row[1] = ((b1 > 0 ? (b1 + ";") : "") + xcd) + ((b3 > 0) ? (";" + b3) : "");
                     row[2] = gg;
                     row[3] = dybh;
                     if (gjsl > 1)
@@ -646,7 +646,7 @@ namespace Floor
                     ycd = met.ceiling((double)((int.Parse(dgv["yb", i].Value.ToString()) + (f_setup.wdjdj * 2)) + f_setup.wdjcdqz), f_setup.wdjcdqz);
                     ygs = (int)Math.Round((double)((int.Parse(dgv["xb", i].Value.ToString()) / jj) - (1f - g_setup.gssrsz)));
                     row = dt.NewRow();
-                    row[1] = ((b1 > 0 ? (b1 + "*") : "") + ycd) + ((b3 > 0) ? ("*" + b3) : "");
+                    row[1] = ((b1 > 0 ? (b1 + ";") : "") + ycd) + ((b3 > 0) ? (";" + b3) : "");
                     row[2] = gg;
                     row[3] = dybh;
                     if (gjsl > 1)
@@ -712,7 +712,7 @@ namespace Floor
                     for (int k = 0; k < rowCount; k++)
                     {
                         DataRow row = dt.NewRow();
-                        row[1] = ((b1 > 0 ? (b1 + "*") : "") + dgv["d", i].Value.ToString()) + ((b3 > 0) ? ("*" + b3) : "");
+                        row[1] = ((b1 > 0 ? (b1 + ";") : "") + dgv["d", i].Value.ToString()) + ((b3 > 0) ? (";" + b3) : "");
                         if (k == 0)
                         {
                             row[0] = dgv["bjlxh", i].Value.ToString();

@@ -702,7 +702,7 @@ namespace Publics
         {
             ArrayList list = new ArrayList();
             BoFang("TISHI--TOP1"); //选择板顶跳筋信息文字！
-            SelectionSet Select = mySelectionSets("Text", "");
+            SelectionSet Select = mySelectionSets("Line,LWPolyline,Text,MText,Dimension", "");
             int n = Select.Count;
             if (n > 0)
             {

@@ -145,10 +145,10 @@ namespace Publics
                             if (System.Text.RegularExpressions.Regex.IsMatch(resut[0], reg))
                             {
                                 System.Text.RegularExpressions.Match m1 = System.Text.RegularExpressions.Regex.Match(resut[0], reg);
-                                // Only the count (v), the grade symbol (g) and the diameter (c)
-                                // are kept; spacing and trailing groups are dropped, with "根"
-                                // inserted between grade and diameter.
-                                resut[0] = m1.Groups["v"].Value + m1.Groups["g"].Value + "根" + m1.Groups["c"].Value;
+                                // The spec is rebuilt from the count (v), the grade symbol (g),
+                                // the diameter (c) and the spacing (f, m), e.g. "C10@150";
+                                // trailing groups are dropped.
+                                resut[0] = m1.Groups["v"].Value + m1.Groups["g"].Value + m1.Groups["c"].Value + m1.Groups["f"].Value + m1.Groups["m"].Value;
                                 // Rotation is in radians, so below 1 means roughly horizontal
                                 // text; such labels go to the plain rebar layer, and rotated ones
                                 // to the side-rebar layer.

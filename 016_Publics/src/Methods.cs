@@ -1382,7 +1382,7 @@ namespace Publics
                 string[] szA = sz.Split(',');
                 for (int i = 0; i < 2; i++)
                 {
-                    if (szA[i].Contains("%"))
+                    if (szA[i].Contains("d"))
                     {
                         hook[i] = (int)(gjzj(pj) * int.Parse(szA[i].Substring(0, szA[i].Length - 1)));
                     }
@@ -1394,7 +1394,7 @@ namespace Publics
             }
             else
             {
-                if (sz.Contains("%"))
+                if (sz.Contains("d"))
                 {
                     hook[0] = (int)(gjzj(pj) * int.Parse(sz.Substring(0, sz.Length - 1)));
                 }

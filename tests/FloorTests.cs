@@ -1,0 +1,210 @@
+using System.Collections;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using DataTables;
+using Floor;
+using Publics;
+using Xunit;
+
+/// <summary>The floor-slab window, opened as the main window's 楼层板 opens it, on drawings given to the CAD stand-in.</summary>
+[Collection("CAD")]
+public class FloorTests : System.IDisposable
+{
+    const string Slab = "AcDbLine|from=0,0|to=0,4400\nAcDbLine|from=200,0|to=200,4400\nAcDbLine|from=3200,0|to=3200,4400\nAcDbLine|from=3400,0|to=3400,4400\n"
+        + "AcDbLine|from=0,0|to=3400,0\nAcDbLine|from=0,200|to=3400,200\nAcDbLine|from=0,4200|to=3400,4200\nAcDbLine|from=0,4400|to=3400,4400\n"
+        + "AcDbText|at=1000,2000|height=200|text=C10(150)\nAcDbText|at=1000,1500|height=200|text=C8(200)";
+    readonly Form main = new Form();
+    readonly DataGridView detail = new DataGridView { Dock = DockStyle.Fill };
+    readonly DetailTable table = new DetailTable();
+    readonly string dir = Path.Combine(Path.GetTempPath(), "rebar-floor", System.Guid.NewGuid().ToString("N"));
+    readonly string dqsz = EssInfo.dqszPath;
+    readonly string project;
+    DataTable sent;
+    ArrayList shaped;
+    FloorForm f;
+
+    public FloorTests()
+    {
+        TableSetup setup = new TableSetup();
+        setup.SetValue(setup);
+        foreach (string w in "6=0.222 8=0.395 10=0.617 12=0.888".Split(' ')) setup.Has_gjzl[w.Split('=')[0]] = w.Split('=')[1];
+        table.t_setup = setup;
+        main.Controls.Add(detail);
+        table.NewTable(detail, 16);
+        table.CurrentDataGridView(detail, 16);
+        main.Show();
+        Acad.NewBoFang();
+        Directory.CreateDirectory(dir);
+        EssInfo.dqszPath = dir + Path.DirectorySeparatorChar;
+        project = Path.Combine(dir, "楼板.ztzbbw");
+        Settings(new FloorSetup());
+    }
+
+    public void Dispose() { if (f != null) f.Dispose(); main.Dispose(); EssInfo.dqszPath = dqsz; }
+
+    /// <summary>The floor settings and an empty named project, as a earlier session left them.</summary>
+    void Settings(FloorSetup s)
+    {
+        s.xm_bw = project;
+        new Methods().BinarySerialize(project, new ArrayList { new DataTable(), new DataTable() });
+        new Methods().BinarySerialize(Path.Combine(dir, "Floor_data.ini"), s);
+    }
+
+    /// <summary>MainForm's 楼层板ToolStripMenuItem_Click.</summary>
+    void Open()
+    {
+        f = new FloorForm(detail);
+        f.onSetDataTable += dt => { sent = dt; table.ToDetailTable(detail, dt, null); };
+        f.onSetArrayList += a => shaped = a;
+        f.g_setup = new GlobalSetup();
+        f.Show();
+    }
+
+    void Click(string button) { ((Button)f.Controls.Find(button, true)[0]).PerformClick(); }
+
+    /// <summary>A grid event as the user's mouse or typing raises it.</summary>
+    static void Raise(DataGridView g, string on, System.EventArgs e)
+    {
+        typeof(DataGridView).GetMethod(on, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(g, new object[] { e });
+    }
+
+    DataGridView Grid(int n) { return (DataGridView)f.Controls.Find("dataGridView" + n, true)[0]; }
+
+    /// <summary>The grid's filled rows, cells joined by '|' (the 删除 column left out).</summary>
+    string[] Rows(int n)
+    {
+        DataGridView g = Grid(n);
+        return Enumerable.Range(0, g.RowCount - 1).Select(i => string.Join("|", Enumerable.Range(0, g.ColumnCount - 1).Select(j => "" + g[j, i].Value))).ToArray();
+    }
+
+    /// <summary>Rows handed to the detail table as "name|data|spec|count".</summary>
+    string[] Sent() { return sent.Rows.Cast<DataRow>().Select(r => r[0] + "|" + r[1] + "|" + r[2] + "|" + r[4]).ToArray(); }
+
+    [Fact]
+    public void Square_slab_picked_from_CAD_goes_to_the_detail_table()
+    {
+        CadDrawing.Open(Slab, "select all", "point 1700,2200");
+        Open();
+        Click("tBoxButton_方形板");
+        Assert.Equal(new[] { "1X|板底筋|1|200|3000|200|200|4000|200|C10@150|C8@200||" }, Rows(1));
+        Assert.Contains(CadDrawing.Entities(), e => e.Contains("text=3250—27C10@150"));
+        // The pick saved the named project.
+        Assert.Single(((DataTable)((ArrayList)new Methods().BinaryDeserialize(project))[0]).Rows);
+        Click("tBoxButton_生成料表");
+        // Anchorage W/2+25 on a 200 support: 125 each end.
+        Assert.Equal(new[] { "1X|3250|C10|27", "|4250|C8|16" }, Sent());
+        Assert.Equal("3250", "" + detail["Number11", 0].Value);
+    }
+
+    const string Top = "AcDbLine|from=3000,0|to=3000,3000\nAcDbLine|from=3200,0|to=3200,3000\nAcDbPolyline|points=2100,1100 2100,1000 4100,1000 4100,1100\n"
+        + "AcDbText|at=2500,1050|height=100|text=C10@150\nAcDbText|at=2500,900|height=100|text=900\nAcDbText|at=3600,900|height=100|text=900";
+
+    [Theory]
+    [InlineData(false, "select all")]
+    [InlineData(true, "point 2100,1000|point 4100,1000|string C10@150")]
+    public void Top_bars_read_or_measured_in_CAD_go_to_the_detail_table(bool measured, string bar)
+    {
+        Settings(new FloorSetup { lqfjcd = measured });
+        CadDrawing.Open(Top, (bar + "|point 3100,0|point 3100,3000|cancel").Split('|'));
+        Open();
+        Click("tBoxButton_板负筋");
+        // 900 each side of a 200 support, to the support's edge; hooks from the 120 slab.
+        Assert.Equal(new[] { "1-4|板负筋|1|3000|2000|C10@150|120|120|" }, Rows(2));
+        Click("tBoxButton_生成料表");
+        Assert.Equal(new[] { "1-4|100;2000;100|C10|21" }, Sent());
+    }
+
+    [Fact]
+    public void Distribution_and_temperature_bars_are_framed_in_CAD_and_listed()
+    {
+        CadDrawing.Open("", "point 0,0", "point 1000,0", "point 4000,0", "point 5000,0", "point 0,0", "point 0,1000", "point 0,3000", "point 0,4000", "cancel",
+            "point 0,0", "point 3000,0", "point 0,0", "point 0,4000", "cancel");
+        Open();
+        Click("tBoxButton_分布筋");
+        Click("tBoxButton_温度筋");
+        Assert.Equal(new[] { "1A|板分布筋|1|1000|3000|1000|1000|2000|1000|C6@200|||", "1FI|板温度筋|1|120|3000|120|120|4000|120|C8@200|||" }, Rows(1));
+        Click("tBoxButton_生成料表");
+        Assert.Equal(4, sent.Rows.Count);
+    }
+
+    [Fact]
+    public void L_slab_counts_the_bars_of_each_bay()
+    {
+        CadDrawing.Open(Slab.Replace("from=3200,0|to=3200,4400", "from=1500,0|to=1500,4400\nAcDbLine|from=1700,0|to=1700,4400\nAcDbLine|from=3200,0|to=3200,4400"), "select all", "point 1700,2200");
+        Open();
+        Click("tBoxButton_L型板");
+        // Six x lines: the y bars are counted in the two bays, 1300 and 1500 wide.
+        Assert.Equal("1X|板底筋|1|200|3000|200|200|4000|200|C10@150|15C8@200||", Rows(1).Single());
+    }
+
+    [Fact]
+    public void Long_bars_are_drawn_in_CAD_with_their_hooks()
+    {
+        CadDrawing.Open(Slab, "entity 9", "point 0,1000", "point 3400,1000", "point 1000,200", "point 1000,4200");
+        Open();
+        Modal.Press("OK");
+        Click("tBoxButton_通长筋");
+        // 15d hooks of a 10 bar, 50 off each support face.
+        Assert.Contains(CadDrawing.Entities(), e => e.Contains("points=50,850 50,1000 3350,1000 3350,850"));
+    }
+
+    [Fact]
+    public void Odd_shaped_slab_lines_and_arcs_are_picked_into_numbered_rows()
+    {
+        CadDrawing.Open("AcDbLine|from=0,0|to=0,3000\nAcDbLine|from=200,0|to=200,3020\nAcDbLine|from=400,0|to=400,3500\nAcDbArc|center=0,0|radius=2000|start=0|end=1.5708\nAcDbText|at=0,0|text=C10(150)",
+            "entity 5", "string 1", "select 1,2,3", "entity 5", "string 5", "select 4");
+        Open();
+        Click("tButton_拾取多线段数据");
+        Click("tButton_拾取弧线数据");
+        // 3000 and 3020 lie within 50 of each other: one row of two bars; 50 off each end.
+        Assert.Equal(new[] { "1-2号|面筋|1|200|2900|2C10@150|150|150|", "3号|面筋|1|200|3400|1C10@150|150|150|", "5号|面筋|1|200|3040|1C10@150|150|150|圆弧" }, Rows(2));
+        Click("tBoxButton_生成料表");
+        Assert.Equal(new[] { "1-2号|150;2900;150|C10|2", "3号|150;3400;150|C10|1", "5号|150;3040;150|C10|1" }, Sent());
+    }
+
+    /// <summary>Answers Mono's file dialog with a file name.</summary>
+    static void FileDialog(string file)
+    {
+        Modal.Reply(box =>
+        {
+            Flat(box).OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && !c.Text.Contains("*")).Text = file;
+            Flat(box).OfType<Button>().First(b => b.Text == "Save" || b.Text == "Open").PerformClick();
+        });
+    }
+
+    static System.Collections.Generic.IEnumerable<Control> Flat(Control c) { return c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(Flat(x))); }
+
+    [Fact]
+    public void Project_new_edit_undo_redo_save_and_open()
+    {
+        Open();
+        System.Threading.Thread.Sleep(500); // the window's first undo state is taken on a thread
+        DataGridView g = Grid(2);
+        g.Rows.Add();
+        Raise(g, "OnCellMouseDown", new DataGridViewCellMouseEventArgs(0, 0, 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)));
+        g[0, 0].Value = "A1";
+        Raise(g, "OnCellEndEdit", new DataGridViewCellEventArgs(0, 0));
+        Assert.Equal("A1||||||||", Rows(2).Single());
+        Click("tButton_undo");
+        Assert.Empty(Rows(2));
+        Click("tButton_rework");
+        Assert.Equal("A1||||||||", Rows(2).Single());
+        Click("tButton_save");
+        Assert.Single(((DataTable)((ArrayList)new Methods().BinaryDeserialize(project))[1]).Rows);
+        // 新建 clears the tables and names the project through the save-as dialog.
+        Modal.Reply(box =>
+        {
+            FileDialog(Path.Combine(dir, "新.ztzbbw"));
+            box.Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick();
+        });
+        Click("tButton_new");
+        Assert.Empty(Rows(2));
+        Assert.Equal(Path.Combine(dir, "新.ztzbbw"), f.Text);
+        FileDialog(project);
+        Click("tButton_open");
+        Assert.Equal("A1||||||||", Rows(2).Single());
+        Assert.Equal(project, f.Text);
+    }
+}
