@@ -276,7 +276,7 @@ namespace Floor
 		{
 			// A typed deduction value not yet in the list is added. The whole list is then copied
 			// back to settings so it persists.
-			if (!this.f_setup.ldkj.Contains(this.comboBox_dbkj.Text)) {
+			if (this.f_setup.ldkj == null || !this.f_setup.ldkj.Contains(this.comboBox_dbkj.Text)) {
 				this.comboBox_dbkj.Items.Add(this.comboBox_dbkj.Text);
 				int count = this.comboBox_dbkj.Items.Count;
 				this.f_setup.ldkj = new string[count];
@@ -737,8 +737,8 @@ namespace Floor
 			// The anchorage name is tested as a substring of each candidate. The number of bend
 			// lengths must match the count that candidate needs.
 			bool flag = ("无锚固".Contains(this.f_setup.zdlx) && this.zwzsj.Count == 0)
-				|| ("".Contains(this.f_setup.zdlx) && this.zwzsj.Count == 1)
-				|| ("".Contains(this.f_setup.zdlx) && this.zwzsj.Count == 2)
+				|| ("90°弯锚,半锚固".Contains(this.f_setup.zdlx) && this.zwzsj.Count == 1)
+				|| ("直弯段,90°弯锚135°无弯折,90°弯锚135° 0d,90°弯锚135° 5d".Contains(this.f_setup.zdlx) && this.zwzsj.Count == 2)
 				|| ("180°弯锚".Contains(this.f_setup.zdlx) && this.zwzsj.Count == 3)
 				|| ("90弯钩锚".Contains(this.f_setup.zdlx) && this.zwzsj.Count == 4);
 			if (flag) {
@@ -751,8 +751,8 @@ namespace Floor
 				return false;
 			}
 			flag = ("无锚固".Contains(this.f_setup.ydlx) && this.ywzsj.Count == 0)
-				|| ("".Contains(this.f_setup.ydlx) && this.ywzsj.Count == 1)
-				|| ("".Contains(this.f_setup.ydlx) && this.ywzsj.Count == 2)
+				|| ("90°弯锚,半锚固".Contains(this.f_setup.ydlx) && this.ywzsj.Count == 1)
+				|| ("直弯段,90°弯锚135°无弯折,90°弯锚135° 0d,90°弯锚135° 5d".Contains(this.f_setup.ydlx) && this.ywzsj.Count == 2)
 				|| ("180°弯锚".Contains(this.f_setup.ydlx) && this.ywzsj.Count == 3)
 				|| ("90弯钩锚".Contains(this.f_setup.ydlx) && this.ywzsj.Count == 4);
 			if (flag) {
@@ -1327,10 +1327,10 @@ namespace Floor
 			// Drawn end position: segments total less bend legs and overlaps, plus allowances.
 			int num = list.Sum() - this.zwzsj.Sum() - this.ywzsj.Sum() - this.jtcd * (list.Count - 1) + this.zdysl + this.ydysl;
             List<double> list0 = new List<double>();
-            // The anchorage text must parse as an integer type number here. 0 means a straight
-            // end.
-            if (int.Parse(this.f_setup.zdlx) > 0) {
-                double[] start = this.Cal_CAD_Left_XY(int.Parse(this.f_setup.zdlx), p0, p1, this.zwzsj, true);
+            // The end type's number is its item index in the combo (images in the same order).
+            // 0 means a straight end.
+            if (this.comboBox_zdlx.SelectedIndex > 0) {
+                double[] start = this.Cal_CAD_Left_XY(this.comboBox_zdlx.SelectedIndex, p0, p1, this.zwzsj, true);
                 list0.AddRange(start);
             }
             else {
@@ -1344,8 +1344,8 @@ namespace Floor
                     list0.Add(list0[list0.Count - 2] + list[i] - this.jtcd);
                 list0.Add(p1);
             }
-            if (int.Parse(this.f_setup.ydlx) > 0) {
-                double[] end = this.Cal_CAD_Left_XY(int.Parse(this.f_setup.ydlx), num, p1, this.ywzsj, false);
+            if (this.comboBox_ydlx.SelectedIndex > 0) {
+                double[] end = this.Cal_CAD_Left_XY(this.comboBox_ydlx.SelectedIndex, num, p1, this.ywzsj, false);
                 list0.AddRange(end);
             }
             else {
@@ -1372,11 +1372,11 @@ namespace Floor
 			list0.CopyTo(pts);
 
 			// The code is 1 followed by the segment count (2 digits), left type (2) and right type
-			// (2). For example, 3 segments with types 2 and 5 give 1030205.
-			// PickReinforcingBarsData reads the digits back at the same offsets.
-			double num2 = 1000000 + list.Count * 10000 + int.Parse(this.f_setup.zdlx) * 100 + int.Parse(this.f_setup.ydlx);  // 钢筋编号
+			// (2), e.g. 3 segments with types 2 and 5 give 1030205, then the 9 digits of
+			// bianhaozhuanghua. PickReinforcingBarsData reads the digits back at the same offsets.
+			double num2 = 1000000 + list.Count * 10000 + this.comboBox_zdlx.SelectedIndex * 100 + this.comboBox_ydlx.SelectedIndex;  // 钢筋编号
 			double bh = this.bianhaozhuanghua(this.f_setup.fdtcj, this.jtcd, this.jtxs);
-			this.cad.DrawPolyLine(pts, zdkj, checkBox_sxbj.Checked ? GlobalSetup.mymulinedx : GlobalSetup.mymiddledx, (double)this.g_setup.hxxk, num2 + bh);
+			this.cad.DrawPolyLine(pts, zdkj, checkBox_sxbj.Checked ? GlobalSetup.mymulinedx : GlobalSetup.mymiddledx, (double)this.g_setup.hxxk, num2 * 1000000000 + bh);
         }
 
 		// 计算端部弯折的各点坐标
@@ -1531,7 +1531,7 @@ namespace Floor
 				if (jointType != "")
 					info[5] = info[5] + "" + jointType + this.jtcd + "@";
 				if (bw != GlobalSetup.bzwz_多排Text)
-					info[5] = info[5] + "" + this.met.bjjj(pj);
+					info[5] = info[5] + "@" + this.met.bjjj(pj);
 				if (jointType == "") {
 					if (startLengths[0] == 0 && (this.comboBox_jtms.Text == "" || this.comboBox_jtms.Text == "")) {
 						middleLengths.Insert(0, 0L);
@@ -1580,17 +1580,17 @@ namespace Floor
 			string length = jtcd.ToString().PadLeft(4, '0');
 			string type;
 			if (jtlx == "l")
-				type = "";
+				type = "1";
 			else if (jtlx == "")
-				type = "";
+				type = "2";
 			else if (jtlx == "b")
-				type = "";
+				type = "3";
 			else if (jtlx == "")
-				type = "";
+				type = "4";
 			else if (jtlx == "")
-				type = "";
+				type = "5";
 			else
-				type = "";
+				type = "0";
 			result = double.Parse(string.Concat(new object[] { "", grade, diameter, length, type }));
 			return result;
 		}
@@ -1599,15 +1599,15 @@ namespace Floor
 		private string jietouzhuanhuan(string bh)
 		{
 			string result = "";
-			if (bh == "")
+			if (bh == "1")
 				result = "l";
-			else if (bh == "")
+			else if (bh == "2")
 				result = "";
-			else if (bh == "")
+			else if (bh == "3")
 				result = "b";
-			else if (bh == "")
+			else if (bh == "4")
 				result = "";
-			else if (bh == "")
+			else if (bh == "5")
 				result = "";
 			return result;
 		}
@@ -1615,7 +1615,7 @@ namespace Floor
 		// 从表格中获取最后一个钢筋编号
 		private string[] huoqubianhao()
 		{
-			string[] result = new string[] { "", "无锚固", "-" };
+			string[] result = new string[] { "", "0", "-" };
 			int row = 0;
 			// Finds the first row with an empty column 2, then walks up to the nearest mark
 			// containing "-".
@@ -1628,11 +1628,11 @@ namespace Floor
 			for (int i = row; i >= 0; i--) {
 				if (this.dgv[0, i].Value != null && this.dgv[0, i].Value.ToString() != "") {
 					if (this.dgv[0, i].Value.ToString().Contains("-")) {
-						Match match = Regex.Match(this.dgv[0, i].Value.ToString(), "");
-						result[0] = match.Groups[""].Value;
-						if (match.Groups[""].Value != "")
-							result[1] = match.Groups[""].Value;
-						result[2] = match.Groups[""].Value + match.Groups[""].Value;
+						Match match = Regex.Match(this.dgv[0, i].Value.ToString(), @"(\D*)(\d*)(-)(.*)");
+						result[0] = match.Groups["1"].Value;
+						if (match.Groups["2"].Value != "")
+							result[1] = match.Groups["2"].Value;
+						result[2] = match.Groups["3"].Value + match.Groups["4"].Value;
 						break;
 					}
 				}
@@ -1646,11 +1646,11 @@ namespace Floor
 			string[] result = new string[] { "", "", "-" };
 			// Marks without "-" return the default parts.
 			if (txt.Contains("-")) {
-				Match match = Regex.Match(txt, "");
-				result[0] = match.Groups[""].Value;
-				if (match.Groups[""].Value != "")
-					result[1] = match.Groups[""].Value;
-				result[2] = match.Groups[""].Value + match.Groups[""].Value;
+				Match match = Regex.Match(txt, @"(\D*)(\d*)(-)(.*)");
+				result[0] = match.Groups["1"].Value;
+				if (match.Groups["2"].Value != "")
+					result[1] = match.Groups["2"].Value;
+				result[2] = match.Groups["3"].Value + match.Groups["4"].Value;
 			}
 			return result;
 		}
@@ -1794,9 +1794,9 @@ namespace Floor
 			this.comboBox_jtqy.FormattingEnabled = true;
 			this.comboBox_jtqy.Items.AddRange(new object[] {
 				"墙体基础",
-				"",
-				"",
-				""});
+				"吊搭1/3",
+				"吊搭1/4",
+				"点柱式1/3"});
 			this.comboBox_jtqy.Location = new Point(65, 10);
 			this.comboBox_jtqy.Name = "comboBox_jtqy";
 			this.comboBox_jtqy.Size = new Size(70, 20);
@@ -1933,7 +1933,7 @@ namespace Floor
 				"两种齐放",
 				"并行二种齐放",
 				"四种齐放",
-				"",
+				"自下而上",
 				"顶底倒换"});
 			this.comboBox_pjxx.Location = new Point(65, 34);
 			this.comboBox_pjxx.Name = "comboBox_pjxx";
@@ -2013,18 +2013,18 @@ namespace Floor
 			this.comboBox_zdlx.ItemHeight = 22;
 			this.comboBox_zdlx.Items.AddRange(new object[] {
 				"无锚固",
-				"",
-				"",
-				"",
-				"",
-				"",
-				"",
-				"",
-				"",
+				"90°弯锚",
+				"90°弯锚",
+				"半锚固",
+				"半锚固",
+				"直弯段",
+				"直弯段",
+				"90°弯锚135°无弯折",
+				"90°弯锚135°无弯折",
 				"180°弯锚",
 				"90弯钩锚",
-				"",
-				""});
+				"90°弯锚135° 0d",
+				"90°弯锚135° 5d"});
 			this.comboBox_zdlx.Location = new Point(42, 104);
 			this.comboBox_zdlx.MaxDropDownItems = 12;
 			this.comboBox_zdlx.Name = "comboBox_zdlx";
@@ -2088,18 +2088,18 @@ namespace Floor
 			this.comboBox_ydlx.ItemHeight = 22;
 			this.comboBox_ydlx.Items.AddRange(new object[] {
 				"无锚固",
-				"",
-				"",
-				"",
-				"",
-				"",
-				"",
-				"",
-				"",
+				"90°弯锚",
+				"90°弯锚",
+				"半锚固",
+				"半锚固",
+				"直弯段",
+				"直弯段",
+				"90°弯锚135°无弯折",
+				"90°弯锚135°无弯折",
 				"180°弯锚",
 				"90弯钩锚",
-				"",
-				""});
+				"90°弯锚135° 0d",
+				"90°弯锚135° 5d"});
 			this.comboBox_ydlx.Location = new Point(178, 104);
 			this.comboBox_ydlx.MaxDropDownItems = 12;
 			this.comboBox_ydlx.Name = "comboBox_ydlx";

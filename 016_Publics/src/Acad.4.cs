@@ -526,7 +526,7 @@ namespace Publics
             {
                 c_PLine = SSet[i];
                 //钢筋直径
-                string dj = c_PLine.Thickness.ToString("0.0");
+                string dj = ((long)c_PLine.Thickness).ToString("0.0");
                 //端点坐标
                 double[] zb = c_PLine.Coordinates;
                 //设置钢筋颜色

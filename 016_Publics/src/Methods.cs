@@ -417,7 +417,7 @@ namespace Publics
          [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
          public string gjgg(string pj)
          {
-             const string str = @"和[\x4e00-\x9fa5]+|[\x4e00-\x9fa5]+";
+             const string str = @"[A-Zn]+\d+";
              return Regex.Match(pj, str).Value;
          }
 
@@ -454,7 +454,7 @@ namespace Publics
          public int gjgs(string pj)
          {
              int result = 0;
-             Regex reg = new Regex(@"\d+[\x4e00-\x9fa5]+");
+             Regex reg = new Regex(@"\d+(?=[A-Zn])");
              for (Match m = reg.Match(pj); m.Success; m = m.NextMatch())
              {
                  result += int.Parse(m.Groups[0].Value);
