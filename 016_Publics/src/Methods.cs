@@ -454,7 +454,7 @@ namespace Publics
          public int gjgs(string pj)
          {
              int result = 0;
-             Regex reg = new Regex(@"\d+[\x4e00-\x9fa5]+");
+             Regex reg = new Regex(@"\d+(?=[A-Zn])");
              for (Match m = reg.Match(pj); m.Success; m = m.NextMatch())
              {
                  result += int.Parse(m.Groups[0].Value);
