@@ -207,4 +207,106 @@ public class FloorTests : System.IDisposable
         Assert.Equal("A1||||||||", Rows(2).Single());
         Assert.Equal(project, f.Text);
     }
+
+    static void Fill(Form box, string boxes)
+    {
+        foreach (string kv in boxes.Split(' ')) box.Controls.Find(kv.Split('=')[0], true)[0].Text = kv.Split('=')[1];
+    }
+
+    [Fact]
+    public void Typed_slab_and_top_bars_are_recorded_with_the_next_number()
+    {
+        Open();
+        Modal.Reply(box =>
+        {
+            Fill(box, "BJ_gjsl=2 BJ_b1=200 BJ_b2=3000 BJ_b3=200 BJ_h1=200 BJ_h2=4000 BJ_h3=200 BJ_xpj=C10@150 BJ_ypj=C8@200");
+            ((Button)box.Controls.Find("BJ_记录数据", true)[0]).PerformClick();
+            TabControl tabs = (TabControl)box.Controls.Find("tabControl2", true)[0];
+            tabs.SelectedTab = (TabPage)box.Controls.Find("板负筋", true)[0];
+            Fill(box, "FJ_gjsl=1 FJ_bh1=120 FJ_bh2=120 FJ_jk=3000 FJ_cd=2000 FJ_pj=C10@150");
+            ((Button)box.Controls.Find("FJ_记录数据", true)[0]).PerformClick();
+            // The next numbers are proposed.
+            Assert.Equal("2-4", box.Controls.Find("FJ_bh", true)[0].Text);
+            box.Close();
+        });
+        Click("tBoxButton_输入数据");
+        Assert.Equal(new[] { "1-1|板底筋|2|200|3000|200|200|4000|200|C10@150|C8@200||" }, Rows(1));
+        Assert.Equal(new[] { "1-4|板负筋|1|3000|2000|C10@150|120|120|" }, Rows(2));
+        Click("tBoxButton_生成料表");
+        Assert.Equal(new[] { "1-1|3250|C10|27*2", "|4250|C8|16*2", "1-4|100;2000;100|C10|21" }, Sent());
+    }
+
+    /// <summary>Types slab rows into the bar grid, as the user fills it by hand.</summary>
+    void Type(int rows)
+    {
+        DataGridView g = Grid(1);
+        for (int i = 0; i < rows; i++)
+        {
+            g.Rows.Add();
+            string[] cells = ("B" + i + "|板底筋|1|200|3000|200|200|4000|200|C10@150|C8@200||").Split('|');
+            for (int j = 0; j < cells.Length; j++) g[j, i].Value = cells[j];
+            g[13, i].Value = "False";
+        }
+    }
+
+    [Fact]
+    public void Rows_marked_for_deletion_stay_out_of_the_detail_table()
+    {
+        Open();
+        Type(2);
+        Grid(1)[13, 0].Value = "是";
+        Click("tBoxButton_生成料表");
+        Assert.Equal(new[] { "B1|3250|C10|27", "|4250|C8|16" }, Sent());
+    }
+
+    [Fact]
+    public void Trial_edition_sends_no_more_than_fifteen_grid_rows()
+    {
+        Open();
+        Type(16);
+        // No dongle: the trial edition stops here.
+        Modal.Press("OK");
+        Click("tBoxButton_生成料表");
+        Assert.Null(sent);
+    }
+
+    [Fact]
+    public void Settings_open_over_the_floor_settings_and_pick_a_slope_ratio_from_CAD()
+    {
+        Open();
+        Modal.Reply(box =>
+        {
+            PropertyGrid grid = (PropertyGrid)box.Controls.Find("propertyGrid1", true)[0];
+            Assert.Equal("W/2+25", ((FloorSetup)grid.SelectedObject).srzzcd);
+            Modal.Press("OK"); // no settings saved before
+            box.Close();
+        });
+        Click("tButton_setup");
+        Assert.True(File.Exists(EssInfo.dqszPath + "FloorSetup.set"));
+        // Levels 4.500 and 1.500 read 4000 apart: a slope of 3000 over 4000.
+        CadDrawing.Open("AcDbText|at=0,0|text=4.500\nAcDbText|at=4000,0|text=1.500", "point 0,0", "entity 1", "point 4000,0", "entity 2");
+        Assert.Equal(1.25f, new Wb_工程名.PickupText().EditValue(null, null, 1f));
+    }
+
+    [Fact]
+    public void Grid_menu_copies_pastes_and_clears_a_column()
+    {
+        Open();
+        Type(2);
+        DataGridView g = Grid(1);
+        ContextMenuStrip menu = (ContextMenuStrip)typeof(FloorForm).GetField("contextMenuStrip1", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(f);
+        System.Action<int, string> item = (col, text) =>
+        {
+            g.CurrentCell = g[col, 0];
+            Raise(g, "OnCellMouseDown", new DataGridViewCellMouseEventArgs(col, 0, 5, 5, new MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)));
+            typeof(ToolStrip).GetMethod("OnItemClicked", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .Invoke(menu, new object[] { new ToolStripItemClickedEventArgs(menu.Items.Cast<ToolStripItem>().First(x => x.Text == text)) });
+            menu.Close();
+        };
+        item(4, "复制列");
+        item(7, "粘贴列");
+        Assert.Equal("B0|板底筋|1|200|3000|200|200|3000|200|C10@150|C8@200||", Rows(1)[0]);
+        item(0, "删除列");
+        Assert.Equal(new[] { "", "" }, Rows(1).Select(r => r.Split('|')[0]));
+    }
 }

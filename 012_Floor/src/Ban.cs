@@ -268,8 +268,8 @@ namespace Floor
                             if (gjsl > 1)
                             {
                                 // When there are several identical members, the count is written
-                                // as "perMember+memberCount" instead of being multiplied.
-                                row[4] = gs1 + "+" + gjsl;
+                                // as "perMember*memberCount", the detail table's count formula.
+                                row[4] = gs1 + "*" + gjsl;
                             }
                             else
                             {
@@ -281,7 +281,7 @@ namespace Floor
                             row[2] = gg2;
                             if (gjsl > 1)
                             {
-                                row[4] = gs2 + "+" + gjsl;
+                                row[4] = gs2 + "*" + gjsl;
                             }
                             else
                             {
@@ -370,7 +370,7 @@ namespace Floor
                                         row[2] = gg1;
                                         if (gjsl > 1)
                                         {
-                                            row[4] = gs1 + "+" + gjsl;
+                                            row[4] = gs1 + "*" + gjsl;
                                         }
                                         else
                                         {
@@ -382,7 +382,7 @@ namespace Floor
                                         row[2] = gg2;
                                         if (gjsl > 1)
                                         {
-                                            row[4] = gs2 + "+" + gjsl;
+                                            row[4] = gs2 + "*" + gjsl;
                                         }
                                         else
                                         {
@@ -409,7 +409,7 @@ namespace Floor
                                     row[3] = dybh;
                                     if (gjsl > 1)
                                     {
-                                        row[4] = gs1 + "+" + gjsl;
+                                        row[4] = gs1 + "*" + gjsl;
                                     }
                                     else
                                     {
@@ -426,7 +426,7 @@ namespace Floor
                                     row[3] = dybh;
                                     if (gjsl > 1)
                                     {
-                                        row[4] = gs2 + "+" + gjsl;
+                                        row[4] = gs2 + "*" + gjsl;
                                     }
                                     else
                                     {
@@ -502,7 +502,7 @@ namespace Floor
                                     row[2] = gg1;
                                     if (gjsl > 1)
                                     {
-                                        row[4] = gs1 + "+" + gjsl;
+                                        row[4] = gs1 + "*" + gjsl;
                                     }
                                     else
                                     {
@@ -514,7 +514,7 @@ namespace Floor
                                     row[2] = gg2;
                                     if (gjsl > 1)
                                     {
-                                        row[4] = gs2 + "+" + gjsl;
+                                        row[4] = gs2 + "*" + gjsl;
                                     }
                                     else
                                     {
@@ -590,7 +590,7 @@ namespace Floor
                             row[3] = dybh;
                             if (gjsl > 1)
                             {
-                                row[4] = (gs1 + gs2) + "+" + gjsl;
+                                row[4] = (gs1 + gs2) + "*" + gjsl;
                             }
                             else
                             {
@@ -635,7 +635,7 @@ namespace Floor
                     row[3] = dybh;
                     if (gjsl > 1)
                     {
-                        row[4] = xgs + "+" + gjsl;
+                        row[4] = xgs + "*" + gjsl;
                     }
                     else
                     {
@@ -651,7 +651,7 @@ namespace Floor
                     row[3] = dybh;
                     if (gjsl > 1)
                     {
-                        row[4] = ygs + "+" + gjsl;
+                        row[4] = ygs + "*" + gjsl;
                     }
                     else
                     {
@@ -719,7 +719,7 @@ namespace Floor
                             row[2] = gg1;
                             if (gjsl > 1)
                             {
-                                row[4] = gs1 + "+" + gjsl;
+                                row[4] = gs1 + "*" + gjsl;
                             }
                             else
                             {
@@ -731,7 +731,7 @@ namespace Floor
                             row[2] = gg2;
                             if (gjsl > 1)
                             {
-                                row[4] = gs2 + "+" + gjsl;
+                                row[4] = gs2 + "*" + gjsl;
                             }
                             else
                             {
@@ -902,7 +902,7 @@ namespace Floor
                             cells[3] = gg1;
                             if (gjsl > 1)
                             {
-                                cells[4] = gs1 + "+" + gjsl;
+                                cells[4] = gs1 + "*" + gjsl;
                             }
                             else
                             {
@@ -914,7 +914,7 @@ namespace Floor
                             cells[3] = gg2;
                             if (gjsl > 1)
                             {
-                                cells[4] = gs2 + "+" + gjsl;
+                                cells[4] = gs2 + "*" + gjsl;
                             }
                             else
                             {
