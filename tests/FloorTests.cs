@@ -154,8 +154,11 @@ public class FloorTests : System.IDisposable
     public void Odd_shaped_slab_lines_and_arcs_are_picked_into_numbered_rows()
     {
         CadDrawing.Open("AcDbLine|from=0,0|to=0,3000\nAcDbLine|from=200,0|to=200,3020\nAcDbLine|from=400,0|to=400,3500\nAcDbArc|center=0,0|radius=2000|start=0|end=1.5708\nAcDbText|at=0,0|text=C10(150)",
-            "entity 5", "string 1", "select 1,2,3", "entity 5", "string 5", "select 4");
+            "entity 5", "point 0,0", "point 0,1500", "point 100,0", "point 2000,0", "entity 5", "string 1", "select 1,2,3", "entity 5", "string 5", "select 4");
         Open();
+        // 异形板布筋: bars at 150 across a 1500 support, drawn from 100 to 2000.
+        Click("tButton_异形板布筋");
+        Assert.Equal(11, CadDrawing.Entities().Count(e => e.Contains("layer=横向钢筋") && e.Contains("from=100,") && e.Contains("to=2000,")));
         Click("tButton_拾取多线段数据");
         Click("tButton_拾取弧线数据");
         // 3000 and 3020 lie within 50 of each other: one row of two bars; 50 off each end.
@@ -271,7 +274,7 @@ public class FloorTests : System.IDisposable
     }
 
     [Fact]
-    public void Settings_open_over_the_floor_settings_and_pick_a_slope_ratio_from_CAD()
+    public void Settings_and_help_open_and_the_slope_ratio_is_picked_from_CAD()
     {
         Open();
         Modal.Reply(box =>
@@ -283,6 +286,8 @@ public class FloorTests : System.IDisposable
         });
         Click("tButton_setup");
         Assert.True(File.Exists(EssInfo.dqszPath + "FloorSetup.set"));
+        Click("tBoxButton_help");
+        Assert.Single(Application.OpenForms.OfType<Wb_bangzhu.Form_help>()).Close();
         // Levels 4.500 and 1.500 read 4000 apart: a slope of 3000 over 4000.
         CadDrawing.Open("AcDbText|at=0,0|text=4.500\nAcDbText|at=4000,0|text=1.500", "point 0,0", "entity 1", "point 4000,0", "entity 2");
         Assert.Equal(1.25f, new Wb_工程名.PickupText().EditValue(null, null, 1f));
