@@ -288,6 +288,9 @@ public class FloorTests : System.IDisposable
         Assert.True(File.Exists(EssInfo.dqszPath + "FloorSetup.set"));
         Click("tBoxButton_help");
         Assert.Single(Application.OpenForms.OfType<Wb_bangzhu.Form_help>()).Close();
+        // The anchorage, start and support-length settings are edited in a text box.
+        Modal.Press("确定", "30,29,35,42");
+        Assert.Equal("30,29,35,42", new 工程数据管理.PropertyEditor().EditValue(null, null, "29,28,34,41"));
         // Levels 4.500 and 1.500 read 4000 apart: a slope of 3000 over 4000.
         CadDrawing.Open("AcDbText|at=0,0|text=4.500\nAcDbText|at=4000,0|text=1.500", "point 0,0", "entity 1", "point 4000,0", "entity 2");
         Assert.Equal(1.25f, new Wb_工程名.PickupText().EditValue(null, null, 1f));
