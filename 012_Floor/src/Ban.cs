@@ -205,7 +205,7 @@ namespace Floor
 
 
        /// <summary>
-       /// ZGF rows: the bar length is the grid's "d" value, and the bar count is summed over every
+       /// 板负筋 rows: the bar length is the grid's "d" value, and the bar count is summed over every
        /// "+"-separated span in zbz2.
        /// </summary>
        [MethodImpl(MethodImplOptions.NoInlining)]
@@ -298,7 +298,7 @@ namespace Floor
 
 
        /// <summary>
-       /// BDJ rows: up to two bar directions per member. Length is the two anchorages plus the
+       /// 板底筋 rows: up to two bar directions per member. Length is the two anchorages plus the
        /// clear span. In the columns array, index j is the direction (0 = x, 1 = y): columns[2 + j]
        /// is the span the bar runs along, columns[3 - j] is the span the bars are spread across,
        /// and columns[4 + j] is the spacing-note prefix.
@@ -533,7 +533,7 @@ namespace Floor
 
 
        /// <summary>
-       /// FBJ rows: one spec (xpj) for both directions. A column value of "F" turns that direction
+       /// 板分布筋 rows: one spec (xpj) for both directions. A column value of "F" turns that direction
        /// or side off. The fbjwg flag only changes the shape code.
        /// </summary>
        [MethodImpl(MethodImplOptions.NoInlining)]
@@ -607,7 +607,7 @@ namespace Floor
 
 
        /// <summary>
-       /// WDJ rows: always two rows, x then y, with a spec taken from xpj.
+       /// 板温度筋 rows: always two rows, x then y, with a spec taken from xpj.
        /// </summary>
        [MethodImpl(MethodImplOptions.NoInlining)]
         public DataTable WDJ_ToDetaiTable(DataGridView dgv, DataTable dt)
