@@ -52,9 +52,9 @@ namespace Pillar
             {
                 // df holds the same value tested on the next line.
                 string df = dt.Rows[r][dt.Columns.Count - 1].ToString();
-                // Only leaf rows (last column "子项") with a positive quantity get details; group
-                // rows and zero or unparsable counts are skipped.
-                if (dt.Rows[r][dt.Columns.Count - 1].ToString() == "子项" && me.TextToInt(dt.Rows[r]["数量"].ToString()) > 0)//三阶树
+                // Only ticked rows (last column "1") with a positive quantity get details;
+                // unticked rows and zero or unparsable counts are skipped.
+                if (df == "1" && me.TextToInt(dt.Rows[r]["数量"].ToString()) > 0)//三阶树
                 {
                     int i = r;
                     // dt2 row count before any detail is added for this column; the label below
@@ -134,7 +134,7 @@ namespace Pillar
                                     zhujin.chajin_zhujin(ref dt2, "角筋根数");
 
                                 if (zhu.jm != "")
-                                    gujin.gujinjisuan(ref dt2, "框架柱", zhu.gj1);
+                                    gujin.gujinjisuan(ref dt2, "梁上箍筋", zhu.gj1);
                             }
                             else
                             {
@@ -280,7 +280,7 @@ namespace Pillar
         public void SetValue(DataRow dataRow)
         {
             gjfl = dataRow["构件分类"].ToString();//构件分类
-            bianhao = dataRow["标识"].ToString();
+            bianhao = dataRow["类型"].ToString();
             wz = dataRow["名称"].ToString();
             if (dataRow["数量"].ToString() != "")
                 sl = int.Parse(dataRow["数量"].ToString());
@@ -295,8 +295,8 @@ namespace Pillar
             lianggao = int.Parse(dataRow["收头"].ToString());
             jm = dataRow["模式"].ToString();
             jiaojin = dataRow["角筋"].ToString();
-            Bce = dataRow["箍筋(main)"].ToString();
-            Hce = dataRow["箍筋(counter)"].ToString();
+            Bce = dataRow["bxmq"].ToString();
+            Hce = dataRow["hxmq"].ToString();
             gjlx = dataRow["组合信息"].ToString();
             gj1 = dataRow["箍筋"].ToString();
             // When the second stirrup spec is empty, it takes the first one, so gj2 is empty only
@@ -306,7 +306,7 @@ namespace Pillar
             else
                 gj2 = gj1;
             gj3 = dataRow["额外箍筋"].ToString();
-            azzj = dataRow["角筋(main)"].ToString();
+            azzj = dataRow["azuj"].ToString();
             azsj = dataRow["暗柱筋"].ToString();
 
             gdg = dataRow["上端伸出长度"].ToString();
@@ -327,18 +327,18 @@ namespace Pillar
                 djjg = int.Parse(dataRow["弯钩长度(src)"].ToString());
             else
                 djjg = 0;
-            bczc = dataRow["其他箍筋数量"].ToString();
-            sczc = dataRow["其他箍筋数量(counter)"].ToString();
-            zdmw = dataRow["指定筋名称"].ToString();
-            zdcj = dataRow["指定筋插接"].ToString();
-            bcjt = dataRow["体积箍率方式"].ToString();
-            scjt = dataRow["梯柱体积箍筋"].ToString();
-            tzhzj = dataRow["梯柱下体积箍筋"].ToString();
+            bczc = dataRow["bczc"].ToString();
+            sczc = dataRow["sczc"].ToString();
+            zdmw = dataRow["ZJZDMC"].ToString();
+            zdcj = dataRow["ZJCJCJ"].ToString();
+            bcjt = dataRow["GYD_ZJJTBL"].ToString();
+            scjt = dataRow["GYD_ZJJTBH"].ToString();
+            tzhzj = dataRow["ZJGZC"].ToString();
             if (dataRow["弯钩量"].ToString() != "")
                 jjcd = int.Parse(dataRow["弯钩量"].ToString());
             else
                 jjcd = 0;
-            mgcs = dataRow["额外设置"].ToString();
+            mgcs = dataRow["保护层"].ToString();
         }
     }
 
@@ -348,6 +348,9 @@ namespace Pillar
     [Serializable]
     public class PillarSetup
     {
+        /// <summary>设置文件名（在当前设置目录 EssInfo.dqszPath 下）</summary>
+        public static string FileName = "PillarSetup.set";
+
         #region 构件组参数
         public string xm_bw;
         public int kzdj;
@@ -423,7 +426,7 @@ namespace Pillar
             azbhc = 20;
             lgbhc = 10;
             jtxs = "0.5";
-            bjmcj = "500";
+            bjmcj = "1/6";
             xzdjcd = "0";
             szjbd = "<=500#0";
 

@@ -322,7 +322,7 @@ namespace Pillar
             string zzh;
             // Standard order is assumed when the first two rows have the same pier number in the
             // n.n.n form.
-            if (dgv[0, 0].Value != null && dgv[0, 1].Value != null && dgv[4, 0].Value != null && dgv[4, 1].Value != null)
+            if (dgv.RowCount > 2 && dgv[0, 0].Value != null && dgv[0, 1].Value != null && dgv[4, 0].Value != null && dgv[4, 1].Value != null)
             {
                 mc = Regex.Match(dgv[0, 0].Value.ToString(), @"\d+\.\d+\.\d+");
                 qshzh = mc.Value;

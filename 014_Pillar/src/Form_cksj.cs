@@ -182,7 +182,7 @@ namespace Pillar
             // Reads the main table's current row; the cells read below with a direct ToString must
             // be filled, or this throws.
             dqhs = dgv.CurrentRow.Index;
-            if (dgv["Bh", dqhs].Value == null || dgv["Bh", dqhs].Value.ToString() == "") return;
+            if (dgv["类型", dqhs].Value == null || dgv["类型", dqhs].Value.ToString() == "") return;
             if (dgv["jtlx", dqhs].Value == null || dgv["jtlx", dqhs].Value.ToString() == "")
             {
                 MessageBox.Show("桩截面通长钢筋为空！", "错误提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
@@ -194,13 +194,13 @@ namespace Pillar
                 MessageBox.Show("0桩主筋直径！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
                 return;
             }
-            int zjmd = int.Parse(dgv["zjmd", dqhs].Value.ToString());
-            jiaojin = dgv["jiaojin", dqhs].Value.ToString();
+            int zjmd = int.Parse(dgv["标高差", dqhs].Value.ToString());
+            jiaojin = dgv["角筋", dqhs].Value.ToString();
             Bce = dgv["bxmq", dqhs].Value.ToString();
             Hce = dgv["hxmq", dqhs].Value.ToString();
             azzj = dgv["azuj", dqhs].Value.ToString();
-            int bccm = int.Parse(dgv["bcc", dqhs].Value.ToString());
-            int hccm = int.Parse(dgv["hcc", dqhs].Value.ToString());
+            int bccm = int.Parse(dgv["底部节点设置", dqhs].Value.ToString());
+            int hccm = int.Parse(dgv["顶部节点设置", dqhs].Value.ToString());
             if (dgv["bczc", dqhs].Value != null) bczc = dgv["bczc", dqhs].Value.ToString();
             else bczc = "";
             if (dgv["sczc", dqhs].Value != null) sczc = dgv["sczc", dqhs].Value.ToString();
@@ -216,7 +216,7 @@ namespace Pillar
                            //广联达软件数据
             if (dgv["ZJGZC", dqhs].Value != null) tzhzj = dgv["ZJGZC", dqhs].Value.ToString();
             else tzhzj = "";
-            string djz = dgv["djz", dqhs].Value.ToString();
+            string djz = dgv["保护层", dqhs].Value.ToString();
             kz_huoquzhujinshuju();
             // Clearing only when more than one row exists leaves an empty grid untouched; the new
             // rows are added after any that remain.
@@ -389,7 +389,7 @@ namespace Pillar
                     dataGridView1["T_Hgs", i].Value = zjmd + jtcd + (hbz[i] - bbz[i]);
                 }
             }
-            label1.Text = "基础" + (dqhs + 1) + ":" + dgv["Bh", dqhs].Value.ToString();
+            label1.Text = "基础" + (dqhs + 1) + ":" + dgv["类型", dqhs].Value.ToString();
         }
 
 

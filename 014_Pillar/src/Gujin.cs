@@ -65,7 +65,7 @@ namespace Pillar
             else
             {
                 string n1 = ""; string n2 = "";
-                string si = @"(.*)\s*x\s*(.*)";
+                string si = @"(.*)\s*[x×]\s*(.*)";
                 Match ms = Regex.Match(zhu.jm, si);
                 n1 = ms.Groups[1].Value;
                 n2 = ms.Groups[2].Value;
@@ -230,9 +230,9 @@ namespace Pillar
                 gujinlagou_cc_dybh("腰筋");
                 gg = met.gjgg(pj);
                 cc = gs.ToString();
-                // A count of "gs;sl" means gs per column times sl identical columns.
-                if (zhu.sl > 1) cc = gs + ";" + zhu.sl;
-                ToDataTable(dt, gj_cc1 + "," + gj_cc2, gg, dybh.ToString(), cc, bz);
+                // A count of "gs*sl" means gs per column times sl identical columns.
+                if (zhu.sl > 1) cc = gs + "*" + zhu.sl;
+                ToDataTable(dt, gj_cc1 + ";" + gj_cc2, gg, dybh.ToString(), cc, bz);
                 // The second pass switches pj to gj2, so the inner hoops and ties below use the
                 // inner bar specification and its own count.
                 if (gjm == "") { gs = gudinggu_sl("下内箍"); pj = zhu.gj2; }
@@ -253,15 +253,15 @@ namespace Pillar
                         // Integer division gives one inner hoop per pair of inner bars. bc_zs=6
                         // gives 6/2-1 = 2 per level, times gs levels.
                         cc = (gs * (bc_zs / 2 - 1)).ToString();
-                        if (zhu.sl > 1) cc = cc + ";" + zhu.sl;
-                        ToDataTable(dt, gj_cc1 + "," + gj_cc2, gg, dybh.ToString(), cc, bz);
+                        if (zhu.sl > 1) cc = cc + "*" + zhu.sl;
+                        ToDataTable(dt, gj_cc1 + ";" + gj_cc2, gg, dybh.ToString(), cc, bz);
                     }
                     //下拉筋
                     if (bc_zs > 2 && bc_zs % 2 > 0)
                     {
                         gujinlagou_cc_dybh("下拉筋");
                         cc = gs.ToString();
-                        if (zhu.sl > 1) cc = cc + ";" + zhu.sl;
+                        if (zhu.sl > 1) cc = cc + "*" + zhu.sl;
                         ToDataTable(dt, lg_cc.ToString(), gg, dybh.ToString(), cc, "");
                     }
                     //上内腰筋
@@ -275,14 +275,14 @@ namespace Pillar
                         }
                         else if (gjm == "吊筋") bz = "吊筋";
                         cc = (gs * (hc_zs / 2 - 1)).ToString();
-                        if (zhu.sl > 1) cc = cc + ";" + zhu.sl;
-                        ToDataTable(dt, gj_cc1 + "," + gj_cc2, gg, dybh.ToString(), cc, bz);
+                        if (zhu.sl > 1) cc = cc + "*" + zhu.sl;
+                        ToDataTable(dt, gj_cc1 + ";" + gj_cc2, gg, dybh.ToString(), cc, bz);
                     }
                     if (hc_zs > 2 && hc_zs % 2 > 0)
                     {
                         gujinlagou_cc_dybh("上拉筋");
                         cc = gs.ToString();
-                        if (zhu.sl > 1) cc = cc + ";" + zhu.sl;
+                        if (zhu.sl > 1) cc = cc + "*" + zhu.sl;
                         ToDataTable(dt, lg_cc.ToString(), gg, dybh.ToString(), cc, "");
                     }
                 }
@@ -366,7 +366,7 @@ namespace Pillar
                         dr1[5] = bz;
                     }
                 }
-                if (zhu.sl > 1) dr1[4] = gs + ";" + zhu.sl;
+                if (zhu.sl > 1) dr1[4] = gs + "*" + zhu.sl;
                 else dr1[4] = gs;
                 dt.Rows.Add(dr1);
                 j++;
@@ -381,7 +381,7 @@ namespace Pillar
             dr[2] = met.gjgg(zhu.gj1);
             dr[3] = 4205;
             gs = gudinggu_sl("下腰筋");
-            if (zhu.sl > 1) dr[4] = gs + ";" + zhu.sl;
+            if (zhu.sl > 1) dr[4] = gs + "*" + zhu.sl;
             else dr[4] = gs;
             dt.Rows.Add(dr);
             dr = dt.NewRow();
@@ -391,7 +391,7 @@ namespace Pillar
             dr[3] = 4221;
             // Two pieces are needed for each fixed hoop.
             gs = gudinggu_sl("下内箍") * 2;
-            if (zhu.sl > 1) dr[4] = gs + ";" + zhu.sl;
+            if (zhu.sl > 1) dr[4] = gs + "*" + zhu.sl;
             else dr[4] = gs;
             dt.Rows.Add(dr);
         }
@@ -432,7 +432,7 @@ namespace Pillar
                 else
                 {
                     cc = (bc_cc - p_setup.kzbhc * 2) + "," + met.ceiling(met.mgcd(zhu.gj1, p_setup.mgcs,200) * p_setup.djxs, 5) + "/2";
-                    ToDataTable(dt, cc, gg, "2\\20", zhu.sl > 1 ? gs + ";" + zhu.sl : gs.ToString(), b1);
+                    ToDataTable(dt, cc, gg, "2\\20", zhu.sl > 1 ? gs + "*" + zhu.sl : gs.ToString(), b1);
                 }
                 if (gjm == "梁上箍筋") { loucenggujin_gs_bz(zhu.gj2, ref gs, ref bz); pj = zhu.gj2; }
                 if (gs > 0)
@@ -449,16 +449,16 @@ namespace Pillar
                         }
                         else if (gjm == "吊筋") bz = "吊筋";
                         cc = (gs * (bc_zs / 2 - 1)).ToString();
-                        if (zhu.sl > 1) cc = cc + ";" + zhu.sl;
+                        if (zhu.sl > 1) cc = cc + "*" + zhu.sl;
                         // The prefix "缺" is added to every inner hoop remark in this layout.
-                        ToDataTable(dt, gj_cc1 + "," + gj_cc2, gg, dybh.ToString(), cc, "缺" + bz);
+                        ToDataTable(dt, gj_cc1 + ";" + gj_cc2, gg, dybh.ToString(), cc, "缺" + bz);
                     }
                     //下拉筋
                     if (bc_zs > 2 && bc_zs % 2 > 0)
                     {
                         gujinlagou_cc_dybh("下拉筋");
                         cc = gs.ToString();
-                        if (zhu.sl > 1) cc = cc + ";" + zhu.sl;
+                        if (zhu.sl > 1) cc = cc + "*" + zhu.sl;
                         ToDataTable(dt, lg_cc.ToString(), gg, dybh.ToString(), cc, "");
                     }
                     //上内腰筋
@@ -472,14 +472,14 @@ namespace Pillar
                         }
                         else if (gjm == "吊筋") bz = "吊筋";
                         cc = (gs * (hc_zs / 2 - 1)).ToString();
-                        if (zhu.sl > 1) cc = cc + ";" + zhu.sl;
-                        ToDataTable(dt, gj_cc1 + "," + gj_cc2, gg, dybh.ToString(), cc, "缺" + bz);
+                        if (zhu.sl > 1) cc = cc + "*" + zhu.sl;
+                        ToDataTable(dt, gj_cc1 + ";" + gj_cc2, gg, dybh.ToString(), cc, "缺" + bz);
                     }
                     if (hc_zs > 2 && hc_zs % 2 > 0)
                     {
                         gujinlagou_cc_dybh("上拉筋");
                         cc = gs.ToString();
-                        if (zhu.sl > 1) cc = cc + ";" + zhu.sl;
+                        if (zhu.sl > 1) cc = cc + "*" + zhu.sl;
                         ToDataTable(dt, lg_cc.ToString(), gg, dybh.ToString(), cc, "");
                     }
                 }

@@ -429,7 +429,7 @@ namespace Pillar
         {
             string name = p_setup.xm_bw.Substring(p_setup.xm_bw.LastIndexOf(@"\") + 1);
             string path = p_setup.xm_bw.Substring(0, p_setup.xm_bw.LastIndexOf(@"\") + 1);
-            string str = met.Saveas(path, "墙柱工程文件|*.PILLM", "Data", name.Substring(0, name.Length - 4));
+            string str = met.Saveas(path, "墙柱工程文件|*.PILLM", "Data", name.Substring(0, name.Length - 6));
             if (str.Contains("男"))
             {
                 MessageBox.Show("输入出现错误！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);

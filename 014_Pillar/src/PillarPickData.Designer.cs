@@ -743,47 +743,47 @@ namespace Pillar
             bool flag = false;
             for (int i = num; i < this.dgv.RowCount - 1; i++)
             {
-                string text = ((string)this.dgv["textColumn1", i].Value) ?? "";
+                string text = ((string)this.dgv["类型", i].Value) ?? "";
                 if (this.checkBox_dybh.Checked && text.IndexOf('#') > 0)
                 {
                     int num2 = text.IndexOf('#');
                     text = text.Substring(num2 + 1);
                 }
-                if (!this.checkBox_dybh.Checked || (text.Equals(this.textBox_zhuhao.Text) && string.IsNullOrEmpty((string)this.dgv["textColumn24", i].Value)))
+                if (!this.checkBox_dybh.Checked || (text.Equals(this.textBox_zhuhao.Text) && string.IsNullOrEmpty((string)this.dgv["箍筋", i].Value)))
                 {
                     {
                         if (!this.checkBox_dybh.Checked)
                         {
-                            this.dgv["textColumn1", i].Value = this.textBox_zhuhao.Text;
-                            this.dgv["numColumn1", i].Value = 1;
+                            this.dgv["类型", i].Value = this.textBox_zhuhao.Text;
+                            this.dgv["数量", i].Value = 1;
                         }
-                        this.dgv["textColumn2", i].Value = this.textBox_jiemian.Text;
-                        this.dgv["textColumn3", i].Value = this.textBox_zhujin.Text;
-                        this.dgv["textColumn4", i].Value = this.textBox_jiaojin.Text;
-                        this.dgv["textColumn5", i].Value = this.textBox_B.Text;
-                        this.dgv["textColumn6", i].Value = this.textBox_H.Text;
-                        this.dgv["textColumn7", i].Value = this.textBox_gjlx.Text;
-                        this.dgv["textColumn24", i].Value = this.textBox_gj1.Text;
-                        this.dgv["textColumn25", i].Value = this.textBox_gj2.Text;
-                        this.dgv["textColumn26", i].Value = this.textBox_gj3.Text;
-                        this.dgv["textColumn20", i].Value = this.p_setup.mgcs;
+                        this.dgv["模式", i].Value = this.textBox_jiemian.Text;
+                        this.dgv["jtlx", i].Value = this.textBox_zhujin.Text;
+                        this.dgv["角筋", i].Value = this.textBox_jiaojin.Text;
+                        this.dgv["bxmq", i].Value = this.textBox_B.Text;
+                        this.dgv["hxmq", i].Value = this.textBox_H.Text;
+                        this.dgv["组合信息", i].Value = this.textBox_gjlx.Text;
+                        this.dgv["箍筋", i].Value = this.textBox_gj1.Text;
+                        this.dgv["箍筋(counter)", i].Value = this.textBox_gj2.Text;
+                        this.dgv["额外箍筋", i].Value = this.textBox_gj3.Text;
+                        this.dgv["保护层", i].Value = this.p_setup.mgcs;
                         //补钢筋自动切换位置
-                        this.dgv[this.dgv.ColumnCount - 1, i].Value = "自动";
+                        this.dgv[this.dgv.ColumnCount - 1, i].Value = "1";
                         if (this.textBox_azsj.Text.Length > 4)
                         {
-                            this.dgv["textColumn22", i].Value = this.textBox_azsj.Text.Replace("(", "");
+                            this.dgv["暗柱筋", i].Value = this.textBox_azsj.Text.Replace("(", "");
                         }
                         if (this.checkBox_drszz.Checked)
                         {
-                            this.dgv["textColumn11", i].Value = this.p_setup.wz;
-                            this.dgv["textColumn12", i].Value = this.p_setup.cg;
-                            this.dgv["textColumn13", i].Value = this.p_setup.lianggao;
-                            this.dgv["textColumn14", i].Value = this.p_setup.gdg;
-                            this.dgv["textColumn15", i].Value = this.p_setup.cjmw;
-                            this.dgv["numColumn3", i].Value = this.p_setup.jcncd;
-                            this.dgv["textColumn16", i].Value = this.p_setup.jd1;
-                            this.dgv["textColumn17", i].Value = this.p_setup.jd2;
-                            this.dgv["textColumn18", i].Value = this.p_setup.dmw;
+                            this.dgv["名称", i].Value = this.p_setup.wz;
+                            this.dgv["标高差", i].Value = this.p_setup.cg;
+                            this.dgv["收头", i].Value = this.p_setup.lianggao;
+                            this.dgv["上端伸出长度", i].Value = this.p_setup.gdg;
+                            this.dgv["中间层名称", i].Value = this.p_setup.cjmw;
+                            this.dgv["中间层上伸缩距", i].Value = this.p_setup.jcncd;
+                            this.dgv["底部节点设置", i].Value = this.p_setup.jd1;
+                            this.dgv["顶部节点设置", i].Value = this.p_setup.jd2;
+                            this.dgv["中间层名称(counter)", i].Value = this.p_setup.dmw;
                         }
                         flag = true;
                     }

@@ -84,11 +84,11 @@ namespace Pillar
                 jiao3 = jiao2 + zhu.hc_gs + 1;
                 jiao4 = jiao3 + zhu.bc_gs + 1;
                 // A custom list in tzhzj is used only when the text is longer than 18 characters
-                // and has exactly zhjgs ';'-separated entries. Otherwise the list is built from
+                // and has exactly zhjgs ';'- or '+'-separated entries. Otherwise the list is built from
                 // the corner and side specifications.
                 if (zhu.tzhzj.Length > 18)
                 {
-                    string[] sp = zhu.tzhzj.Split(';');
+                    string[] sp = zhu.tzhzj.Split(';', '+');
                     if (sp.Length == zhu.zhjgs)
                     {
                         for (int i = 0; i < sp.Length; i++)
@@ -288,7 +288,7 @@ namespace Pillar
         void zhuzhuangchang(string shuju)
         {
             lssj.Clear();
-            string[] fz = shuju.Split(';');
+            string[] fz = shuju.Split(';', '+');
             // Four formats are accepted. The first is exactly zhjgs values, one per bar. The
             // second is two values, alternating even and odd, with no '#'. The third is '#'
             // overrides over jd1/jd2 defaults. Anything else gives plain jd1/jd2.
@@ -351,7 +351,7 @@ namespace Pillar
         void xiajietou(string shuju)
         {
             xjt.Clear();
-            string[] fz = shuju.Split(';');
+            string[] fz = shuju.Split(';', '+');
             // A full list of zhjgs entries is taken as given. Otherwise each bar gets the class
             // met.jtxs derives from its diameter.
             if (fz.Length == zhu.zhjgs)
@@ -370,7 +370,7 @@ namespace Pillar
         void shangjietou(string shuju)
         {
             sjt.Clear();
-            string[] fz = shuju.Split(';');
+            string[] fz = shuju.Split(';', '+');
             if (fz.Length == zhu.zhjgs)
             {
                 for (int i = 0; i < fz.Length; i++) sjt.Add(fz[i]);
@@ -410,7 +410,7 @@ namespace Pillar
                 // For zlx "S" with a corner specification present, the positional overrides are
                 // ignored and the defaults stay.
                 if (zlx == "S" && zhu.jiaojin != "") return;
-                string[] wz = shuju.Split(';');
+                string[] wz = shuju.Split(';', '+');
                 int na = 0;
                 int jdz = 0;
                 for (int i = 0; i < wz.Length; i++)
@@ -445,7 +445,7 @@ namespace Pillar
             // '#' become 1, and the value after '#' is not read here.
             for (int i = 0; i < zhu.zhjgs; i++)
                 zdcj.Add(0);
-            string[] wz = shuju.Split(';');
+            string[] wz = shuju.Split(';', '+');
             int na = 0;
             for (int i = 0; i < wz.Length; i++)
             {

@@ -17,10 +17,10 @@ namespace Pillar
             // stored widths by a handler attached in an earlier call.
             booUp = false;
 
-            string[] headers = @"编号 名称 筋 类型 X Y 箍 长 宽 筒径 面积 混凝土3 柱身2 柱头1 根钢筋 lA メ1 d 大样1 大样2 筋1 纵中1 柱身3 柱头3 立筋3 箍筋1 提拉2 插筋1 角筋1 角筋2 边筋1 边筋2 中筋1 中筋2 扭筋1 黏*".Split(' ');
-            int[] widths = new int[] { 70, 60, 45, 55, 45, 45, 70, 60, 60, 60, 60, 85, 85, 85, 60, 320, 50, 50, 50, 50, 50, 50, 65, 65, 50, 70, 70, 70, 70, 70, 70, 80, 45, 50, 85, 50 };
+            string[] headers = @"编号 部位 构件分类 位置 序号 数量 柱高 梁高 截面 角筋 B边中部筋 H边中部筋 锚固参数 箍筋类型 暗柱纵筋 暗柱箍筋 固定箍 插筋弯折 接头1 接头2 指定弯锚 B边支承 H边支承 指定插筋 柱筋规格 顶弯折 B边接头 H边接头 定尺1 定尺2 另设箍筋 角筋长度 箍筋 箍筋2 箍筋3 全部纵筋 基础内长度 全选".Split(' ');
+            int[] widths = new int[] { 70, 60, 70, 60, 50, 45, 60, 60, 85, 60, 85, 85, 85, 60, 70, 70, 60, 60, 50, 50, 65, 65, 65, 65, 85, 50, 70, 70, 60, 60, 60, 60, 85, 85, 85, 85, 60, 45 };
 
-            string[] names = "acName ckdj zdbh zdlx zdzx zdzy zdzpdj zdzpck zdzpkd ewslyj zdzpmj hntdkgg zdspdj zdztdj zdzs zdbhgjwz warnInfo gjdm zlzxlgs zdztjpdj zdztjpgg zdlsgs zdlsjg tljwdj crgs jjds jjb1d bjgs bjb2d zjgs zjb3d zdbhgjLx zdbhgjs zdbhgjxc zdbhgjqqd tnjwds".Split(' ');
+            string[] names = "类型 部位 构件分类 名称 序号 数量 标高差 收头 模式 角筋 bxmq hxmq 保护层 组合信息 azuj 暗柱筋 上端伸出长度 中间层名称 底部节点设置 顶部节点设置 ZJZDMC bczc sczc ZJCJCJ ZJGZC 中间层名称(counter) GYD_ZJJTBL GYD_ZJJTBH 插接方式(src) 插接方式 弯钩长度(src) 弯钩量 箍筋 箍筋(counter) 额外箍筋 jtlx 中间层上伸缩距".Split(' ');
             int i;
             // The last header belongs to the tick-box column added below, so this loop stops one
             // short; headers, names and widths must stay aligned by index.
@@ -36,6 +36,8 @@ namespace Pillar
             DataGridViewCheckBoxColumn cb = new DataGridViewCheckBoxColumn();
             cb.HeaderText = headers[headers.Length - 1];
             cb.Width = widths[headers.Length - 1];
+            cb.TrueValue = "1";
+            cb.FalseValue = "0";
             // The tick-box column gets no Name, so it can only be reached by position, which is
             // the last one.
             dgv.Columns.Insert(headers.Length - 1, cb);
@@ -50,7 +52,7 @@ namespace Pillar
                 }
             }
             //钢筋编号隐藏
-            dgv.Columns["zdbhgjs"].Visible = false;
+            dgv.Columns["序号"].Visible = false;
             //标题字体
             dgv.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft YaHei UI", 9);
             //内容字体

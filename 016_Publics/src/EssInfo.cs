@@ -13,7 +13,7 @@ namespace Publics
         /// Resolved once, from the working directory at first use of the class, so a later change
         /// of current directory does not move this path.
         /// </summary>
-        public static string dqszPath = Environment.CurrentDirectory + "\\cnnsat_r.xml";
+        public static string dqszPath = Environment.CurrentDirectory + "\\";
         public float time;
         public static float maxTime = 0f;
         public static string id = "";
