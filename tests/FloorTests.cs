@@ -64,11 +64,6 @@ public class FloorTests : System.IDisposable
 
     void Click(string button) { ((Button)f.Controls.Find(button, true)[0]).PerformClick(); }
 
-    /// <summary>A grid event as the user's mouse or typing raises it.</summary>
-    static void Raise(DataGridView g, string on, System.EventArgs e)
-    {
-        typeof(DataGridView).GetMethod(on, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(g, new object[] { e });
-    }
 
     DataGridView Grid(int n) { return (DataGridView)f.Controls.Find("dataGridView" + n, true)[0]; }
 
@@ -167,18 +162,6 @@ public class FloorTests : System.IDisposable
         Assert.Equal(new[] { "1-2号|150;2900;150|C10|2", "3号|150;3400;150|C10|1", "5号|150;3040;150|C10|1" }, Sent());
     }
 
-    /// <summary>Answers Mono's file dialog with a file name.</summary>
-    static void FileDialog(string file)
-    {
-        Modal.Reply(box =>
-        {
-            Flat(box).OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && !c.Text.Contains("*")).Text = file;
-            Flat(box).OfType<Button>().First(b => b.Text == "Save" || b.Text == "Open").PerformClick();
-        });
-    }
-
-    static System.Collections.Generic.IEnumerable<Control> Flat(Control c) { return c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(Flat(x))); }
-
     [Fact]
     public void Project_new_edit_undo_redo_save_and_open()
     {
@@ -186,9 +169,9 @@ public class FloorTests : System.IDisposable
         System.Threading.Thread.Sleep(500); // the window's first undo state is taken on a thread
         DataGridView g = Grid(2);
         g.Rows.Add();
-        Raise(g, "OnCellMouseDown", new DataGridViewCellMouseEventArgs(0, 0, 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)));
+        Modal.Raise(g, "OnCellMouseDown", new DataGridViewCellMouseEventArgs(0, 0, 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)));
         g[0, 0].Value = "A1";
-        Raise(g, "OnCellEndEdit", new DataGridViewCellEventArgs(0, 0));
+        Modal.Raise(g, "OnCellEndEdit", new DataGridViewCellEventArgs(0, 0));
         Assert.Equal("A1||||||||", Rows(2).Single());
         Click("tButton_undo");
         Assert.Empty(Rows(2));
@@ -199,13 +182,13 @@ public class FloorTests : System.IDisposable
         // 新建 clears the tables and names the project through the save-as dialog.
         Modal.Reply(box =>
         {
-            FileDialog(Path.Combine(dir, "新.ztzbbw"));
+            Modal.FileDialog(Path.Combine(dir, "新.ztzbbw"));
             box.Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick();
         });
         Click("tButton_new");
         Assert.Empty(Rows(2));
         Assert.Equal(Path.Combine(dir, "新.ztzbbw"), f.Text);
-        FileDialog(project);
+        Modal.FileDialog(project);
         Click("tButton_open");
         Assert.Equal("A1||||||||", Rows(2).Single());
         Assert.Equal(project, f.Text);
@@ -306,7 +289,7 @@ public class FloorTests : System.IDisposable
         System.Action<int, string> item = (col, text) =>
         {
             g.CurrentCell = g[col, 0];
-            Raise(g, "OnCellMouseDown", new DataGridViewCellMouseEventArgs(col, 0, 5, 5, new MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)));
+            Modal.Raise(g, "OnCellMouseDown", new DataGridViewCellMouseEventArgs(col, 0, 5, 5, new MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)));
             typeof(ToolStrip).GetMethod("OnItemClicked", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
                 .Invoke(menu, new object[] { new ToolStripItemClickedEventArgs(menu.Items.Cast<ToolStripItem>().First(x => x.Text == text)) });
             menu.Close();

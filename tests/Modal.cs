@@ -29,4 +29,22 @@ static class Modal
             box.Controls.OfType<Button>().First(b => b.Text.Contains(button)).PerformClick();
         });
     }
+
+    /// <summary>Answers Mono's open or save dialog with the given file.</summary>
+    public static void FileDialog(string file)
+    {
+        Reply(box =>
+        {
+            Flat(box).OfType<ComboBox>().First(c => ((ComboBox)c).DropDownStyle != ComboBoxStyle.DropDownList && c.GetType() == typeof(ComboBox)).Text = file;
+            Flat(box).OfType<Button>().First(b => b.Text == "Save" || b.Text == "Open").PerformClick();
+        });
+    }
+
+    static System.Collections.Generic.IEnumerable<Control> Flat(Control c) { return c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(Flat(x))); }
+
+    /// <summary>A control's event as the user's mouse or typing raises it.</summary>
+    public static void Raise(object c, string on, EventArgs e)
+    {
+        c.GetType().GetMethod(on, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(c, new object[] { e });
+    }
 }
