@@ -26,7 +26,7 @@ namespace DataTables
         public TableSetup t_setup;
 
         MingXiBiao met;
-        HSSFWorkbook book;
+        protected HSSFWorkbook book;
         ICellStyle headrow, stylehead, style10, style12, gjfhStyle, dateStyle, xmmcStyle, gjjtStyle, bzStyle, xmgjStyle, rightStyle, numStyle;
         int xiankuan;
         public ExcelHelp()
@@ -311,13 +311,14 @@ namespace DataTables
 
             // The timestamp to the second keeps repeated exports from reusing the same name.
             filePath += "-" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".xls";
+            Directory.CreateDirectory(filePath.Substring(0, filePath.LastIndexOf('\\')));
             using (FileStream fs = System.IO.File.OpenWrite(filePath))
             {
                 book.Write(fs);
             }
 
             // Starting a process on the folder path opens that folder in Explorer.
-            System.Diagnostics.Process.Start(filePath.Substring(0, filePath.LastIndexOf('\\')));
+            OpenFolder(filePath);
         }
 
         /// <summary>
@@ -513,6 +514,15 @@ namespace DataTables
         }
 
         /// <summary>
+        /// 打开文件所在目录；Mono 打不开目录（没有资源管理器）时不打开
+        /// </summary>
+        public static void OpenFolder(string fileName)
+        {
+            try { System.Diagnostics.Process.Start(fileName.Substring(0, fileName.LastIndexOf('\\'))); }
+            catch (System.ComponentModel.Win32Exception) { }
+        }
+
+        /// <summary>
         /// 存储图片
         /// </summary>
         /// <param name="image"></param>
@@ -701,11 +711,12 @@ namespace DataTables
             //--保存文件-- 
             string filePath = System.Windows.Forms.Application.StartupPath + @"\gjxl\" + diameter + @"\" + shape;
             filePath += "-" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".xls";
+            Directory.CreateDirectory(filePath.Substring(0, filePath.LastIndexOf('\\')));
             using (FileStream fs1 = System.IO.File.OpenWrite(filePath))
             {
                 book.Write(fs1);//向打开的这个xls文件中写入数据
             }
-            System.Diagnostics.Process.Start(filePath.Substring(0, filePath.LastIndexOf('\\')));
+            OpenFolder(filePath);
         }
 
 
@@ -741,7 +752,7 @@ namespace DataTables
             {
                 book.Write(fs);//向打开的这个xls文件中写入数据
             }
-            System.Diagnostics.Process.Start(fileName.Substring(0, fileName.LastIndexOf('\\')));
+            OpenFolder(fileName);
         }
         /// <summary>
         /// 构件明细表模板导出Excel
@@ -888,7 +899,7 @@ namespace DataTables
                 {
                     book.Write(fs);
                 }
-                System.Diagnostics.Process.Start(fileName.Substring(0, fileName.LastIndexOf('\\')));
+                OpenFolder(fileName);
             }
         }
 
@@ -953,7 +964,7 @@ namespace DataTables
             }
 
             //每页打印时输出表头
-            book.SetRepeatingRowsAndColumns(0, -1, -1, 2, 2);
+            book.SetRepeatingRowsAndColumns(book.GetSheetIndex(sheet), -1, -1, 2, 2);
             //明细
             int mingxi_idx = 0;
             for (int i = 0; i < dt.Rows.Count; i++)
@@ -998,7 +1009,7 @@ namespace DataTables
                 {
                     book.Write(fs);
                 }
-                System.Diagnostics.Process.Start(fileName.Substring(0, fileName.LastIndexOf('\\')));
+                OpenFolder(fileName);
             }
         }
 
@@ -1026,7 +1037,7 @@ namespace DataTables
             {
                 book.Write(fs);
             }
-            System.Diagnostics.Process.Start(fileName.Substring(0, fileName.LastIndexOf('\\')));
+            OpenFolder(fileName);
         }
 
         /// <summary>
@@ -1087,15 +1098,13 @@ namespace DataTables
                     if (ziti == "gjfhStyle") hCell.CellStyle = gjfhStyle;
                     else hCell.CellStyle = style10;
                     hCell.CellStyle.WrapText = true;
-                    // The width is set on grid index j, not on the output index idx, so hidden
-                    // columns shift widths onto the wrong output columns.
-                    sheet.SetColumnWidth(j, dgv.Columns[j].Width * 35);
+                    sheet.SetColumnWidth(idx, dgv.Columns[j].Width * 35);
                     idx++;
                 }
             }
 
             //每页打印时输出表头
-            book.SetRepeatingRowsAndColumns(0, -1, -1, 2, 2);
+            book.SetRepeatingRowsAndColumns(book.GetSheetIndex(sheet), -1, -1, 2, 2);
             //明细
             int mingxi_idx = 0;
             for (int i = 0; i < dgv.RowCount; i++)
@@ -1145,7 +1154,7 @@ namespace DataTables
                 {
                     book.Write(fs);
                 }
-                System.Diagnostics.Process.Start(fileName.Substring(0, fileName.LastIndexOf('\\')));
+                OpenFolder(fileName);
             }
         }
 

@@ -1,6 +1,10 @@
+using System;
+using System.Collections.Generic;
 using System.Data;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
+using DataTables;
 using NPOI.HSSF.UserModel;
 using NPOI.SS.UserModel;
 
@@ -8,7 +12,7 @@ namespace Excel
 {
     /// <summary>
     /// 常用组合简图库与 Excel 文件（StartupPath\整体简图库\整体简图库.xls）之间的导出、导入：
-    /// 首行为列名，其后每行一条简图。
+    /// 首行为列名，其后每行一条简图。另有统计表和 CAD 中拾取的数据导出 Excel。
     /// </summary>
     public class Export
     {
@@ -46,6 +50,52 @@ namespace Excel
                 dt.Rows.Add(dr);
             }
             return dt;
+        }
+
+        /// <summary>
+        /// 统计表导出：StartupPath\统计表\名称-时间.xls，heji 为各规格合计，写在表末备注
+        /// </summary>
+        public void ToExcel(DataGridView dgv, string mc, string heji)
+        {
+            string file = Application.StartupPath + @"\统计表\" + mc + "-" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".xls";
+            Directory.CreateDirectory(file.Substring(0, file.LastIndexOf('\\')));
+            new ExcelHelp().DataGridViewToExcel(file, dgv, mc + " 统计表", "日期：" + DateTime.Now.ToString("yyyy年MM月dd日"), heji, "统计表");
+        }
+
+        /// <summary>拾取表数据：CAD 中拾取的表格照格子写出</summary>
+        public void CadTableDataToExcel(DataTable dt)
+        {
+            Xie("表格数据", dt.Rows.Cast<DataRow>().Select(r => r.ItemArray.Select(o => "" + o).ToArray()));
+        }
+
+        /// <summary>拾取数据：CAD 中拾取的文字或量得的长度，每项一行</summary>
+        public void CadTDataToExcel(List<string> lis)
+        {
+            Xie("拾取数据", lis.Select(s => new[] { s }));
+        }
+
+        /// <summary>
+        /// 各行写入 StartupPath\CAD数据\名称-时间.xls（数字写成数字），再打开所在目录
+        /// </summary>
+        void Xie(string mc, IEnumerable<string[]> rows)
+        {
+            HSSFWorkbook book = new HSSFWorkbook();
+            ISheet sheet = book.CreateSheet(mc);
+            int i = 0;
+            foreach (string[] r in rows)
+            {
+                IRow row = sheet.CreateRow(i++);
+                for (int j = 0; j < r.Length; j++)
+                {
+                    double v;
+                    if (double.TryParse(r[j], out v)) row.CreateCell(j).SetCellValue(v);
+                    else row.CreateCell(j).SetCellValue(r[j]);
+                }
+            }
+            string file = Application.StartupPath + @"\CAD数据\" + mc + "-" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".xls";
+            Directory.CreateDirectory(file.Substring(0, file.LastIndexOf('\\')));
+            using (FileStream fs = File.Create(file)) book.Write(fs);
+            ExcelHelp.OpenFolder(file);
         }
     }
 }

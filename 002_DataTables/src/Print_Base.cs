@@ -35,6 +35,29 @@ namespace DataTables
 
         public Print_Base()
         {
+            // Mono：打印机页上的文字不换算页面单位（按点画），其余按 1/100 英寸，打印机页就改以点为单位、
+            // 缩放 0.72；打印对话框给打印控制器包上状态窗口后，预览窗口见了就直接送打印机（预览空白），
+            // 它工具栏（ToolBar）上的打印按钮又不打印：预览前换回普通控制器，按打印按钮时送打印机
+            if (Type.GetType("Mono.Runtime") != null)
+            {
+                pdDocument.PrintPage += delegate (object s, PrintPageEventArgs e)
+                {
+                    if (pdDocument.PrintController.IsPreview) return;
+                    e.Graphics.PageUnit = GraphicsUnit.Point;
+                    e.Graphics.Transform = new System.Drawing.Drawing2D.Matrix(0.72f, 0, 0, 0.72f, 0, 0);
+                };
+                dlgPrintPreview.VisibleChanged += delegate { pdDocument.PrintController = new StandardPrintController(); };
+                foreach (Control c in dlgPrintPreview.Controls)
+                {
+                    ToolBar tb = c as ToolBar;
+                    if (tb != null) tb.ButtonClick += delegate (object s, ToolBarButtonClickEventArgs e)
+                    {
+                        if (e.Button != tb.Buttons[0]) return;
+                        pdDocument.PrintController = new StandardPrintController();
+                        pdDocument.Print();
+                    };
+                }
+            }
             pdDocument.PrintPage += new PrintPageEventHandler(dgvPrinter_PrintPage);
             pdDocument.BeginPrint += delegate (object s, PrintEventArgs e)
             {
@@ -80,8 +103,9 @@ namespace DataTables
                 dlgPrint.AllowSomePages = true;
                 dlgPrint.AllowSelection = true;
                 DialogResult dr = dlgPrint.ShowDialog();
-                PWidth = pdDocument.DefaultPageSettings.Bounds.Width;
-                PHeigh = pdDocument.DefaultPageSettings.Bounds.Height;
+                PageSettings pg = pdDocument.DefaultPageSettings;   //纸张大小（Mono 的 Bounds 扣去了页边距）
+                PWidth = pg.Landscape ? pg.PaperSize.Height : pg.PaperSize.Width;
+                PHeigh = pg.Landscape ? pg.PaperSize.Width : pg.PaperSize.Height;
                 HeadTextSplit();
                 PrinterSettings ps = dlgPrint.PrinterSettings;
                 if (ps.PrintRange == PrintRange.Selection) XuanDingFanWei();

@@ -43,12 +43,12 @@ namespace DataTables
         /// </summary>
         public override void HeadTextSplit()
         {
-            // HeadText must hold at least three ';'-separated parts, or indexing fails.
+            // 表题为"编号》项目》部位》构件"（或以 ';' 分开）：第三段起都归 lc_gj，缺的段为空
             string[] tps;
-            tps = HeadText.Split(';');
+            tps = (HeadText + ";;").Split(new[] { ';', '》' }, 3);
             bh = tps[0];
             xm = tps[1];
-            lc_gj = tps[2];
+            lc_gj = tps[2].TrimEnd(';');
 
             //页边距初始化
             this.PTop = met.ceiling(t_setup.Lb_ymsbj * 3.98, 1);
@@ -124,10 +124,7 @@ namespace DataTables
             // Selection. Only values and heights of visible rows are copied.
             if (boo && dlgPrint.PrinterSettings.PrintRange != PrintRange.Selection)
             {
-                MingXiBiao tb = new MingXiBiao();
-                tb.t_setup = t_setup;
-                tb.NewTable();
-                DataGridView dd = tb;
+                DataGridView dd = CopyRows(0, -1);   //空表，列同打印表
                 int indxx = 0;
                 for (int i = 0; i < dgvPrint.RowCount - 1; i++)
                 {
@@ -194,6 +191,7 @@ namespace DataTables
             int intPage = 0;
             for (int i = 0; i < dgvPrint.RowCount - 1; i++)
             {
+                int k = i;  //本页首行
                 if (i == 0 || t_setup.Myybt)
                     row_top = PTop + 132;
                 else
@@ -203,8 +201,8 @@ namespace DataTables
                     row_top = row_top + met.ceiling(dgvPrint.Rows[i].Height / EssInfo.xtxsbl, 1);
                     i++;
                 }
-                //防止无数据打印的页出现
-                i = i - 2;
+                //防止无数据打印的页出现；首行已超出页面时本页只放首行
+                i = Math.Max(i - 2, k);
                 intPage += 1;
                 ht.Add(intPage, i);
             }
@@ -224,10 +222,7 @@ namespace DataTables
             if (staPage > 1)
                 mrs_front = (int)ht[staPage - 1] + 1;
             mrs_after = (int)ht[endPage];
-            MingXiBiao dgvdy = new MingXiBiao();
-            dgvdy.t_setup = t_setup;
-            dgvdy.NewTable();
-            DataGridView dd=dgvdy;
+            DataGridView dd = CopyRows(0, -1);   //空表，列同打印表
 
             int ff = 0;
             for (int i = mrs_front; i < mrs_after + 1; i++)
@@ -248,6 +243,14 @@ namespace DataTables
             }
             dgvPrint = dd;
             currentPage = staPage;
+        }
+
+        /// <summary>
+        /// 当前行某列的值；明细表（Number 各列）没有的列为空
+        /// </summary>
+        string Zhi(string col)
+        {
+            return dgvPrint.Columns.Contains(col) ? "" + dgvPrint[col, currentRow].Value : "";
         }
 
         /// <summary>
@@ -326,7 +329,7 @@ namespace DataTables
                 currentRow < dgvPrint.RowCount - 1)
             {
                 //数据分行设置
-                String plxx = "" + dgvPrint["行高限制", currentRow].Value;
+                String plxx = Zhi("行高限制");
                 // Values longer than 20 characters are treated as serialized row properties.
                 // Shorter ones mean a plain row.
                 if (plxx.Length > 20)
@@ -342,8 +345,8 @@ namespace DataTables
                     RectangleF ColRect = new RectangleF(this.colWidth[0], a, (Right - this.colWidth[0]), b);
                     e.Graphics.FillRectangle(new SolidBrush( ColorTranslator.FromHtml(rowProp.Color)), ColRect);
                 }
-                string wzNr = "" + dgvPrint["文字内容", currentRow].Value;
-                string tpNr = "" + dgvPrint["图片内容", currentRow].Value;
+                string wzNr = Zhi("文字内容");
+                string tpNr = Zhi("图片内容");
 
                 // A merged row spans the whole table width and applies only when the row holds no
                 // diagram.
@@ -438,6 +441,7 @@ namespace DataTables
                                     e.Graphics.DrawString(strr, colFont[j], DrawBrush, RowRect1, StrFormat);
                                 }
                             }
+                            if (colName[j] == "Number2") Export_Image.HuaJianTu(e.Graphics, dgvPrint, currentRow, kk, a, b, t_setup);  //明细表的简图
                         }
                         else if(tpNr.Length > 20)
                         {
@@ -462,9 +466,9 @@ namespace DataTables
                         {
                             e.Graphics.DrawLine(p, kk, a, kk + colWidth[j + 1], a);
                         }
-                        else if ("" + dgvPrint["记录类别", currentRow].Value != "" )
+                        else if (Zhi("记录类别") != "")
                         {
-                            string strr = "" + dgvPrint["记录类别", currentRow].Value;
+                            string strr = Zhi("记录类别");
                             foreach (string var in hfgx)
                             {
                                 if (strr.Contains(var)) e.Graphics.DrawLine(p, kk, a, kk + colWidth[j + 1], a);
