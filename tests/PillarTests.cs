@@ -31,6 +31,7 @@ public class PillarTests : System.IDisposable
         table.NewTable(detail, 16);
         table.CurrentDataGridView(detail, 16);
         main.Show();
+        Acad.NewBoFang();
         Directory.CreateDirectory(dir);
         EssInfo.dqszPath = dir + Path.DirectorySeparatorChar;
         new Methods().BinarySerialize(dir + "/PillarSetup.set", new PillarSetup { xm_bw = dir + "/柱.PILLM" });
@@ -130,5 +131,68 @@ public class PillarTests : System.IDisposable
         Modal.FileDialog(file);
         Click("tButton_open");
         Assert.Equal(new[] { "KZ1" }, Cells("类型"));
+    }
+
+    [Fact]
+    public void Counts_and_numbers_picked_in_CAD_become_rows()
+    {
+        CadDrawing.Open("AcDbText|at=0,0|height=300|text=KZ1 1层\nAcDbText|at=1000,0|height=300|text=KZ1\nAcDbText|at=2000,0|height=300|text=KZ2", "select all", "string");
+        Click("tBoxButton_统计数量");
+        Assert.Equal(new[] { "KZ1|2", "KZ2|1" }, Cells("类型", "数量").OrderBy(x => x));
+        // 拾取编号: a label and the number text beside it.
+        CadDrawing.Open("AcDbText|at=0,0|height=300|text=KZ筋配\nAcDbText|at=200,100|height=200|text=不3", "select all");
+        Click("tBoxButton_拾取编号");
+        Assert.Equal("KZ筋配不3|1", Cells("类型", "数量").Last());
+    }
+
+    [Fact]
+    public void Joint_heights_dragged_in_the_length_window_are_written_back()
+    {
+        Row(Kz1);
+        g.CurrentCell = g[0, 0];
+        Click("tBoxButton_柱筋长度");
+        Form zja = Application.OpenForms.OfType<Form_zja>().Single();
+        Panel p = zja.Controls.OfType<Panel>().Single();
+        p.Refresh();
+        float bl = (p.Width - 40f) / 3000;
+        // Press on the lower joint (500 up the first bar) and drag it to 900.
+        Modal.Raise(p, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, (int)(20 + 450 * bl), (int)(400 * bl), 0));
+        Modal.Raise(p, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, (int)(20 + 900 * bl), (int)(400 * bl), 0));
+        zja.Controls.OfType<Button>().Single().PerformClick();
+        zja.Close();
+        Assert.Equal("900|1200", Cells("底部节点设置", "顶部节点设置").Single());
+    }
+
+    [Fact]
+    public void Settings_edited_are_saved_and_read_by_the_next_window()
+    {
+        Modal.Reply(box =>
+        {
+            DataGridView s = box.Controls.OfType<DataGridView>().Single();
+            s[1, s.Rows.Cast<DataGridViewRow>().First(r => "" + r.Cells[0].Value == "mgcs").Index].Value = "30,35,40,45";
+            box.Controls.OfType<Button>().Single().PerformClick();
+        });
+        Click("tButton_setup");
+        Assert.Equal("30,35,40,45", ((PillarSetup)new Methods().BinaryDeserialize(dir + "/PillarSetup.set")).mgcs);
+        // 生成料表 fills an empty anchorage cell from the settings.
+        Row(Kz1.Replace(" 保护层=35,35,35,35", ""));
+        Click("tBoxButton_生成料表");
+        Assert.Equal("30,35,40,45", Cells("保护层").Single());
+    }
+
+    [Fact]
+    public void Bars_listed_in_the_data_window_are_written_back_to_the_row()
+    {
+        Row(Kz1);
+        g.CurrentCell = g[0, 0];
+        Click("tBoxButton_查看数据");
+        Form cksj = Application.OpenForms.OfType<Form_cksj>().Single();
+        DataGridView bars = cksj.Controls.OfType<DataGridView>().Single();
+        // Corner, two B-side, corner, two H-side ... twelve bars round the section.
+        Assert.Equal(13, bars.RowCount);
+        Assert.Equal("C25|C20|C20|C25", string.Join("|", Enumerable.Range(0, 4).Select(i => bars["T_jiao", i].Value)));
+        bars["T_qjgs", 1].Value = "C22";
+        ((ToolStripButton)((ToolStrip)cksj.Controls.OfType<ToolStrip>().Single()).Items.Cast<ToolStripItem>().First(i => i.Text == "写入柱表")).PerformClick();
+        Assert.Equal("C25+C22+C20+C25+C20+C20+C25+C20+C20+C25+C20+C20", Cells("ZJGZC").Single());
     }
 }

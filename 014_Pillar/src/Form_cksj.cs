@@ -198,7 +198,7 @@ namespace Pillar
             jiaojin = dgv["角筋", dqhs].Value.ToString();
             Bce = dgv["bxmq", dqhs].Value.ToString();
             Hce = dgv["hxmq", dqhs].Value.ToString();
-            azzj = dgv["azuj", dqhs].Value.ToString();
+            azzj = "" + dgv["azuj", dqhs].Value;
             int bccm = int.Parse(dgv["底部节点设置", dqhs].Value.ToString());
             int hccm = int.Parse(dgv["顶部节点设置", dqhs].Value.ToString());
             if (dgv["bczc", dqhs].Value != null) bczc = dgv["bczc", dqhs].Value.ToString();

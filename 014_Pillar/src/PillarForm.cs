@@ -536,7 +536,7 @@ namespace Pillar
             for (int i = 0; i < dt.Rows.Count; i++)
             {
                 dgv.Rows.Add();
-                dgv["类型", i + n].Value = dt.Rows[i]["前缀"].ToString() + dt.Rows[i]["编号"].ToString();
+                dgv["类型", i + n].Value = dt.Rows[i]["文本"].ToString() + dt.Rows[i]["编号"].ToString();
 
                 dgv["数量", i + n].Value = 1;
             }
