@@ -195,4 +195,29 @@ public class PillarTests : System.IDisposable
         ((ToolStripButton)((ToolStrip)cksj.Controls.OfType<ToolStrip>().Single()).Items.Cast<ToolStripItem>().First(i => i.Text == "写入柱表")).PerformClick();
         Assert.Equal("C25+C22+C20+C25+C20+C20+C25+C20+C20+C25+C20+C20", Cells("ZJGZC").Single());
     }
+
+    [Fact]
+    public void Column_picked_from_its_detail_in_CAD_joins_the_table()
+    {
+        f.g_setup.yjgfh = "%%130"; f.g_setup.ejgfh = "%%131"; f.g_setup.sjgfh = "%%132"; f.g_setup.sijgfh = "%%133";
+        CadDrawing.Open("AcDbText|at=0,0|height=250|text=KZ101\nAcDbText|at=0,-400|height=250|text=600-650\nAcDbText|at=0,-800|height=250|text=4%%13225\n"
+            + "AcDbText|at=0,-1200|height=250|text=%%13210@100/200\nAcDbText|at=0,-1600|height=250|text=3%%13220\nAcDbText|at=0,-2000|height=250|text=2%%13220",
+            "select 2", "point 0,0", "point 300,0", "select 1,2,3,4,5,6");
+        string[] boxes = null;
+        Modal.Reply(box =>
+        {
+            System.Func<string, Control> c = n => box.Controls.Find(n, true)[0];
+            ((Button)c("大样比例")).PerformClick();
+            ((Button)c("拾取数据")).PerformClick();
+            boxes = "textBox_dybl textBox_zhuhao textBox_jiemian textBox_jiaojin textBox_B textBox_H textBox_gj1".Split(' ').Select(n => c(n).Text).ToArray();
+            ((Button)c("加入柱表")).PerformClick();
+            Modal.FileDialog(Path.Combine(dir, "柱.PILLM"));
+            box.Close();
+        });
+        Click("tBoxButton_拾取数据");
+        // The scale is the size text over the measured line: 600 / 300.
+        Assert.Equal("2|KZ101|600×650|4C25|3C20|2C20|C10@100/200", string.Join("|", boxes));
+        Assert.Equal("KZ101|600×650|4C25|3C20|2C20|5/4|C10@100/200|1", Cells("类型", "模式", "角筋", "bxmq", "hxmq", "组合信息", "箍筋", "数量").Single());
+        Assert.Single(((DataTable)new Methods().BinaryDeserialize(Path.Combine(dir, "柱.PILLM"))).Rows);
+    }
 }

@@ -623,7 +623,7 @@ namespace Pillar
                 this.textBox_H.Text = text5;
                 if (text6 == "")
                 {
-                    this.textBox_gjlx.Text = (this.met.gjgs(text4) + 2).ToString() + "-" + (this.met.gjgs(text5) + 2).ToString();
+                    this.textBox_gjlx.Text = (this.met.gjgs(text4) + 2).ToString() + "/" + (this.met.gjgs(text5) + 2).ToString();
                 }
                 else
                 {

@@ -382,7 +382,7 @@ namespace Publics
                         yizx = true;
                     }
                     //截面尺寸
-                    reg = @"^\d{1,}([-－—▬─↔－ーー~\- ]\d{1,})";
+                    reg = @"^(?<v>\d{1,})[-－—▬─↔－ーー~\- ](?<g>\d{1,})";
                     // Texts containing "根" are excluded so bar counts with a dash are not read as
                     // section sizes.
                     if (!str.Contains("根") && System.Text.RegularExpressions.Regex.IsMatch(str, reg)) //不能出现根
@@ -413,7 +413,7 @@ namespace Publics
                         g_setup.sjgfh,
                         g_setup.sijgfh);
                         //箍筋
-                        reg = @"^(?<v>\d{0,})(?<g>\D*|)(?<c>\d+)(?<f>\D*|)(?=(@|@@))(?<=(@|@@))(?<s>\d+)(?<m>\D*|)(?<n>\S*)";
+                        reg = @"^(?<v>\d{0,})(?<g>\D*|)(?<c>\d+)(?<f>\D*|)(@|@@)(?<s>\d+)(?<m>\D*|)(?<n>\S*)";
                         if (System.Text.RegularExpressions.Regex.IsMatch(strgj, reg))
                         {
                             System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(strgj, reg);
@@ -428,7 +428,7 @@ namespace Publics
                         if (System.Text.RegularExpressions.Regex.IsMatch(strgj, reg))
                         {
                             System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(strgj, reg);
-                            string reg_str = m.Groups["v"].Value + m.Groups["g"].Value + "根" + m.Groups["c"].Value;
+                            string reg_str = m.Groups["v"].Value + m.Groups["g"].Value + m.Groups["c"].Value + "@" + m.Groups["s"].Value + m.Groups["m"].Value + m.Groups["n"].Value;
                             if (m.Groups["n"].Value != "") reg_str = reg_str + "×" + m.Groups["n"].Value;
 
                             // A tie with diameter above 10 goes to the side bars if that slot is
@@ -522,7 +522,7 @@ namespace Publics
                         yizx = true;
                     }
                     //截面尺寸
-                    reg = @"^\d{1,}([-－—▬─↔－ーー~\- ]\d{1,})";
+                    reg = @"^(?<v>\d{1,})[-－—▬─↔－ーー~\- ](?<g>\d{1,})";
                     if (System.Text.RegularExpressions.Regex.IsMatch(str, reg))
                     {
                         System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(str, reg);
@@ -547,11 +547,11 @@ namespace Publics
                         g_setup.sjgfh,
                         g_setup.sijgfh);
                         //箍筋
-                        reg = @"^(?<v>\d{0,})(?<g>\D*|)(?<c>\d+)(?<f>\D*|)(?=(@|@@))(?<=(@|@@))(?<s>\d+)(?<m>\D*|)(?<n>\S*)";
+                        reg = @"^(?<v>\d{0,})(?<g>\D*|)(?<c>\d+)(?<f>\D*|)(@|@@)(?<s>\d+)(?<m>\D*|)(?<n>\S*)";
                         if (System.Text.RegularExpressions.Regex.IsMatch(strgj, reg))
                         {
                             System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(strgj, reg);
-                            string reg_str = m.Groups["v"].Value + m.Groups["g"].Value + "根" + m.Groups["c"].Value;
+                            string reg_str = m.Groups["v"].Value + m.Groups["g"].Value + m.Groups["c"].Value + "@" + m.Groups["s"].Value + m.Groups["m"].Value + m.Groups["n"].Value;
                             if (m.Groups["f"].Value != "") reg_str = reg_str + "/" + m.Groups["f"].Value;
                             // Stirrups fill slots 1, 2, 3 in order; every stirrup past the third
                             // overwrites slot 3.
