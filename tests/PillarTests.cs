@@ -220,4 +220,44 @@ public class PillarTests : System.IDisposable
         Assert.Equal("KZ101|600×650|4C25|3C20|2C20|5/4|C10@100/200|1", Cells("类型", "模式", "角筋", "bxmq", "hxmq", "组合信息", "箍筋", "数量").Single());
         Assert.Single(((DataTable)new Methods().BinaryDeserialize(Path.Combine(dir, "柱.PILLM"))).Rows);
     }
+
+    [Fact]
+    public void Levels_sorted_analysed_drawn_adjusted_and_picked_back()
+    {
+        string lv = "模式=600×600(300×300) 角筋=4C25 bxmq=3C20 hxmq=3C20 保护层=35,35,35,35 底部节点设置=500 顶部节点设置=1200 标高差=3000 收头=1200 ZJZDMC=15";
+        Row(lv + " 名称=L1 部位=墩台底 序号=1");
+        Row(lv + " 名称=L2 部位=二层 序号=2");
+        Row(lv.Replace("3C20", "2C20").Replace("600×600(300×300)", "500×500(250×250)") + " 名称=L3 部位=三层 序号=3");
+        for (int i = 0; i < 3; i++) g[0, i].Value = "KZ1 1.1.1";
+        g.CurrentCell = g[0, 0];
+        Click("tBoxButton_变化处理");
+        Form bh = Application.OpenForms.OfType<Form_bhsjcl>().Single();
+        System.Func<string, Button> c = n => (Button)bh.Controls.Find(n, true)[0];
+        CheckBox sort = (CheckBox)bh.Controls.Find("checkBox_abhpl", true)[0];
+        sort.Checked = false;
+        sort.Checked = true;
+        c("检查是否顶层").PerformClick();
+        Assert.Equal(new[] { "0001|墩台底", "0002|二层", "0003|墩台顶" }, Cells("序号", "部位"));
+        // Level 2 goes on into level 3, where a face has one side bar fewer: its bars listed, their
+        // upper lengths, the anchored bar marked.
+        c("自动分析数据").PerformClick();
+        Assert.Equal("C25+C20+C20+C20+C25+C20+C20+C20+C25+C20+C20+C20+C25+C20+C20+C20", g["ZJGZC", 1].Value);
+        Assert.StartsWith("500+1200+-1200+", "" + g["sczc", 1].Value);
+        CadDrawing.Open("", "point 0,0");
+        c("绘制柱大样").PerformClick();
+        string[] e = CadDrawing.Entities();
+        // One section a level below the top, each bar labelled with its joint (上标/下标) and its number in the text height.
+        Assert.Equal(2, e.Count(x => x.Contains("text=KZ1 1.1.1L")));
+        int label = System.Array.FindIndex(e, x => x.EndsWith("text=KZ1 1.1.1L2")) + 1;
+        string labels = string.Join(",", Enumerable.Range(label + 4, 16));
+        CadDrawing.Open(string.Join("\n", e), "integer 1", "select " + (label + 5), "integer 0", "entity " + label, "select " + labels, "select " + labels, "cancel");
+        c("数据调整").PerformClick();
+        Assert.Contains("text=20下标", CadDrawing.Entities()[label + 4]);
+        // Picked back: the second bar now joins low, at the upper level's 500.
+        c("拾取到柱表").PerformClick();
+        Assert.StartsWith("500+500+500+1200+", "" + g["sczc", 1].Value);
+        Modal.Press("Yes");
+        c("删除分析数据").PerformClick();
+        Assert.Equal("", g["GYD_ZJJTBL", 1].Value);
+    }
 }

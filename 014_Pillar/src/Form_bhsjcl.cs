@@ -583,7 +583,7 @@ namespace Pillar
                 string[] pjs = pj.Split('+');
                 for (int i = 0; i < pjs.Length; i++)
                 {
-                    Match mc = Regex.Match(pjs[i], @"(\d+)⌀(\d+)");
+                    Match mc = Regex.Match(pjs[i], @"(\d+)([A-Z])(\d+)");
                     int gs = Int32.Parse(mc.Groups[1].Value);
                     String jj = mc.Groups[2].Value + mc.Groups[3].Value;
                     for (int j = 0; j < gs; j++)
@@ -1170,9 +1170,9 @@ namespace Pillar
                         if (nrs[i].Length > 4)
                         {
                             // A 非标 label longer than 4 characters carries an explicit length from
-                            // its fourth character on; otherwise the length is the bar size times
+                            // its fifth character on (after the size and 非标); otherwise the length is the bar size times
                             // the first two digits of zdmw.
-                            c3s[ys[i]] = Int32.Parse(nrs[i].Substring(3));
+                            c3s[ys[i]] = Int32.Parse(nrs[i].Substring(4));
                             boo = true;
                         }
                         else

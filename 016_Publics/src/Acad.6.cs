@@ -317,18 +317,18 @@ namespace Publics
 					{
 						this.c_Text = selectionSets[num];
 						string text = this.c_Text.TextString.Trim();
-						bool flag3 = text.Contains("弧筋");
+						bool flag3 = text.Contains("上标");
 						if (flag3)
 						{
-							this.c_Text.TextString = this.c_Text.TextString.Replace("弧筋", "直筋");
+							this.c_Text.TextString = this.c_Text.TextString.Replace("上标", "下标");
 							this.c_Text.Color = 5;
 						}
 						else
 						{
-							bool flag4 = text.Contains("直筋");
+							bool flag4 = text.Contains("下标");
 							if (flag4)
 							{
-								this.c_Text.TextString = this.c_Text.TextString.Replace("直筋", "弧筋");
+								this.c_Text.TextString = this.c_Text.TextString.Replace("下标", "上标");
 								this.c_Text.Color = 1;
 							}
 						}
@@ -341,10 +341,10 @@ namespace Publics
 				{
 					string[] array = new string[]
 					{
-						"直筋",
-						"弧筋",
-						"箍",
-						"拉"
+						"下标",
+						"上标",
+						"上插",
+						"非标"
 					};
 					int[] array2 = new int[]
 					{
