@@ -16,6 +16,6 @@ set +e
 rc=${PIPESTATUS[0]}
 set -e
 # The plain closing line: "N passed, N failed", summed over the assemblies.
-sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/p' /tmp/rebar-tests.log \
+sed -nE 's/.*Total: +([0-9]+), Errors: +([0-9]+), Failed: +([0-9]+), Skipped: +([0-9]+).*/\1 \2 \3 \4/p' /tmp/rebar-tests.log \
     | awk '{ t += $1; e += $2; f += $3; s += $4 } END { if (NR) print t-e-f-s " passed, " e+f " failed, " s " skipped" }'
 exit $rc
