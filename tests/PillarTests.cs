@@ -154,10 +154,10 @@ public class PillarTests : System.IDisposable
         Form zja = Application.OpenForms.OfType<Form_zja>().Single();
         Panel p = zja.Controls.OfType<Panel>().Single();
         p.Refresh();
-        float bl = (p.Width - 40f) / 3000;
+        float bl = System.Math.Min((p.Width - 40f) / 3000, p.Height / 2100f);
         // Press on the lower joint (500 up the first bar) and drag it to 900.
-        Modal.Raise(p, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, (int)(20 + 450 * bl), (int)(400 * bl), 0));
-        Modal.Raise(p, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, (int)(20 + 900 * bl), (int)(400 * bl), 0));
+        Modal.Raise(p, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, (int)(20 + 450 * bl), (int)(600 * bl), 0));
+        Modal.Raise(p, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, (int)(20 + 900 * bl), (int)(600 * bl), 0));
         zja.Controls.OfType<Button>().Single().PerformClick();
         zja.Close();
         Assert.Equal("900|1200", Cells("底部节点设置", "顶部节点设置").Single());

@@ -1169,9 +1169,9 @@ namespace Pillar
                         c4s[ys[i]] = "非标";
                         if (nrs[i].Length > 4)
                         {
-                            // A 非标 label longer than 4 characters carries an explicit length from
-                            // its fifth character on (after the size and 非标); otherwise the length is the bar size times
-                            // the first two digits of zdmw.
+                            // A 非标 label longer than 4 characters carries an explicit length after
+                            // the size and 非标, e.g. "20非标600"; otherwise the length is the bar size
+                            // times the first two digits of zdmw.
                             c3s[ys[i]] = Int32.Parse(nrs[i].Substring(4));
                             boo = true;
                         }

@@ -47,7 +47,7 @@ namespace Pillar
             for (int i = 0; i < 2; i++)
             {
                 Jietou jt = new Jietou();
-                jt.location = new Point(met.TextToInt("" + dgv[jdl[i], dqhs].Value), 400 + i * 800);
+                jt.location = new Point(met.TextToInt("" + dgv[jdl[i], dqhs].Value), 600 + i * 900);
                 jietou.Add(jt);
             }
             Text = "柱筋长度 " + dgv["名称", dqhs].Value + dgv["类型", dqhs].Value;
@@ -61,15 +61,15 @@ namespace Pillar
             for (int i = 0; i < 2; i++)
             {
                 int x = jietou[i].location.X, y = jietou[i].location.Y;
-                biaozhu.Add(new Biaozhu { str = "" + x, location = new Point(x / 2, y), isLength = true });
-                biaozhu.Add(new Biaozhu { str = "" + (cg - x), location = new Point((x + cg) / 2, y), isLength = true });
-                biaozhu.Add(new Biaozhu { str = jdl[i], location = new Point(x, y - 100) });
+                biaozhu.Add(new Biaozhu { str = "" + x, location = new Point(x / 2, y), isLength = true, fontSize = 120 });
+                biaozhu.Add(new Biaozhu { str = "" + (cg - x), location = new Point((x + cg) / 2, y), isLength = true, fontSize = 120 });
+                biaozhu.Add(new Biaozhu { str = jdl[i], location = new Point(x, y - 100), fontSize = 120 });
             }
         }
 
         private void panel1_Paint(object sender, PaintEventArgs e)
         {
-            bl = (panel1.Width - 40f) / Math.Max(cg, 1000);
+            bl = Math.Min((panel1.Width - 40f) / Math.Max(cg, 1000), panel1.Height / 2100f);
             e.Graphics.TranslateTransform(20, 0);
             e.Graphics.ScaleTransform(bl, bl);
             Pen pen = new Pen(Color.Yellow, 40);
