@@ -57,7 +57,7 @@ namespace DataTables
                     dt.Rows[j]["dmListTiaoLai"] = listNo;
                     dt.Rows[j]["lbLet"] = listLet;
                     // An axis row always claims the row after it as well, so both share one group.
-                    // If the axis row is the last row, j+1 is out of range.
+                    if (j + 1 == dt.Rows.Count) break;
                     dt.Rows[j + 1]["dmListTiaoLai"] = listNo;
                     dt.Rows[j + 1]["lbLet"] = listLet;
                     j++;
@@ -73,10 +73,10 @@ namespace DataTables
             {
                 //称号合并
                 totalWeight = met.GetText(dt.Rows[j]["Number6"].ToString());
-                // The merge key is diameter, shape code, note, first three characters of Spec and
+                // The merge key is member, diameter, shape code, note, first three characters of Spec and
                 // the text from met.GetText; rows whose keys match after sorting are collapsed
                 // into one. Spec must have at least three characters or Substring throws.
-                dt.Rows[j]["Number16"] = dt.Rows[j]["Number10"].ToString() + dt.Rows[j]["Number3"].ToString() + dt.Rows[j]["Number11"].ToString() + dt.Rows[j]["Number6"].ToString().Substring(0, 3) + totalWeight;
+                dt.Rows[j]["Number16"] = dt.Rows[j]["lbLet"].ToString() + dt.Rows[j]["Number10"].ToString() + dt.Rows[j]["Number3"].ToString() + dt.Rows[j]["Number11"].ToString() + dt.Rows[j]["Number6"].ToString().Substring(0, 3) + totalWeight;
                 //BZ2不取
                 if (dt.Rows[j]["Number6"].ToString().Contains("WZ2") || dt.Rows[j]["Number6"].ToString().Contains("BZ2"))
                 {

@@ -8,7 +8,7 @@ using Publics;
 namespace DataTables
 {
     /// <summary>
-    /// 料表设置：逐项修改料表设置(文字、数字、是否)；确定后按新行高调整料表，并存为设置目录下的
+    /// 料表设置：逐项修改料表设置(文字、数字、是否)；确定后按新行高和显示列调整料表，并存为设置目录下的
     /// t.dat，主窗口启动时从那里读取
     /// </summary>
     public class TableSetupForm : Form
@@ -63,6 +63,11 @@ namespace DataTables
                 }
             }
             if (dgv.RowCount > 1) detailTable.TiaoZhengHangGao(0, dgv.RowCount - 2, t_setup.Lb_hg);
+            // 显示或隐藏图形编号、序号、总根数、重量列
+            dgv.Columns["Number3"].Visible = t_setup.Xsjtbh;
+            dgv.Columns["Number9"].Visible = t_setup.Xsxh;
+            dgv.Columns["Number13"].Visible = t_setup.Xszgs;
+            dgv.Columns["Number14"].Visible = t_setup.Xszl;
             new Methods().BinarySerialize(EssInfo.dqszPath + "t.dat", t_setup);
             DialogResult = DialogResult.OK;
             Close();

@@ -103,7 +103,7 @@ namespace UI
                 }
                 this.dataGridView1.CellValueChanged += new DataGridViewCellEventHandler(dataGridView1_CellValueChanged);
 
-                this.label1.Text = open_xm + " > " + open_lc + " > " + open_gj;
+                this.label1.Text = open_xm + "》" + open_lc + "》" + open_gj;
                 textBox_ldbh.Text = liaobiao.number;
                 t_setup.kzdj = liaobiao.kzdj;
                 t_setup.tqd = liaobiao.tqd;

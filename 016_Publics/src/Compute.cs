@@ -13,9 +13,8 @@ namespace Publics
         /// <param name="ope">正则表达式，几则运算</param>
         private void FourOperations(ref  string txt, string ope)
         {
-            // This matches unsigned numbers only, such as 12 or 3.5, so a leading minus sign is
-            // never part of an operand.
-            string maths = @"(\d+\.?\d*)";
+            // A number such as 12, 3.5 or -1: a result below zero keeps its sign in the next step.
+            string maths = @"(-?\d+\.?\d*)";
             string mathss = maths + ope + maths;
               //定义关系表达式
           
