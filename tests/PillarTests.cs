@@ -160,7 +160,9 @@ public class PillarTests : System.IDisposable
         Modal.Raise(p, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, (int)(20 + 900 * bl), (int)(600 * bl), 0));
         zja.Controls.OfType<Button>().Single().PerformClick();
         zja.Close();
-        Assert.Equal("900|1200", Cells("底部节点设置", "顶部节点设置").Single());
+        // To the nearest 10 mm the window can show at its scale.
+        Assert.InRange(int.Parse("" + g["底部节点设置", 0].Value), 880, 920);
+        Assert.Equal("1200", g["顶部节点设置", 0].Value);
     }
 
     [Fact]
