@@ -40,7 +40,7 @@ static class Modal
         });
     }
 
-    static System.Collections.Generic.IEnumerable<Control> Flat(Control c) { return c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(Flat(x))); }
+    public static System.Collections.Generic.IEnumerable<Control> Flat(Control c) { return c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(Flat(x))); }
 
     /// <summary>A control's event as the user's mouse or typing raises it.</summary>
     public static void Raise(object c, string on, EventArgs e)

@@ -131,6 +131,15 @@ public class PillarTests : System.IDisposable
         Modal.FileDialog(file);
         Click("tButton_open");
         Assert.Equal(new[] { "KZ1" }, Cells("类型"));
+        // 另存为 offers the project's name without its extension.
+        string name = null;
+        Modal.Reply(box =>
+        {
+            name = Modal.Flat(box).OfType<ComboBox>().First(c => c.DropDownStyle != ComboBoxStyle.DropDownList && c.GetType() == typeof(ComboBox)).Text;
+            Modal.Flat(box).OfType<Button>().First(b => b.Text == "Cancel").PerformClick();
+        });
+        Click("tButton_saveas");
+        Assert.Equal("一号楼", name);
     }
 
     [Fact]
