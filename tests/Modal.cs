@@ -35,9 +35,15 @@ static class Modal
     {
         Reply(box =>
         {
-            Flat(box).OfType<ComboBox>().First(c => ((ComboBox)c).DropDownStyle != ComboBoxStyle.DropDownList && c.GetType() == typeof(ComboBox)).Text = file;
+            FileName(box).Text = file;
             Flat(box).OfType<Button>().First(b => b.Text == "Save" || b.Text == "Open").PerformClick();
         });
+    }
+
+    /// <summary>The file dialog's name box (the type list is a drop-down list).</summary>
+    public static ComboBox FileName(Form box)
+    {
+        return Flat(box).OfType<ComboBox>().First(c => c.DropDownStyle != ComboBoxStyle.DropDownList && c.GetType() == typeof(ComboBox));
     }
 
     public static System.Collections.Generic.IEnumerable<Control> Flat(Control c) { return c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(Flat(x))); }

@@ -135,7 +135,7 @@ public class PillarTests : System.IDisposable
         string name = null;
         Modal.Reply(box =>
         {
-            name = Modal.Flat(box).OfType<ComboBox>().First(c => c.DropDownStyle != ComboBoxStyle.DropDownList && c.GetType() == typeof(ComboBox)).Text;
+            name = Modal.FileName(box).Text;
             Modal.Flat(box).OfType<Button>().First(b => b.Text == "Cancel").PerformClick();
         });
         Click("tButton_saveas");
