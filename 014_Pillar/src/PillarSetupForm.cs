@@ -11,13 +11,11 @@ namespace Pillar
     {
         public PillarSetup p_setup;
         public GlobalSetup g_setup;
-        DataGridView dgv;//柱表
         DataGridView dataGridView1 = new DataGridView();
         Methods met = new Methods();
 
         public PillarSetupForm(DataGridView dgv)
         {
-            this.dgv = dgv;
             Text = "设置";
             ClientSize = new Size(360, 520);
             StartPosition = FormStartPosition.CenterScreen;
