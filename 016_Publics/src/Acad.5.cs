@@ -388,8 +388,6 @@ namespace Publics
                     if (!str.Contains("根") && System.Text.RegularExpressions.Regex.IsMatch(str, reg)) //不能出现根
                     {
                         System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(str, reg);
-                        // The pattern defines no groups named v or g, so both values are empty
-                        // here.
                         jiemian = m.Groups["v"].Value + "×" + m.Groups["g"].Value;
                         yizx = true;
                     }
@@ -398,9 +396,7 @@ namespace Publics
                     if (System.Text.RegularExpressions.Regex.IsMatch(str, reg))
                     {
                         System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(str, reg);
-                        // The lookahead pattern has no capture group, so Groups[1] is empty and
-                        // int.Parse throws; the catch below then skips the rest of this text.
-                        sl = int.Parse(m.Groups[1].Value);
+                        sl = int.Parse(m.Value);
                         yizx = true;
                     }
                     // Only texts not already recognised as mark, span, size or count are tested as
@@ -417,9 +413,8 @@ namespace Publics
                         if (System.Text.RegularExpressions.Regex.IsMatch(strgj, reg))
                         {
                             System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(strgj, reg);
-                            gujin = m.Groups["v"].Value + m.Groups["g"].Value + "根" + m.Groups["c"].Value;
-                            if (m.Groups["f"].Value != "") gujin = gujin + "/" + m.Groups["f"].Value;
-                            gujin = gujin + m.Groups["n"].Value;
+                            // Rebuilt as the stirrup data reads it, e.g. "C10@100/200(2)".
+                            gujin = m.Groups["v"].Value + m.Groups["g"].Value + m.Groups["c"].Value + m.Groups["f"].Value + "@" + m.Groups["s"].Value + m.Groups["m"].Value + m.Groups["n"].Value;
                             c_Text.Color = color;
                             continue;
                         }

@@ -1179,6 +1179,30 @@ namespace Publics
             return result;
         }
         /// <summary>
+        /// 多排标注转换 6C25 4/2 => 4C25/2C25; 旧参数 6C25(x4) 每排4根, 外排排满: 上部 4C25/2C25, 下部 2C25/4C25
+        /// </summary>
+        /// <param name="bw">上部/下部</param>
+        /// <param name="pj">配筋</param>
+        /// <returns>每排以/分隔, 其它配筋原样返回</returns>
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] 
+        public string dpbzzh(string bw, string pj)
+        {
+            Match m = Regex.Match(pj, @"^(\d+)([A-Zn]\d+)\s*(?:\([xX]([1-9]\d*)\)?|(\d+(?:/\d+)+))$");
+            if (!m.Success) return pj;
+            List<string> ps = new List<string>();
+            if (m.Groups[3].Success)
+            {
+                int k = int.Parse(m.Groups[3].Value);
+                for (int n = int.Parse(m.Groups[1].Value); n > 0; n -= k) ps.Add(Math.Min(k, n) + m.Groups[2].Value);
+                if (bw == "下部") ps.Reverse();
+            }
+            else
+            {
+                foreach (string s in m.Groups[4].Value.Split('/')) ps.Add(s + m.Groups[2].Value);
+            }
+            return string.Join("/", ps);
+        }
+        /// <summary>
         /// 3520+70+4*2 =》 4*2
         /// </summary>
         /// <param name="pj"></param>

@@ -177,7 +177,7 @@ namespace Wall
             met.gujinshuju(guj, ref gjjb, ref gjjb2, ref zj, ref zjjj1, ref zjjj3, ref bkzj);
 
             DataRow dr = dt.NewRow();
-            dr[1] = (kuan - lcbhc * 2) + "X" + (gao - sxbhc * 2);
+            dr[1] = (kuan - lcbhc * 2) + ";" + (gao - sxbhc * 2);
             dr[2] = gjjb2 + zj;
             dr[3] = 4202;
             int glgs = 0;
@@ -192,10 +192,10 @@ namespace Wall
                 bz = "双面";
             }
             gjjb = this.gujinshuliang(guj, gao, zjjj1, zjjj3) + glgs;
-            // When more than one beam shares the row, the count is written as "per-beam+beam
+            // When more than one beam shares the row, the count is written as "per-beam*beam
             // count".
             if (gjsl > 1)
-                dr[4] = gjjb + "+" + gjsl;
+                dr[4] = gjjb + "*" + gjsl;
             else
                 dr[4] = gjjb;
 
@@ -221,14 +221,14 @@ namespace Wall
                 // division by (mjgs - 1) fails.
                 int gjcd = met.ceiling(gg / (mjgs - 1) * (mjgs % 2 + 1) + gdmj + zj * 2 + 10, 10);
                 dr = dt.NewRow();
-                dr[1] = gjcd + "X" + (gao - sxbhc * 2);
+                dr[1] = gjcd + ";" + (gao - sxbhc * 2);
                 dr[2] = gjjb2 + zj;
                 dr[3] = 4202;
                 // The side stirrups number bkzj/2 - 1 sets per stirrup position, so a 6-leg
                 // stirrup gives 2 extra closed hoops.
                 glgs = gjjb * (bkzj / 2 - 1);
                 if (gjsl > 1)
-                    dr[4] = glgs + "+" + gjsl;
+                    dr[4] = glgs + "*" + gjsl;
                 else
                     dr[4] = glgs;
                 dr[5] = "G@150/200+侧面直径修正50.4";
@@ -242,7 +242,7 @@ namespace Wall
                 dr[2] = gjjb2 + zj;
                 dr[3] = 4221;
                 if (gjsl > 1)
-                    dr[4] = gjjb + "+" + gjsl;
+                    dr[4] = gjjb + "*" + gjsl;
                 else
                     dr[4] = gjjb;
                 dr[5] = "N@150/200+侧面直径修正44.1";
@@ -278,7 +278,7 @@ namespace Wall
             // one tie per spacing.
             if (zksl == 0) zksl = 2;
             if (gjsl > 1)
-                dr[4] = gjjb * zksl / 2 + "+" + gjsl;
+                dr[4] = gjjb * zksl / 2 + "*" + gjsl;
             else
                 dr[4] = gjjb * zksl / 2;
             dr[5] = "@" + lgjj;
@@ -338,11 +338,11 @@ namespace Wall
             }
             DataRow dr = dt.NewRow();
 
-            dr[1] = (mgg > 0 ? mgg + "+" : "") + gjcd + (mhh > 0 ? "+" + mhh : "");
+            dr[1] = (mgg > 0 ? mgg + ";" : "") + gjcd + (mhh > 0 ? ";" + mhh : "");
             dr[2] = gjb2 + zj;
             dr[3] = met.Lzjdybh(bw, gjb2, mgg, mhh);  //简单表号，根据不同的钢筋进行编号，按钢筋种类统计
             if (gjsl > 1)
-                dr[4] = gjjb + "+" + gjsl;
+                dr[4] = gjjb + "*" + gjsl;
             else
                 dr[4] = gjjb;
             dr[5] = bw + ps + "筋";
@@ -369,7 +369,7 @@ namespace Wall
 
             DataRow dr = dt.NewRow();
 
-            dr[1] = (mgg > 0 ? mgg + "+" : "") + gjcd + (mhh > 0 ? "+" + mhh : "");
+            dr[1] = (mgg > 0 ? mgg + ";" : "") + gjcd + (mhh > 0 ? ";" + mhh : "");
             dr[2] = gjjb2 + zj;
             dr[3] = met.Lzjdybh("下部", gjjb2, mgg, mhh);
             // A "+" spec with no count derives the count from the height: ceiling((height - 100) /
@@ -379,7 +379,7 @@ namespace Wall
                 gjjb = met.ceiling((float)(gao - 100) / jj-0.7, 1) * 2;
             }
             if (gjsl > 1)
-                dr[4] = gjjb + "+" + gjsl;
+                dr[4] = gjjb + "*" + gjsl;
             else
                 dr[4] = gjjb;
             dr[5] = "G";
@@ -477,11 +477,11 @@ namespace Wall
             }
 
             DataRow dr = dt.NewRow();
-            dr[1] = (mgg > 0 ? mgg + "+" : "") + gjcd + (mhh > 0 ? "+" + mhh : "");
+            dr[1] = (mgg > 0 ? mgg + ";" : "") + gjcd + (mhh > 0 ? ";" + mhh : "");
             dr[2] = gjb2 + zj;
             dr[3] = met.Lzjdybh(bw, gjb2, mgg, mhh);  //简单表号，根据不同的钢筋进行编号
             if (gjsl > 1)
-                dr[4] = gjjb + "+" + gjsl;
+                dr[4] = gjjb + "*" + gjsl;
             else
                 dr[4] = gjjb;
             dr[5] = bw + ps + "筋";

@@ -395,13 +395,13 @@ namespace Wall
             dybh = qsjxh(met.gjjb(pj), d1, 0);
             jtxs = met.jtxs(met.gjzj(pj), w_setup.jtxs);
             DataRow loudayinqiang = dt.NewRow();
-            loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + (jcncd + (int)jd1) + ((jtxs == "左右") ? "首*2" : "");
+            loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + (jcncd + (int)jd1) + ((jtxs == "左右") ? "首*2" : "");
             loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
             if (gjsl > 1) loudayinqiang[4] = gs1 + "*" + gjsl; else loudayinqiang[4] = gs1;
             loudayinqiang[5] = "墙长" + jcncd + "高度" + jj; loudayinqiang[7] = 1;
             dt.Rows.Add(loudayinqiang);
             loudayinqiang = dt.NewRow();
-            loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + (jcncd + (int)jd2) + ((jtxs == "左右") ? "首*2" : "");
+            loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + (jcncd + (int)jd2) + ((jtxs == "左右") ? "首*2" : "");
             loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
             if (gjsl > 1) loudayinqiang[4] = gs2 + "*" + gjsl; else loudayinqiang[4] = gs2;
             loudayinqiang[5] = "";
@@ -453,12 +453,12 @@ namespace Wall
             if (dmw == 0 || gjfl == "边骨加竖" || (gjfl == "定高加竖" && bw == "外墙"))
             {
                 DataRow loudayinqiang = dt.NewRow();
-                loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + (int)(jcncd + jd1 + cg) + ((jtxs == "左右") ? "首*2" : "");
+                loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + (int)(jcncd + jd1 + cg) + ((jtxs == "左右") ? "首*2" : "");
                 loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
                 if (gjsl > 1) loudayinqiang[4] = gs1 + "*" + gjsl; else loudayinqiang[4] = gs1; loudayinqiang[5] = bz; loudayinqiang[7] = 1;
                 dt.Rows.Add(loudayinqiang);
                 loudayinqiang = dt.NewRow();
-                loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + (int)(jcncd + jd2 + cg) + ((jtxs == "左右") ? "首*2" : "");
+                loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + (int)(jcncd + jd2 + cg) + ((jtxs == "左右") ? "首*2" : "");
                 loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
                 if (gjsl > 1) loudayinqiang[4] = gs2 + "*" + gjsl; else loudayinqiang[4] = gs2; loudayinqiang[7] = 1;
                 dt.Rows.Add(loudayinqiang);
@@ -466,7 +466,7 @@ namespace Wall
             else
             {
                 DataRow loudayinqiang = dt.NewRow();
-                loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + (jcncd + cg - w_setup.qdbhc) + (d5 > 0 ? "," + d5 : "");
+                loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + (jcncd + cg - w_setup.qdbhc) + (d5 > 0 ? ";" + d5 : "");
                 loudayinqiang[2] = gg; loudayinqiang[3] = qsjxh(met.gjjb(pj), d1, d5);
                 // These kind and side combinations swap to the reversed-orientation code
                 // regardless of the d1/d5 result.
@@ -527,7 +527,7 @@ namespace Wall
                     gs2 = met.ceiling((gs / 2.0 + 0.1), 1);
                 }
                 DataRow loudayinqiang = dt.NewRow();
-                loudayinqiang[1] = dcsj[0] + (gs_ggg != "" ? "," + gs_ggg : ",") + (gs_ehso != "" ? "," + gs_ehso : "");
+                loudayinqiang[1] = dcsj[0] + (gs_ggg != "" ? ";" + gs_ggg : ";") + (gs_ehso != "" ? ";" + gs_ehso : "");
                 loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
                 if (gjsl > 1) loudayinqiang[4] = gs1 + "*" + gjsl; else loudayinqiang[4] = gs1;
                 loudayinqiang[5] = bz; loudayinqiang[6] = (gs_ggg != "" ? gs_ggg : jtxs) + "单槽"; loudayinqiang[7] = 1;
@@ -535,7 +535,7 @@ namespace Wall
                 if (dcsj.Length > 1)
                 {
                     loudayinqiang = dt.NewRow();
-                    loudayinqiang[1] = dcsj[1] + (gs_ggg != "" ? "," + gs_ggg : ",") + (gs_ehso != "" ? "," + gs_ehso : "");
+                    loudayinqiang[1] = dcsj[1] + (gs_ggg != "" ? ";" + gs_ggg : ";") + (gs_ehso != "" ? ";" + gs_ehso : "");
                     loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
                     if (gjsl > 1) loudayinqiang[4] = gs2 + "*" + gjsl; else loudayinqiang[4] = gs2;
                     loudayinqiang[6] = (gs_ggg != "" ? gs_ggg : jtxs) + "单槽"; loudayinqiang[7] = 1;
@@ -545,7 +545,7 @@ namespace Wall
             else
             {
                 DataRow loudayinqiang = dt.NewRow();
-                loudayinqiang[1] = (cg + gs_tqcs) + (gs_ggg != "" ? "," + gs_ggg : ",") + (gs_ehso != "" ? "," + gs_ehso : "");
+                loudayinqiang[1] = (cg + gs_tqcs) + (gs_ggg != "" ? ";" + gs_ggg : ";") + (gs_ehso != "" ? ";" + gs_ehso : "");
                 loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
                 if (gjsl > 1) loudayinqiang[4] = gs + "*" + gjsl; else loudayinqiang[4] = gs;
                 loudayinqiang[5] = bz; loudayinqiang[6] = (gs_ggg != "" ? gs_ggg : jtxs) + "单槽"; loudayinqiang[7] = 1;
@@ -593,13 +593,13 @@ namespace Wall
             }
 
             DataRow loudayinqiang = dt.NewRow();
-            loudayinqiang[1] = (cg - jd1 - w_setup.qdbhc + gs_tqcs) + (d5 > 0 ? "," + d5 : ",") + (gs_ggg != "" ? "," + gs_ggg : "");
+            loudayinqiang[1] = (cg - jd1 - w_setup.qdbhc + gs_tqcs) + (d5 > 0 ? ";" + d5 : ";") + (gs_ggg != "" ? ";" + gs_ggg : "");
             loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
             if (gjsl > 1) loudayinqiang[4] = gs1 + "*" + gjsl; else loudayinqiang[4] = gs1;
             loudayinqiang[5] = bz; loudayinqiang[6] = (gs_ggg != "" ? gs_ggg : jtxs) + "单槽"; loudayinqiang[7] = 1;
             dt.Rows.Add(loudayinqiang);
             loudayinqiang = dt.NewRow();
-            loudayinqiang[1] = (cg - jd2 - w_setup.qdbhc + gs_tqcs) + (d5 > 0 ? "," + d5 : ",") + (gs_ggg != "" ? "," + gs_ggg : "");
+            loudayinqiang[1] = (cg - jd2 - w_setup.qdbhc + gs_tqcs) + (d5 > 0 ? ";" + d5 : ";") + (gs_ggg != "" ? ";" + gs_ggg : "");
             loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
             if (gjsl > 1) loudayinqiang[4] = gs2 + "*" + gjsl; else loudayinqiang[4] = gs2;
             loudayinqiang[5] = bz; loudayinqiang[6] = (gs_ggg != "" ? gs_ggg : jtxs) + "单槽"; loudayinqiang[7] = 1;
@@ -704,7 +704,7 @@ namespace Wall
                 }
                 dybh = int.Parse(qspjxh(met.gjjb(pj), spjxs).ToString().Substring(0, 5));
                 DataRow loudayinqiang = dt.NewRow();
-                loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + d3 + (d5 > 0 ? "," + d5 : "");
+                loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + d3 + (d5 > 0 ? ";" + d5 : "");
                 loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
                 if (gjsl > 1) loudayinqiang[4] = gs + "*" + gjsl; else loudayinqiang[4] = gs;
                 loudayinqiang[5] = "水平龙骨" + jj;
@@ -717,7 +717,7 @@ namespace Wall
                 dybh = int.Parse(qspjxh(met.gjjb(pj), spjxs).ToString().Substring(5));
             }
             DataRow _loudayinqiang = dt.NewRow();
-            _loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + d3 + (d5 > 0 ? "," + d5 : "");
+            _loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + d3 + (d5 > 0 ? ";" + d5 : "");
             _loudayinqiang[2] = gg; _loudayinqiang[3] = dybh;
             if (gjsl > 1) _loudayinqiang[4] = gs + "*" + gjsl; else _loudayinqiang[4] = gs;
             _loudayinqiang[5] = "水平龙骨" + jj;
@@ -749,7 +749,7 @@ namespace Wall
                 dybh = qspjxh(met.gjjb(pj), d1, d5); //订货编号为左右订货编号
                 d1 = Math.Abs(d1); d5 = Math.Abs(d5);
                 DataRow loudayinqiang = dt.NewRow();
-                loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + bjc[1] + (d5 > 0 ? "," + d5 : "");
+                loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + bjc[1] + (d5 > 0 ? ";" + d5 : "");
                 loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
                 if (gjsl > 1) loudayinqiang[4] = gs + "*" + gjsl; else loudayinqiang[4] = gs;
                 loudayinqiang[5] = "水平龙骨" + jj;
@@ -771,7 +771,7 @@ namespace Wall
                     dybh = qspjxh(met.gjjb(pj), d1, d5); //订货编号为左右订货编号
                     d1 = Math.Abs(d1); d5 = Math.Abs(d5);
                     DataRow loudayinqiang2 = dt.NewRow();
-                    loudayinqiang2[1] = (d1 > 0 ? d1 + "," : "") + bjc2[1] + (d5 > 0 ? "," + d5 : "");
+                    loudayinqiang2[1] = (d1 > 0 ? d1 + ";" : "") + bjc2[1] + (d5 > 0 ? ";" + d5 : "");
                     loudayinqiang2[2] = gg; loudayinqiang2[3] = dybh;
                     if (gjsl > 1) loudayinqiang2[4] = gs + "*" + gjsl; else loudayinqiang2[4] = gs;
                     loudayinqiang2[5] = "水平龙骨" + jj;
@@ -810,7 +810,7 @@ namespace Wall
             }
             dybh = qspjxh(met.gjjb(pj), spjxs);
             DataRow loudayinqiang = dt.NewRow();
-            loudayinqiang[1] = (d1 > 0 ? d1 + "," : "") + d3 + (d5 > 0 ? "," + d5 : "");
+            loudayinqiang[1] = (d1 > 0 ? d1 + ";" : "") + d3 + (d5 > 0 ? ";" + d5 : "");
             loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
             if (gjsl > 1) loudayinqiang[4] = gs + "*" + gjsl; else loudayinqiang[4] = gs;
             loudayinqiang[5] = "水平龙骨" + jj;
@@ -845,7 +845,7 @@ namespace Wall
                 if (gs == 0) gs = shujingenshu(jj);                                  //有数竖龙骨表面根数
                 dybh = met.yjxh(met.gjjb(pj), cj[0], cj[2]);
                 DataRow loudayinqiang = dt.NewRow();
-                loudayinqiang[1] = (cj[0] > 0 ? cj[0] + "," : "") + cj[1] + (cj[2] > 0 ? "," + cj[2] : "");
+                loudayinqiang[1] = (cj[0] > 0 ? cj[0] + ";" : "") + cj[1] + (cj[2] > 0 ? ";" + cj[2] : "");
                 loudayinqiang[2] = gg; loudayinqiang[3] = dybh;
                 if (gjsl > 1) loudayinqiang[4] = gs + "*" + gjsl; else loudayinqiang[4] = gs;
                 loudayinqiang[5] = "附加件" + jj;
@@ -867,7 +867,7 @@ namespace Wall
             if (bw == "内墙")
             {
 
-                loudayinqiang[1] = zj * 15 + "," + (qc - (ldbhc > 0 ? ldbhc : 120)) + "," + zj * 15; loudayinqiang[3] = 10101;
+                loudayinqiang[1] = zj * 15 + ";" + (qc - (ldbhc > 0 ? ldbhc : 120)) + ";" + zj * 15; loudayinqiang[3] = 10101;
             }
             else
             {

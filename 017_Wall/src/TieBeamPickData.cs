@@ -277,7 +277,7 @@ namespace Wall
                     else
                         dianliebiao1.Add(met.ceiling(Math.Max(ii, jj), 5));
                 }
-                chi = string.Join<int>(" ", dianliebiao1);
+                chi = string.Join<int>("+", dianliebiao1);
                 t_llcc.Text = chi;
                 t_lh.Text = lh;
                 t_jm.Text = jm;
@@ -313,7 +313,7 @@ namespace Wall
             // first '#') equals t_lh and whose 增强连梁 cell is empty are filled.
             for (int i = rowIndex; i < dgv.RowCount - 1; i++)
             {
-                string beamNo = (string)dgv["连梁号", i].Value ?? "";
+                string beamNo = (string)dgv["编号", i].Value ?? "";
                 if (checkBox_dybh.Checked && beamNo.IndexOf('#') > 0)
                 {
                     int ind = beamNo.IndexOf('#');
@@ -322,24 +322,24 @@ namespace Wall
                 // The unchecked case writes every row from rowIndex on, which is only the newly
                 // added row.
                 if (!checkBox_dybh.Checked || beamNo.Equals(t_lh.Text)
-                    && string.IsNullOrEmpty((string)dgv["增强连梁", i].Value))
+                    && string.IsNullOrEmpty((string)dgv["连梁类型", i].Value))
                 {
                     if (!checkBox_dybh.Checked)
                     {
-                        dgv["连梁号", i].Value = t_lh.Text;
+                        dgv["编号", i].Value = t_lh.Text;
                     }
                     dgv["位置", i].Value = t_wz.Text;
-                    dgv["增强连梁", i].Value = checkBox_ll.Checked ? "HL" : "";
-                    dgv["编辑", i].Value = sl;
-                    dgv["计算长度", i].Value = t_llcc.Text;
-                    dgv["截面", i].Value = t_jm.Text;
-                    dgv["箍筋", i].Value = t_guj.Text;
-                    dgv["腰筋", i].Value = t_mj.Text;
-                    dgv["底筋", i].Value = t_dj.Text;
-                    dgv["斜筋", i].Value = t_spj.Text;
-                    dgv["拉勾", i].Value = t_lg.Text;
-                    // The last column is marked "OK" to flag rows filled from this window.
-                    dgv[dgv.ColumnCount - 1, i].Value = "OK";
+                    dgv["连梁类型", i].Value = checkBox_ll.Checked ? "HL" : "";
+                    dgv["连梁数量", i].Value = sl;
+                    dgv["左直锚长度+水平筋长度+右直锚长度", i].Value = t_llcc.Text;
+                    dgv["截面宽×高", i].Value = t_jm.Text;
+                    dgv["S2腰筋(附加筋)", i].Value = t_guj.Text;
+                    dgv["S1主筋", i].Value = t_mj.Text;
+                    dgv["S3底筋", i].Value = t_dj.Text;
+                    dgv["S11面筋", i].Value = t_spj.Text;
+                    dgv["拉筋", i].Value = t_lg.Text;
+                    // The last column is ticked "√" so that LianLiang takes rows filled from this window.
+                    dgv[dgv.ColumnCount - 1, i].Value = "√";
                     found = true;
                 }
             }

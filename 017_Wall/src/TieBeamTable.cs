@@ -11,9 +11,10 @@ namespace Wall
         public void NewTable(DataGridView dgv)
         {
             this.dgv = dgv;
-            string[] columnHead = new string[] { "ID", "连梁编号", "图纸编号", "所在楼层", "结构层高", "连梁高度H", "建筑标高", "起始H1", "起始H2", "起始H3", "宽度B", "跨度(跨中)", "端点核心筒可调值a1'", "端点核心筒可调值a1''", "宽度偏移值BC", "通长配筋", "墙侧截断" };
-            int[] columnWidth = new int[] { 60, 45, 45, 50, 45, 120, 70, 100, 100, 100, 60, 80, 55, 55, 45, 60, 50, 50 };
-            string[] columnName = new string[] { "ID", "D1", "D2", "D3", "D4", "D5", "D6", "D7", "D8", "D9", "D10", "D11", "D12", "D13", "D14", "D15", "D16" };
+            // LianLiang reads the columns by these names; the headers show the same names.
+            string[] columnHead = new string[] { "工法", "编号", "位置", "连梁类型", "连梁数量", "左直锚长度+水平筋长度+右直锚长度", "截面宽×高", "S2腰筋(附加筋)", "S1主筋", "S3底筋", "S11面筋", "拉筋", "保护层厚度（上、下/两侧）", "连梁保护层厚度", "S11腰筋镜像长度", "S11腰筋镜像", "计算" };
+            int[] columnWidth = new int[] { 45, 60, 45, 60, 45, 150, 70, 100, 80, 80, 80, 70, 80, 60, 70, 50, 45 };
+            string[] columnName = columnHead;
 
 
             //创建数据表
@@ -31,6 +32,8 @@ namespace Wall
             DataGridViewCheckBoxColumn dcc = new DataGridViewCheckBoxColumn();
             dcc.HeaderText = columnHead[columnHead.Length - 1];
             dcc.Width = columnWidth[columnHead.Length - 1];
+            // LianLiang takes the rows ticked "√".
+            dcc.TrueValue = "√";
             // The last header becomes a tick-box column at index 16, after the 16 text columns;
             // its width is also read by that index.
             dgv.Columns.Insert(columnHead.Length - 1, dcc);

@@ -15,9 +15,9 @@ namespace Wall
         public void NewTable(System.Windows.Forms.DataGridView dgv)   //初始化表格
         {
             this.dgv = dgv;   //传入参数
-            string[] sHeadersTextName = new string[] { "构件名称", "截面宽(mm)", "截面高(mm)", "砼强度等级", "保护层厚度(mm)", "间距(mm)", "根数", "底筋值", "通长筋", "额外角筋", "架立筋(上/下)", "侧面筋", "侧面筋根数", "水平丝", "垂直丝", "水平分解", "垂直分解", "對拉钩", "水平距", "垂直距", "构件布置路径", "XY坐标", "m3", "阴影(外)", "阴影(内)", "选择" };
-            int[] iHeaderWidth = new int[] { 60, 45, 45, 50, 45, 45, 45, 45, 100, 45, 110, 70, 70, 80, 60, 60, 50, 40, 45, 45, 45, 45, 60, 50, 50, 50};
-            string[] sHeaderColName = new string[] { "xm_bw", "kdz", "hdz", "jgtqd", "bhc", "jj", "gs", "djz", "tqj", "ewjj", "jlj", "cmj", "cmjgs", "spss", "czss", "spfj", "czfj", "dlg", "spj", "czj", "gxlj", "xyzb", "area", "yinying1", "yinying2", "xz" };
+            string[] sHeadersTextName = new string[] { "骨架类型", "编号", "形式", "数量", "标高", "梁高板厚", "墙长", "墙厚", "形式15", "竖筋", "水平筋", "裂缝控制", "两端扣减", "浪沟", "附加件1", "附加件2", "定高加焦件", "提高根数", "插件木方", "插件内差", "插接差1", "插接差2", "地木方", "地槽深度", "选择" };
+            int[] iHeaderWidth = new int[] { 60, 45, 45, 45, 45, 45, 100, 45, 60, 70, 70, 45, 45, 80, 60, 60, 60, 45, 60, 60, 50, 50, 50, 50, 50 };
+            string[] sHeaderColName = new string[] { "gjfl", "bianhao", "spjxs", "gjsl", "cg", "bh", "wlc", "wgd", "xs15", "nxb", "nspjsj", "lcbhc", "ldbhc", "lgsj", "fjjg1", "fjjg2", "dingaojiaojiajin", "tigao", "cdgg", "cdhjgg", "tjcdj", "tjcdj2", "dmf", "dccd", "xz" };
 
             // Every column except the last becomes a plain text column that cannot be sorted, so
             // row order stays as entered.
@@ -33,6 +33,8 @@ namespace Wall
             DataGridViewCheckBoxColumn chColum = new DataGridViewCheckBoxColumn();
             chColum.HeaderText = sHeadersTextName[sHeadersTextName.Length - 1];
             chColum.Width = iHeaderWidth[sHeadersTextName.Length - 1];
+            // Qiang takes the rows whose tick holds this marker.
+            chColum.TrueValue = "遥遥领先";
             // The checkbox goes at the last index because the loop above stops one short, so the
             // three arrays must stay the same length and the checkbox column gets no Name.
             dgv.Columns.Insert(sHeadersTextName.Length - 1, chColum);
@@ -41,13 +43,13 @@ namespace Wall
             dgv.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
             dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
             dgv.DefaultCellStyle.WrapMode = DataGridViewTriState.True; //设置单元格文本自动换行
-            // Indices 14 to 16 follow column order: the vertical wire and the two breakdown
-            // columns. Reordering the arrays moves which columns this hides.
+            // Indices 14 to 16 follow column order: the two extra pieces and the fixed-height
+            // piece. Reordering the arrays moves which columns this hides.
             for (int i = 14; i < 17; i++)
             {
                 dgv.Columns[i].Visible = w_setup.xsfjj;
             }
-            // Indices 17 to 22 cover the hook through the m3 column; w_setup must be assigned
+            // Indices 17 to 22 cover the raised count through the floor timber; w_setup must be assigned
             // before NewTable or this throws.
             for (int i = 17; i < 23; i++)
             {
@@ -97,7 +99,7 @@ namespace Wall
             kzdj = 3;
             // Kept as text so a percentage such as "37%" can be stored.
             tqd = "37%";   //第一根距侧面的间距
-            mgcs = "1";   //每个框架梁面的层数
+            mgcs = "29,28,34,41";   //锚固长度倍数, 按级别A,B,C,D (同楼板)
             djxs = 1.4f;
             mrbhc = 25;
             gjsxbhc = 25;

@@ -588,7 +588,7 @@ namespace Wall
             w_setup.fzjq = checkBox_fzjq.Checked;
             // The settings are written to the current-settings folder before the grid is saved to
             // w_setup.xm_bw.
-            met.BinarySerialize(EssInfo.dqszPath + "/墙本层配筋设置.w", w_setup);
+            met.BinarySerialize(EssInfo.dqszPath + "墙本层配筋设置.w", w_setup);
 
             cad.SetWindow(1);
             met.BinarySerialize(w_setup.xm_bw, met.DataGridViewToDataTable(dgv));
@@ -810,7 +810,7 @@ namespace Wall
             for (int k = 1; k < 100; k++)
             {
                 List<double> points = new List<double>();
-                xy = cad.ClickSelectPoint("拾取第一点");
+                try { xy = cad.ClickSelectPoint("拾取第一点"); } catch { xy = null; }
                 if (xy == null) { break; }
                 points.Add(xy[0]);
                 points.Add(xy[1]);
@@ -1073,28 +1073,28 @@ namespace Wall
             {
                 for (int i = 0; i < dgv.RowCount; i++)
                 {
-                    if (dgv["总长度", i].Value != null && dgv["总长度", i].Value.ToString() != "")
+                    if (dgv["wlc", i].Value != null && dgv["wlc", i].Value.ToString() != "")
                     {
-                        if (dgv["XW", i].Value != null && dgv["XW", i].Value.ToString() == xs &&
-                            dgv["QH", i].Value != null && dgv["QH", i].Value.ToString() == textBox_qh.Text &&
-                            dgv["CG", i].Value != null && dgv["CG", i].Value.ToString() == textBox_cg.Text &&
-                            dgv["SPJ", i].Value != null && dgv["SPJ", i].Value.ToString() == textBox_spj.Text)
+                        if (dgv["spjxs", i].Value != null && dgv["spjxs", i].Value.ToString() == xs &&
+                            dgv["wgd", i].Value != null && dgv["wgd", i].Value.ToString() == textBox_qh.Text &&
+                            dgv["cg", i].Value != null && dgv["cg", i].Value.ToString() == textBox_cg.Text &&
+                            dgv["nspjsj", i].Value != null && dgv["nspjsj", i].Value.ToString() == textBox_spj.Text)
                         {
                             // A row with no PJ value matches only an empty xs15.
-                            if ((dgv["PJ", i].Value == null && xs15 == "") ||
-                            (dgv["PJ", i].Value != null && dgv["PJ", i].Value.ToString() == xs15))
+                            if ((dgv["xs15", i].Value == null && xs15 == "") ||
+                            (dgv["xs15", i].Value != null && dgv["xs15", i].Value.ToString() == xs15))
                             {
                                 int qc1 = met.szlj(qc);
-                                int qc2 = met.szlj(dgv["总长度", i].Value.ToString());
+                                int qc2 = met.szlj(dgv["wlc", i].Value.ToString());
                                 string[] ss = qc.Split('+');
-                                string[] ss2 = dgv["总长度", i].Value.ToString().Split('+');
+                                string[] ss2 = dgv["wlc", i].Value.ToString().Split('+');
                                 // Totals must agree by met.szlj and the second segments must be
                                 // equal. Two walls with the same sum but different spans stay
                                 // distinct.
                                 if (qc1 == qc2 && ss[1] == ss2[1])
                                 {
-                                    dimText = dgv["bzwb", i].Value.ToString();
-                                    dgv["WCL", i].Value = int.Parse(dgv["WCL", i].Value.ToString()) + 1;
+                                    dimText = dgv["bianhao", i].Value.ToString();
+                                    dgv["gjsl", i].Value = int.Parse(dgv["gjsl", i].Value.ToString()) + 1;
                                     break;
                                 }
                             }
@@ -1122,9 +1122,9 @@ namespace Wall
             }
             for (i = xx[0] - 1; i >= 0; i--)
             {
-                if (dgv["bzwb", i].Value != null)
+                if (dgv["bianhao", i].Value != null)
                 {
-                    xx[1] = (int)met.TextToNum(dgv["bzwb", i].Value.ToString());
+                    xx[1] = (int)met.TextToNum(dgv["bianhao", i].Value.ToString());
                     break;
                 }
             }
@@ -1136,25 +1136,25 @@ namespace Wall
             // A row is appended, but the values are written at newRow, the first blank row found
             // by Row_Number.
             dgv.Rows.Add();
-            dgv["bzwb", newRow].Value = bzwb;
-            dgv["XW", newRow].Value = xs;
-            dgv["WCL", newRow].Value = 1;
-            dgv["总长度", newRow].Value = qc;
-            dgv["PJ", newRow].Value = xs15;
-            dgv["QH", newRow].Value = textBox_qh.Text;
-            dgv["BW", newRow].Value = w_setup.bw;
-            dgv["CG", newRow].Value = textBox_cg.Text;
-            dgv["HGH", newRow].Value = w_setup.lghbh;
-            dgv["SJ", newRow].Value = textBox_sj.Text;
-            dgv["SPJ", newRow].Value = textBox_spj.Text;
-            dgv["LG", newRow].Value = w_setup.lg;
-            dgv["CJMW", newRow].Value = w_setup.cjmw;
-            dgv["JCNCD", newRow].Value = w_setup.jcncd;
-            dgv["JD1", newRow].Value = w_setup.jd1;
-            dgv["JD2", newRow].Value = w_setup.jd2;
-            dgv["DMW", newRow].Value = w_setup.dmw;
-            dgv["LCKJ", newRow].Value = textBox_lckj.Text;
-            dgv["LDKJ", newRow].Value = comboBox_ldkj.Text;
+            dgv["bianhao", newRow].Value = bzwb;
+            dgv["spjxs", newRow].Value = xs;
+            dgv["gjsl", newRow].Value = 1;
+            dgv["wlc", newRow].Value = qc;
+            dgv["xs15", newRow].Value = xs15;
+            dgv["wgd", newRow].Value = textBox_qh.Text;
+            dgv["gjfl", newRow].Value = w_setup.bw;
+            dgv["cg", newRow].Value = textBox_cg.Text;
+            dgv["bh", newRow].Value = w_setup.lghbh;
+            dgv["nxb", newRow].Value = textBox_sj.Text;
+            dgv["nspjsj", newRow].Value = textBox_spj.Text;
+            dgv["lgsj", newRow].Value = w_setup.lg;
+            dgv["cdgg", newRow].Value = w_setup.cjmw;
+            dgv["cdhjgg", newRow].Value = w_setup.jcncd;
+            dgv["tjcdj", newRow].Value = w_setup.jd1;
+            dgv["tjcdj2", newRow].Value = w_setup.jd2;
+            dgv["dmf", newRow].Value = w_setup.dmw;
+            dgv["lcbhc", newRow].Value = textBox_lckj.Text;
+            dgv["ldbhc", newRow].Value = comboBox_ldkj.Text;
             // The last column is assumed to be a check column and starts unticked.
             dgv[dgv.ColumnCount - 1, newRow].Value = false;
         }

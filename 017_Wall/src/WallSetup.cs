@@ -20,7 +20,7 @@ namespace Wall {
 
         public int kzdj = 3;      //受控的单击
         public string tqd = "HPB300";
-        public string mgcs = "D64@150";
+        public string mgcs = "29,28,34,41"; //锚固长度倍数, 按级别A,B,C,D (同楼板)
         /// <summary>
         /// Float field with default 1.4; djxs1 further down holds a separate string value.
         /// </summary>
@@ -30,7 +30,7 @@ namespace Wall {
         public int qdbhc = 50;
 
         public string spjdbwz = "包住";//上皮筋顶部处理
-        public string bjqd = "筏板温筋";  //板筋墙顶
+        public string bjqd = "默认";  //板筋墙顶 默认(四舍五入), 进, 或两端扣减毫米数
 
         public string jtxs = "2@100";
         public HashSet<string> ldwz = new HashSet<string>(); //楼顶位置
