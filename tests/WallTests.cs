@@ -24,7 +24,7 @@ public class WallTests : System.IDisposable
     {
         TableSetup setup = new TableSetup();
         setup.SetValue(setup);
-        foreach (string w in "6=0.222 10=0.617 12=0.888 25=3.85".Split(' ')) setup.Has_gjzl[w.Split('=')[0]] = w.Split('=')[1];
+        foreach (string w in "6=0.222 10=0.617 12=0.888 20=2.47 25=3.85".Split(' ')) setup.Has_gjzl[w.Split('=')[0]] = w.Split('=')[1];
         setup.Has_lgwg["6"] = "10";
         setup.Has_gkcd["10"] = "24";
         table.t_setup = setup;
@@ -35,6 +35,8 @@ public class WallTests : System.IDisposable
         Acad.NewBoFang();
         Directory.CreateDirectory(dir);
         EssInfo.dqszPath = dir + Path.DirectorySeparatorChar;
+        new Methods().BinarySerialize(dir + "/墙本层配筋设置.w", new WallSetup { xm_bw = dir + "/墙.PILLM" });
+        new Methods().BinarySerialize(dir + "/连梁设置.set", new TieBeamSetup { xm_bw = dir + "/连梁.PILLM" });
     }
 
     public void Dispose() { f.Dispose(); main.Dispose(); EssInfo.dqszPath = dqsz; }
@@ -93,10 +95,75 @@ public class WallTests : System.IDisposable
         // Filled in by hand: the beam or slab height and the trough ties; then ticked.
         g["bh", 0].Value = "100";
         g["lgsj", 0].Value = "C6@600*600";
-        g[g.ColumnCount - 1, 0].Value = "遥遥领先";
+        g[g.ColumnCount - 1, 0].Value = true;
         detail.Rows.Add();
         Click("tButton_生成料表");
         Assert.Equal(new[] { "1|150;3375|C10|4203|15|水平龙骨200", "骨架|2900;|C12|10000|30|>3500高度200", "|160|C6|4220|41|浪沟600*600" }, Sent());
         Assert.Equal(new[] { "3530", "2900", "220" }, Enumerable.Range(1, 3).Select(r => "" + detail["Number11", r].Value));
+    }
+
+    /// <summary>A tie beam's texts, selected together, then its support and span points.</summary>
+    static void TieBeamInCad()
+    {
+        CadDrawing.Open("AcDbText|at=0,0|height=100|text=LL1\nAcDbText|at=0,-200|height=100|text=200-500\nAcDbText|at=0,-400|height=100|text=%%13210@100/200(2)\n"
+            + "AcDbText|at=0,-600|height=100|text=2%%13220\nAcDbText|at=0,-800|height=100|text=2%%13220\nAcDbText|at=0,-1000|height=100|text=2跨",
+            "select all", "point 0,0", "point 300,0", "point 1800,0", "point 2100,0", "cancel");
+    }
+
+    [Fact]
+    public void Tie_beam_picked_in_CAD_goes_to_the_detail_table()
+    {
+        Open(new TieBeamForm());
+        TieBeamInCad();
+        Dialog("t_lg=C6@400", "拾取数据", "加入连梁表");
+        Click("tButton_拾取数据");
+        Assert.Equal("|LL1|60|HL|2|300+1500+300|200×500|C10@100/200(2)|2C20|2C20||C6@400|||||True", string.Join("|", Enumerable.Range(0, 17).Select(c => g[c, 0].Value)));
+        detail.Rows.Add();
+        Click("tButton_生成料表");
+        Assert.Equal(new[] { "LL1|300;2000;300|C20|10202|2*2|上部1筋", "|300;2000;300|C20|10202|2*2|下部1筋", "|150;450|C10|4202|15*2|C10|T100@+|H200@2+", "|170|C6|4220|3*2|@400" }, Sent());
+        Assert.Equal(new[] { "2600", "2600", "1440" }, Enumerable.Range(1, 3).Select(r => "" + detail["Number11", r].Value));
+    }
+
+    [Fact]
+    public void Transfer_beam_bars_come_out_a_row_a_layer_the_outer_layer_full()
+    {
+        Open(new TieBeamForm());
+        g.Rows.Add("", "LL2", "", "转换梁", "1", "600+3000+600", "300×700", "", "6C25 4/2", "6C25(x4)", "", "", "", "", "", "", true);
+        Click("tButton_生成料表");
+        // Anchored straight into the 600 supports less 50 with 15d bends; the inner layer 100 shorter.
+        Assert.Equal(new[] { "LL2|375;4100;375|C25|10202|4|上部1筋", "|375;4000;375|C25|10202|2|上部2筋", "|375;4000;375|C25|10202|2|下部2筋", "|375;4100;375|C25|10202|4|下部1筋" }, Sent());
+    }
+
+    [Fact]
+    public void More_than_ten_walls_need_the_dongle()
+    {
+        Open(new WallForm());
+        for (int i = 0; i < 11; i++) g.Rows.Add();
+        Modal.Press("OK");
+        Click("tButton_生成料表");
+        Assert.Null(sent);
+    }
+
+    [Fact]
+    public void Settings_and_table_are_read_back_by_the_next_window()
+    {
+        Open(new WallForm());
+        WallInCad();
+        Dialog(WallDialog, "拾取数据");
+        Click("tButton_拾取数据");
+        Open(new WallForm());
+        Assert.Equal("200+3000+200", g["wlc", 0].Value);
+        string[] kept = null;
+        Modal.Reply(box => { kept = "textBox_cg textBox_lckj comboBox_zwz".Split(' ').Select(n => box.Controls.Find(n, true)[0].Text).ToArray(); box.Close(); });
+        Click("tButton_拾取数据");
+        Assert.Equal(new[] { "2900", "50", "10d,10d" }, kept);
+        // The tie beam's covers, set in 设置.
+        Open(new TieBeamForm());
+        Dialog("textBox_gjsxbhc=30");
+        Click("tButton_setup");
+        Open(new TieBeamForm());
+        Modal.Reply(box => { kept = new[] { box.Controls.Find("textBox_gjsxbhc", true)[0].Text }; box.Close(); });
+        Click("tButton_setup");
+        Assert.Equal(new[] { "30" }, kept);
     }
 }

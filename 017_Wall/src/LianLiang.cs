@@ -498,11 +498,11 @@ namespace Wall
             this.dgv = dgv;
             this.dt = dt;
             int x = dgv.ColumnCount-1;  //最后一列为计算复选框
-            // RowCount - 1 skips the grid's new-row placeholder. The last column must hold "√" for
+            // RowCount - 1 skips the grid's new-row placeholder. The last column must be ticked for
             // the row to be processed; a null there throws before the try block is entered.
             for (int i = 0; i < dgv.RowCount - 1; i++)
             {
-                if (dgv["连梁数量", i].Value != null && dgv[x, i].Value.ToString() == "√") //这一行数据不为空时列出明细表
+                if (dgv["连梁数量", i].Value != null && dgv[x, i].Value.ToString() == "True") //这一行数据不为空时列出明细表
                 {
                     try
                     {

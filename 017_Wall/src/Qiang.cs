@@ -940,10 +940,10 @@ namespace Wall
 
             for (int i = 0; i < dgv.RowCount - 1; i++)
             {
-                // Only rows whose last column holds the marker string and that have a frame count
+                // Only rows whose last column is ticked and that have a frame count
                 // are converted. The loop stops one row short to skip the grid's new-row
                 // placeholder.
-                if (dgv["gjsl", i].Value != null && (dgv[column, i].Value.ToString() == "遥遥领先"))
+                if (dgv["gjsl", i].Value != null && (dgv[column, i].Value.ToString() == "True"))
                 {
                     // Any exception from parsing or splitting ends only this row, after a message
                     // box. Rows already added for it stay in dt, and its barcode is not set.

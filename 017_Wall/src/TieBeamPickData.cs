@@ -338,8 +338,8 @@ namespace Wall
                     dgv["S3底筋", i].Value = t_dj.Text;
                     dgv["S11面筋", i].Value = t_spj.Text;
                     dgv["拉筋", i].Value = t_lg.Text;
-                    // The last column is ticked "√" so that LianLiang takes rows filled from this window.
-                    dgv[dgv.ColumnCount - 1, i].Value = "√";
+                    // The last column is ticked so that LianLiang takes rows filled from this window.
+                    dgv[dgv.ColumnCount - 1, i].Value = true;
                     found = true;
                 }
             }

@@ -32,8 +32,6 @@ namespace Wall
             DataGridViewCheckBoxColumn dcc = new DataGridViewCheckBoxColumn();
             dcc.HeaderText = columnHead[columnHead.Length - 1];
             dcc.Width = columnWidth[columnHead.Length - 1];
-            // LianLiang takes the rows ticked "√".
-            dcc.TrueValue = "√";
             // The last header becomes a tick-box column at index 16, after the 16 text columns;
             // its width is also read by that index.
             dgv.Columns.Insert(columnHead.Length - 1, dcc);

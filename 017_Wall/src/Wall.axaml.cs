@@ -33,8 +33,6 @@ namespace Wall
             DataGridViewCheckBoxColumn chColum = new DataGridViewCheckBoxColumn();
             chColum.HeaderText = sHeadersTextName[sHeadersTextName.Length - 1];
             chColum.Width = iHeaderWidth[sHeadersTextName.Length - 1];
-            // Qiang takes the rows whose tick holds this marker.
-            chColum.TrueValue = "遥遥领先";
             // The checkbox goes at the last index because the loop above stops one short, so the
             // three arrays must stay the same length and the checkbox column gets no Name.
             dgv.Columns.Insert(sHeadersTextName.Length - 1, chColum);
@@ -109,7 +107,7 @@ namespace Wall
             fzjl = false;
             dybh = false;
             llhal = true;
-            lg = "110110";
+            lg = "";
             wz = "60";
             llbsj = "";
         }
