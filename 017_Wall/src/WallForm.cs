@@ -75,6 +75,7 @@ namespace Wall
         /// <summary>料表: 勾选行的钢筋明细</summary>
         private void tButton_生成料表_Click(object sender, EventArgs e)
         {
+            dgv.EndEdit();//工具栏按钮不取焦点, 先提交正在编辑的勾选
             DataTable data = new DataTable();
             for (int i = 0; i < 8; i++) data.Columns.Add("C" + i);
             data = ToDetaiTable(data);
