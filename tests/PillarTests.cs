@@ -72,7 +72,7 @@ public class PillarTests : System.IDisposable
     {
         Row(Kz1);
         Row(Kz1.Replace("KZ1", "KZ2"));
-        g[g.ColumnCount - 1, 0].Value = "1";
+        g[g.ColumnCount - 1, 0].Value = true;
         Click("tBoxButton_生成料表");
         // Twelve dowels staggered 500/1200 above 600 in the footing, then the hoops: Hn/6 zones at 100, 200 between.
         Assert.Equal(13, sent.Rows.Count);

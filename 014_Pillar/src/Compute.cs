@@ -52,9 +52,9 @@ namespace Pillar
             {
                 // df holds the same value tested on the next line.
                 string df = dt.Rows[r][dt.Columns.Count - 1].ToString();
-                // Only ticked rows (last column "1") with a positive quantity get details;
+                // Only ticked rows (last column True) with a positive quantity get details;
                 // unticked rows and zero or unparsable counts are skipped.
-                if (df == "1" && me.TextToInt(dt.Rows[r]["数量"].ToString()) > 0)//三阶树
+                if (df == "True" && me.TextToInt(dt.Rows[r]["数量"].ToString()) > 0)//三阶树
                 {
                     int i = r;
                     // dt2 row count before any detail is added for this column; the label below

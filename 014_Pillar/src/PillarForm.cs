@@ -106,7 +106,7 @@ namespace Pillar
                     for (int j = 0; j < dgv.RowCount - 1; j++)
                     {
                         //处理特殊意外工况
-                        if (dgv[i, j].Value == null || dgv[i, j].Value.ToString() != "1"){dgv[i, j].Value = "0";}
+                        if (dgv[i, j].Value == null || dgv[i, j].Value.ToString() != "True"){dgv[i, j].Value = false;}
                     }
                 }
             }
@@ -178,8 +178,7 @@ namespace Pillar
                 if (v == "全选")//点击全选按钮
                 {
                     int i = dgv.ColumnCount - 1;
-                    string s = "0";
-                    if (dgv[i, 0].Value == null || dgv[i, 0].Value.ToString() == "0") s = "1";
+                    bool s = dgv[i, 0].Value == null || dgv[i, 0].Value.ToString() == "False";
                     for (int j = 0; j < dgv.RowCount - 1; j++)
                     {
                         dgv[i, j].Value = s;
@@ -878,9 +877,9 @@ namespace Pillar
                 if (dgv["保护层", j].Value != null && (comboBox1.Text == "全部" || dgv["保护层", j].Value.ToString() == comboBox1.Text))
                 {
                     
-                    dgv[i, j].Value = "1";
+                    dgv[i, j].Value = true;
                 }
-                else  dgv[i, j].Value = "0";
+                else  dgv[i, j].Value = false;
 
             }
         }

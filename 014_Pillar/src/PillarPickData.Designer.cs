@@ -768,7 +768,7 @@ namespace Pillar
                         this.dgv["额外箍筋", i].Value = this.textBox_gj3.Text;
                         this.dgv["保护层", i].Value = this.p_setup.mgcs;
                         //补钢筋自动切换位置
-                        this.dgv[this.dgv.ColumnCount - 1, i].Value = "1";
+                        this.dgv[this.dgv.ColumnCount - 1, i].Value = true;
                         if (this.textBox_azsj.Text.Length > 4)
                         {
                             this.dgv["暗柱筋", i].Value = this.textBox_azsj.Text.Replace("(", "");

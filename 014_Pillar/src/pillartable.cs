@@ -36,8 +36,6 @@ namespace Pillar
             DataGridViewCheckBoxColumn cb = new DataGridViewCheckBoxColumn();
             cb.HeaderText = headers[headers.Length - 1];
             cb.Width = widths[headers.Length - 1];
-            cb.TrueValue = "1";
-            cb.FalseValue = "0";
             // The tick-box column gets no Name, so it can only be reached by position, which is
             // the last one.
             dgv.Columns.Insert(headers.Length - 1, cb);
