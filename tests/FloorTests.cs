@@ -17,7 +17,7 @@ public class FloorTests : System.IDisposable
         + "AcDbText|at=1000,2000|height=200|text=C10(150)\nAcDbText|at=1000,1500|height=200|text=C8(200)";
     readonly Form main = new Form();
     readonly DataGridView detail = new DataGridView { Dock = DockStyle.Fill };
-    readonly DetailTable table = new DetailTable();
+    readonly DetailTable table;
     readonly string dir = Path.Combine(Path.GetTempPath(), "rebar-floor", System.Guid.NewGuid().ToString("N"));
     readonly string dqsz = EssInfo.dqszPath;
     readonly string project;
@@ -27,14 +27,7 @@ public class FloorTests : System.IDisposable
 
     public FloorTests()
     {
-        TableSetup setup = new TableSetup();
-        setup.SetValue(setup);
-        foreach (string w in "6=0.222 8=0.395 10=0.617 12=0.888".Split(' ')) setup.Has_gjzl[w.Split('=')[0]] = w.Split('=')[1];
-        table.t_setup = setup;
-        main.Controls.Add(detail);
-        table.NewTable(detail, 16);
-        table.CurrentDataGridView(detail, 16);
-        main.Show();
+        table = MainWindow.Show(main, detail, "6=0.222 8=0.395 10=0.617 12=0.888");
         Acad.NewBoFang();
         Directory.CreateDirectory(dir);
         EssInfo.dqszPath = dir + Path.DirectorySeparatorChar;

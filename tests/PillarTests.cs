@@ -13,7 +13,7 @@ public class PillarTests : System.IDisposable
 {
     readonly Form main = new Form();
     readonly DataGridView detail = new DataGridView { Dock = DockStyle.Fill };
-    readonly DetailTable table = new DetailTable();
+    readonly DetailTable table;
     readonly string dir = Path.Combine(Path.GetTempPath(), "rebar-pillar", System.Guid.NewGuid().ToString("N"));
     readonly string dqsz = EssInfo.dqszPath;
     DataTable sent;
@@ -22,15 +22,8 @@ public class PillarTests : System.IDisposable
 
     public PillarTests()
     {
-        TableSetup setup = new TableSetup();
-        setup.SetValue(setup);
-        foreach (string w in "8=0.395 10=0.617 20=2.47 25=3.85".Split(' ')) setup.Has_gjzl[w.Split('=')[0]] = w.Split('=')[1];
-        setup.Has_gkcd["10"] = "24";
-        table.t_setup = setup;
-        main.Controls.Add(detail);
-        table.NewTable(detail, 16);
-        table.CurrentDataGridView(detail, 16);
-        main.Show();
+        table = MainWindow.Show(main, detail, "8=0.395 10=0.617 20=2.47 25=3.85");
+        table.t_setup.Has_gkcd["10"] = "24";
         Acad.NewBoFang();
         Directory.CreateDirectory(dir);
         EssInfo.dqszPath = dir + Path.DirectorySeparatorChar;

@@ -13,7 +13,7 @@ public class WallTests : System.IDisposable
 {
     readonly Form main = new Form();
     readonly DataGridView detail = new DataGridView { Dock = DockStyle.Fill };
-    readonly DetailTable table = new DetailTable();
+    readonly DetailTable table;
     readonly string dir = Path.Combine(Path.GetTempPath(), "rebar-wall", System.Guid.NewGuid().ToString("N"));
     readonly string dqsz = EssInfo.dqszPath;
     DataTable sent;
@@ -22,16 +22,9 @@ public class WallTests : System.IDisposable
 
     public WallTests()
     {
-        TableSetup setup = new TableSetup();
-        setup.SetValue(setup);
-        foreach (string w in "6=0.222 10=0.617 12=0.888 20=2.47 25=3.85".Split(' ')) setup.Has_gjzl[w.Split('=')[0]] = w.Split('=')[1];
-        setup.Has_lgwg["6"] = "10";
-        setup.Has_gkcd["10"] = "24";
-        table.t_setup = setup;
-        main.Controls.Add(detail);
-        table.NewTable(detail, 16);
-        table.CurrentDataGridView(detail, 16);
-        main.Show();
+        table = MainWindow.Show(main, detail, "6=0.222 10=0.617 12=0.888 20=2.47 25=3.85");
+        table.t_setup.Has_lgwg["6"] = "10";
+        table.t_setup.Has_gkcd["10"] = "24";
         Acad.NewBoFang();
         Directory.CreateDirectory(dir);
         EssInfo.dqszPath = dir + Path.DirectorySeparatorChar;
