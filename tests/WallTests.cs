@@ -46,7 +46,7 @@ public class WallTests : System.IDisposable
 
     void Click(string button) { f.Controls.OfType<ToolStrip>().Single().Items[button].PerformClick(); }
 
-    /// <summary>Answers the next window: sets "name=text" boxes, ticks "name" boxes, then presses the buttons.</summary>
+    /// <summary>Answers the next window: sets "name=text" boxes, picks "name" radio buttons, flips "name" check boxes, then presses the buttons.</summary>
     static void Dialog(string boxes, params string[] buttons)
     {
         Modal.Reply(box =>
@@ -54,7 +54,7 @@ public class WallTests : System.IDisposable
             foreach (string b in boxes.Split(' '))
             {
                 Control c = box.Controls.Find(b.Split('=')[0], true)[0];
-                if (c is RadioButton) ((RadioButton)c).Checked = true; else c.Text = b.Split('=')[1];
+                if (c is RadioButton) ((RadioButton)c).Checked = true; else if (c is CheckBox) ((CheckBox)c).Checked ^= true; else c.Text = b.Split('=')[1];
             }
             foreach (string b in buttons) ((Button)box.Controls.Find(b, true)[0]).PerformClick();
             box.Close();
@@ -66,10 +66,20 @@ public class WallTests : System.IDisposable
     const string WallDialog = "textBox_cg=2900 textBox_qh=180 textBox_sj=C12@200 textBox_spj=C10@200 textBox_lckj=50 comboBox_ldkj=25 comboBox_zwz=10d,10d comboBox_ywz=10d,10d radioButton_gj";
 
     /// <summary>4 wall points, the thickness measured, the two bar texts, then the tie's label point; the next wall is cancelled.</summary>
-    static void WallInCad()
+    static void WallInCad(bool tie = true)
     {
         CadDrawing.Open("AcDbText|at=0,0|height=100|text=%%132C12@200\nAcDbText|at=0,500|height=100|text=%%132C10@200",
-            "point 0,0", "point 200,0", "point 3200,0", "point 3400,0", "cancel", "point 0,0", "point 0,200", "entity 1", "entity 2", "point 1700,-500", "cancel");
+            new[] { "point 0,0", "point 200,0", "point 3200,0", "point 3400,0", "cancel", "point 0,0", "point 0,200", "entity 1", "entity 2", "point 1700,-500", "cancel" }.Where(p => tie || p != "point 1700,-500").ToArray());
+    }
+
+    /// <summary>The picked row, as typed in by hand: the beam or slab height and the trough ties; then ticked and sent.</summary>
+    void CompleteAndSend()
+    {
+        g["bh", 0].Value = "100";
+        g["lgsj", 0].Value = "C6@600*600";
+        g[g.ColumnCount - 1, 0].Value = true;
+        detail.Rows.Add();
+        Click("tButton_生成料表");
     }
 
     [Fact]
@@ -85,12 +95,7 @@ public class WallTests : System.IDisposable
         Assert.Contains("points=1712,-500 1712,-350 5087,-350 5087,-500 1712,-500", drawn);
         Assert.Contains("text=3375\n", drawn);
         Assert.EndsWith("text=1\n竖筋:C12@200 水平筋:C10@200", drawn);
-        // Filled in by hand: the beam or slab height and the trough ties; then ticked.
-        g["bh", 0].Value = "100";
-        g["lgsj", 0].Value = "C6@600*600";
-        g[g.ColumnCount - 1, 0].Value = true;
-        detail.Rows.Add();
-        Click("tButton_生成料表");
+        CompleteAndSend();
         Assert.Equal(new[] { "1|150;3375|C10|4203|15|水平龙骨200", "骨架|2900;|C12|10000|30|>3500高度200", "|160|C6|4220|41|浪沟600*600" }, Sent());
         Assert.Equal(new[] { "3530", "2900", "220" }, Enumerable.Range(1, 3).Select(r => "" + detail["Number11", r].Value));
     }
@@ -101,6 +106,19 @@ public class WallTests : System.IDisposable
         CadDrawing.Open("AcDbText|at=0,0|height=100|text=LL1\nAcDbText|at=0,-200|height=100|text=200-500\nAcDbText|at=0,-400|height=100|text=%%13210@100/200(2)\n"
             + "AcDbText|at=0,-600|height=100|text=2%%13220\nAcDbText|at=0,-800|height=100|text=2%%13220\nAcDbText|at=0,-1000|height=100|text=2跨",
             "select all", "point 0,0", "point 300,0", "point 1800,0", "point 2100,0", "cancel");
+    }
+
+    [Fact]
+    public void Wall_labelled_without_ties_gets_horizontal_bars_bent_at_both_ends()
+    {
+        Open(new WallForm());
+        WallInCad(false);
+        Dialog(WallDialog + " checkBox_hzjt", "拾取数据");
+        Click("tButton_拾取数据");
+        Assert.EndsWith("text=1", string.Join("\n", CadDrawing.Entities()));
+        CompleteAndSend();
+        Assert.Equal("1|150;3375;150|C10|10202|30|水平龙骨200", Sent()[0]);
+        Assert.Equal("3680", detail["Number11", 1].Value);
     }
 
     [Fact]

@@ -29,7 +29,7 @@ namespace Wall {
         public int mrbhc = 25;
         public int qdbhc = 50;
 
-        public string spjdbwz = "包住";//上皮筋顶部处理
+        public string spjdbwz = "15";//上皮筋顶部处理: 两端弯折为直径的倍数
         public string bjqd = "默认";  //板筋墙顶 默认(四舍五入), 进, 或两端扣减毫米数
 
         public string jtxs = "2@100";
