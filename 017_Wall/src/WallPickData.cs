@@ -937,7 +937,7 @@ namespace Wall
                         // This is the gap between the two drawn ties. A bar diameter of 10 and a
                         // text height of 250 give max(350, 300) = 350.
                         double jj = Math.Max(met.gjzj(textBox_spj.Text) * 15 * 2 + 50, g_setup.bzzg + 50);
-                        // The type number is stored in the XW column and is also used to match
+                        // The type number is stored in the spjxs column and is also used to match
                         // rows. 1 means the drawn legs only, 16 hook, 10 U, and 15 straight 15D.
                         int type = 1;
                         if (radioButton_gj.Checked) type = 16;
@@ -1063,7 +1063,7 @@ namespace Wall
             TopMost = true;
         }
         /// <summary>
-        /// Returns the label of the first grid row matching this tie, and raises that row's WCL
+        /// Returns the label of the first grid row matching this tie, and raises that row's gjsl
         /// count. Returns "" when none matches or when merging (hbspjsj) is off.
         /// </summary>
         private string IsEquality(string xs, string qc, string xs15)
@@ -1080,7 +1080,7 @@ namespace Wall
                             dgv["cg", i].Value != null && dgv["cg", i].Value.ToString() == textBox_cg.Text &&
                             dgv["nspjsj", i].Value != null && dgv["nspjsj", i].Value.ToString() == textBox_spj.Text)
                         {
-                            // A row with no PJ value matches only an empty xs15.
+                            // A row with no xs15 value matches only an empty xs15.
                             if ((dgv["xs15", i].Value == null && xs15 == "") ||
                             (dgv["xs15", i].Value != null && dgv["xs15", i].Value.ToString() == xs15))
                             {
