@@ -15,6 +15,15 @@ namespace DataTables
     {
         [XmlElement("open_path")]
         public string Open_path=string.Empty;
+        // The project, floor and component last opened in the main window, and its tree's width.
+        [XmlElement("open_xm")]
+        public string Open_xm = string.Empty;
+        [XmlElement("opens_lc")]
+        public string Opens_lc = string.Empty;
+        [XmlElement("opens_gj")]
+        public string Opens_gj = string.Empty;
+        [XmlElement("fgkkd")]
+        public int Fgkkd = 200;
         [XmlElement("lb_fmbz")]
         public string Lb_fmbz = "新国网公司";
         [XmlElement("lb_hg")]

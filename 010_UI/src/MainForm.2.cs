@@ -151,7 +151,7 @@ namespace UI
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void 打印ToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            if (t_setup.dyfm && this.tabControl1.SelectedTab.Name == "封面")
+            if (t_setup.Dyfm && this.tabControl1.SelectedTab.Name == "封面")
             {
                 if (dataGridView1.RowCount < 2) return;
 
@@ -190,7 +190,7 @@ namespace UI
 
 
                     this.detailTable.Number_Weight(this.dataGridView1);
-                    if (t_setup.dysjcsj)
+                    if (t_setup.Dysjcsj)
                     {
                         if (!this.detailTable.JianChaLiaoBiaoChangDuYuGenShu(this.dataGridView1)) return;
                     }

@@ -14,15 +14,12 @@ using Diagram;
 using Jaltenix;
 using Floor;
 using Tool;
-using UI.Class;
 using Parts;
 using LANMEREX;
 using Pillar;
 using Wall;
 using FoldedBeam;
-using ModeOpen;
 using Wb_bangzhu;
-using softkeys;
 
 namespace UI
 {
@@ -89,7 +86,7 @@ namespace UI
 	            			// FindPort, where any result other than 0 counts as a failure.
 	            			if(EssInfo.versions=="普通版")
 	            			{	            				
-				            	softkeys.softkey sof = new softkeys.softkey();
+				            	softkey sof = new softkey();
 				            	int iPort = 3001;
 				            	sof.ServerConnect(EssInfo.LAN_Ip,iPort);//IP地址
 								sof.Ini();
@@ -234,7 +231,7 @@ namespace UI
 		            		if(EssInfo.versions=="普通版")
 	            			{
 		            			
-				            	softkeys.softkey sof = new softkeys.softkey();
+				            	softkey sof = new softkey();
 				            	int iPort = 3001;
 				            	sof.ServerConnect(EssInfo.LAN_Ip,iPort);//IP地址
 								sof.Ini();
@@ -343,7 +340,7 @@ namespace UI
 		            	{
 	            			if(EssInfo.versions=="普通版")
 	            			{	            				
-				            	softkeys.softkey sof = new softkeys.softkey();
+				            	softkey sof = new softkey();
 				            	int iPort = 3001;
 				            	sof.ServerConnect(EssInfo.LAN_Ip,iPort);//IP地址
 								sof.Ini();
@@ -417,19 +414,19 @@ namespace UI
 		{
 			if(e.Control)
 			{
-			    if(edit.ShortcutKey(e, dgv, curRow, t_setup.lb_hg))
+			    if(edit.ShortcutKey(e, dgv, curRow, t_setup.Lb_hg))
 			    {				    
 		    		// After the shared shortcut handler works on Ctrl+D, stirrup fields are
 		    		// cleared unless the setup says to keep them: the size if fzblgg is off, the
 		    		// spacing and leg count if fzblgs is off.
 		    		if(e.KeyCode ==Keys.D)
 		    		{
-						if(!t_setup.fzblgg)
+						if(!t_setup.Fzblgg)
 						{    						
 							dataGridView1["箍筋规格", curRow].Value="";
 						}	
 						
-						if(!t_setup.fzblgs)
+						if(!t_setup.Fzblgs)
 						{    						
 							dataGridView1["箍筋间距", curRow].Value="";
 							dataGridView1["箍筋肢数", curRow].Value="";
@@ -452,7 +449,7 @@ namespace UI
 
 		void MainForm_KeyPress(object sender, KeyPressEventArgs e)
 		{
-			if (!t_setup.kqyybb) return;
+			if (!t_setup.Kqyybb) return;
 			string st=e.KeyChar.ToString();
 			// "." maps to a file named 点. Keys with no matching .wav stay silent.
 			if(st==".") st="点";
@@ -467,7 +464,7 @@ namespace UI
 
 		void splitContainer1_SplitterMoved(object sender, System.Windows.Forms.SplitterEventArgs e)
 		{
-			t_setup.fgkkd = splitContainer1.SplitterDistance;
+			t_setup.Fgkkd = splitContainer1.SplitterDistance;
 		}
 		
 		void dataGridView_CellEndEdit(object sender, System.Windows.Forms.DataGridViewCellEventArgs e)
@@ -634,7 +631,7 @@ namespace UI
 			if(str!="")
 			{
 				pictureBox1.Image = Image.FromFile(str);
-				t_setup.fmdwmc= str;
+				t_setup.Fmdwmc= str;
 			}
 		}
 		
@@ -656,8 +653,8 @@ namespace UI
 
 		void textBox_bz_Validating(object sender, System.ComponentModel.CancelEventArgs e)
 		{
-			t_setup.lb_fmbz=textBox_bz.Text;
-			liaobiao.fmbz=t_setup.lb_fmbz;
+			t_setup.Lb_fmbz=textBox_bz.Text;
+			liaobiao.fmbz=t_setup.Lb_fmbz;
 			button_Save.Enabled = true;
 		}
 		

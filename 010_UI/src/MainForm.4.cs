@@ -43,8 +43,8 @@ namespace UI
                 {
                     dataGridView1.Rows[i].Cells["agpszAll"].Value = i + 1;
                 }
-                if (!t_setup.dygmz) p = textBox_ldbh.Text + "详细计算表";
-                else p = textBox_ldbh.Text + "详细计算表" + t_setup.kzdj + "抗震构造" + t_setup.tqd + "特强钢筋" + t_setup.mgcs;              
+                if (!t_setup.Dygmz) p = textBox_ldbh.Text + "详细计算表";
+                else p = textBox_ldbh.Text + "详细计算表" + t_setup.Kzdj + "抗震构造" + t_setup.Tqd + "特强钢筋" + t_setup.Mgcs;              
                 eP.Pdf_Page(dataGridView1, dataGridView3,s[0] +"详细计算表" + s[1] + "构件" + s[2], p, certificate, toolStripProgressBar1, people);
                 return;
             }

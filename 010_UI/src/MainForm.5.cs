@@ -341,18 +341,18 @@ namespace UI
                 if (treeView1.SelectedNode.Level == 0)//项目
                 {
                     Directory.Delete(gjbPath + treeView1.SelectedNode.Text, true);//删除目录
-                    if (treeView1.SelectedNode.Text == t_setup.open_xm)//删除的目录等于已经打开的目录
+                    if (treeView1.SelectedNode.Text == t_setup.Open_xm)//删除的目录等于已经打开的目录
                     {
-                        t_setup.open_xm = ""; //更新配置
+                        t_setup.Open_xm = ""; //更新配置
                     }
                 }
                 else if (treeView1.SelectedNode.Level == 1)//层
                 {
                     string path = treeView1.SelectedNode.Parent.Text;
                     Directory.Delete(gjbPath + path + @"\" + treeView1.SelectedNode.Text, true);
-                    if (path == t_setup.open_xm && treeView1.SelectedNode.Text == t_setup.opens_lc)//删除的目录等于已经打开的目录
+                    if (path == t_setup.Open_xm && treeView1.SelectedNode.Text == t_setup.Opens_lc)//删除的目录等于已经打开的目录
                     {
-                        t_setup.opens_lc = "";//更新配置
+                        t_setup.Opens_lc = "";//更新配置
                     }
                 }
                 else if (treeView1.SelectedNode.Level == 2)//构件
@@ -459,7 +459,7 @@ namespace UI
             string[] fName = label1.Text.Split('》');
             textBox_xm.Text = fName[0];
             textBox_bw.Text = fName[1] + "-" + fName[2];
-            textBox_bz.Text = t_setup.lb_fmbz;
+            textBox_bz.Text = t_setup.Lb_fmbz;
             if (textBox_rq.Text == "") textBox_rq.Text = "焊接日期" + DateTime.Now.ToString("MM.dd		    日报表时间 yyyy/MM/dd HH:mm:ss");
         }
         #endregion
@@ -582,10 +582,10 @@ namespace UI
         private void RefreshTreeView()
         {
             ShowTreeView();
-            OpenTable(t_setup.open_xm, t_setup.opens_lc, t_setup.opens_gj);
+            OpenTable(t_setup.Open_xm, t_setup.Opens_lc, t_setup.Opens_gj);
             if (!File.Exists(Application.StartupPath + @"\料表转换文件\料表转换文件.xml"))
             {
-                GetSelectedNode(t_setup.open_xm, t_setup.opens_lc, t_setup.opens_gj);
+                GetSelectedNode(t_setup.Open_xm, t_setup.Opens_lc, t_setup.Opens_gj);
             }
             else
             {

@@ -105,13 +105,13 @@ namespace UI
 
                 this.label1.Text = open_xm + "》" + open_lc + "》" + open_gj;
                 textBox_ldbh.Text = liaobiao.number;
-                t_setup.kzdj = liaobiao.kzdj;
-                t_setup.tqd = liaobiao.tqd;
-                t_setup.mgcs = liaobiao.mgcs;
-                t_setup.lb_fmbz = liaobiao.fmbz;
-                t_setup.open_xm = open_xm;
-                t_setup.opens_lc = open_lc;
-                t_setup.opens_gj = open_gj;
+                t_setup.Kzdj = liaobiao.kzdj;
+                t_setup.Tqd = liaobiao.tqd;
+                t_setup.Mgcs = liaobiao.mgcs;
+                t_setup.Lb_fmbz = liaobiao.fmbz;
+                t_setup.Open_xm = open_xm;
+                t_setup.Opens_lc = open_lc;
+                t_setup.Opens_gj = open_gj;
                 this.open_xm = open_xm;
                 this.open_lc = open_lc;
                 this.open_gj = open_gj;
@@ -152,10 +152,10 @@ namespace UI
                 liaobiao.pm_row = dgv.FirstDisplayedScrollingRowIndex;
                 liaobiao.name = open_xm + "->" + open_lc + "->" + open_gj;
                 liaobiao.number = textBox_ldbh.Text;
-                liaobiao.kzdj = t_setup.kzdj;
-                liaobiao.tqd = t_setup.tqd;
-                liaobiao.mgcs = t_setup.mgcs;
-                liaobiao.fmbz = t_setup.lb_fmbz;
+                liaobiao.kzdj = t_setup.Kzdj;
+                liaobiao.tqd = t_setup.Tqd;
+                liaobiao.mgcs = t_setup.Mgcs;
+                liaobiao.fmbz = t_setup.Lb_fmbz;
                 liaobiao.wtbb = tsxx;
                 Hashtable hasT = new Hashtable();
                 
@@ -172,9 +172,9 @@ namespace UI
                 {
                     met.BinarySerialize(gjbPath + open_xm + "\\" + open_lc + "\\" + open_gj + ".xml", liaobiao);
 
-                    t_setup.open_xm = open_xm;
-                    t_setup.opens_lc = open_lc;
-                    t_setup.opens_gj = open_gj;
+                    t_setup.Open_xm = open_xm;
+                    t_setup.Opens_lc = open_lc;
+                    t_setup.Opens_gj = open_gj;
                     met.BinarySerialize(EssInfo.dqszPath + "dqsz.dat", t_setup);
                 }
                 else

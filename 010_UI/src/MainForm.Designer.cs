@@ -156,7 +156,7 @@ namespace UI
             }
             string[] array = new string[hashSet.Count];
             hashSet.CopyTo(array);
-            if (dgv.Columns[SelectedCol].HeaderText == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1534) + t_setup.lb_cddw + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x113A) || dgv.Columns[SelectedCol].HeaderText == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1540) || dgv.Columns[SelectedCol].HeaderText == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1552) || dgv.Columns[SelectedCol].HeaderText == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1516))
+            if (dgv.Columns[SelectedCol].HeaderText == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1534) + t_setup.Lb_cddw + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x113A) || dgv.Columns[SelectedCol].HeaderText == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1540) || dgv.Columns[SelectedCol].HeaderText == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1552) || dgv.Columns[SelectedCol].HeaderText == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1516))
             {
                 //记录浮点数与其他非浮点数，浮点数排序
                 System.Collections.Generic.List<float> floatList = new System.Collections.Generic.List<float>();
@@ -257,12 +257,12 @@ namespace UI
             SaveTemp();
             button_Undo.Enabled = true;
             button_Rework.Enabled = false;
-            string stri = Publics.InputBox1.ShowInputBox(q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x15F8), q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1608), (t_setup.lb_hg) + "");
+            string stri = Publics.InputBox1.ShowInputBox(q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x15F8), q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1608), (t_setup.Lb_hg) + "");
             if (stri == "") return;
-            t_setup.lb_hg = met.TextToInt(stri);
-            if (t_setup.lb_hg > 44) t_setup.lb_hg = 44;
-            if (t_setup.lb_hg < 30) t_setup.lb_hg = 30;
-            detailTable.TiaoZhengHangGao(0, dgv.RowCount - 2, t_setup.lb_hg);
+            t_setup.Lb_hg = met.TextToInt(stri);
+            if (t_setup.Lb_hg > 44) t_setup.Lb_hg = 44;
+            if (t_setup.Lb_hg < 30) t_setup.Lb_hg = 30;
+            detailTable.TiaoZhengHangGao(0, dgv.RowCount - 2, t_setup.Lb_hg);
         }
 
         private void 条码标识牌ToolStripMenuItem_Click(object sender, EventArgs e)
@@ -516,7 +516,7 @@ namespace UI
                 //设置料表编号
                 string[] names = label1.Text.Split('》', '》', '》');
                 Excel.DetailList_bmp export_bmp = new Excel.DetailList_bmp();
-                export_bmp.DeriveData(dgv, t_setup.lb_bt, names[0], names[1] + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1186) + names[2] + (tabControl1.SelectedTab.Name == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1152) ? q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1710) : ""), t_setup.lb_yj, t_setup.lb_lmpl, t_setup.lb_cddwxs, toolStripProgressBar1);
+                export_bmp.DeriveData(dgv, t_setup.Lb_bt, names[0], names[1] + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1186) + names[2] + (tabControl1.SelectedTab.Name == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1152) ? q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x1710) : ""), t_setup.Lb_yj, t_setup.Lb_lmpl, t_setup.Lb_cddwxs, toolStripProgressBar1);
                 this.WindowState = System.Windows.Forms.FormWindowState.Minimized;
                 export_Image.Delete_Image();
             }

@@ -36,7 +36,7 @@ namespace UI
 
 		private Lang_Form liangForm;
 
-		private Qiang zhuForm;
+		private Jaltenix.Qiang zhuForm;
 
 		private FloorForm floorForm;
 
@@ -60,9 +60,9 @@ namespace UI
 
 		private DataGridViewEdit edit = new DataGridViewEdit();
 
-		private string setPath = Application.StartupPath + "仏仌仧仾仼仭仱仯伣仼仾仰仦仲仭仩仯伩仩伿仼仧伡伆伲伂伷伇伏伲伂佡仢仡伍伌仹Ⅴ伄仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹仼Ⅱ仰仰伔伏伈伳伀伌伇伏伖伅伌伈伄伏伖伀仹仧仯仺仴Ⅱ仰仰仯监伓伏伪伨伇仹伒伒仭伆伸伀中模仴仮仯仡仯仩仱伐仧仯仳仧仰仰";
+		private string setPath = Application.StartupPath + "\\" + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰仦仲仭仩仯伩仩伿仼仧伡伆伲伂伷伇伏伲伂佡仢仡伍伌仹Ⅴ伄仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹仼Ⅱ仰仰伔伏伈伳伀伌伇伏伖伅伌伈伄伏伖伀仹仧仯仺仴Ⅱ仰仰仯监伓伏伪伨伇仹伒伒仭伆伸伀中模仴仮仯仡仯仩仱伐仧仯仳仧仰仰") + "\\";
 
-		private string gjbPath = Application.StartupPath + "仏仌仧仾仼仭仱仯伣仼仾仰仦仲仭仩仯伩仩伿仼仧伡伆伲伂伷伇伏佻伔伷伇伏伖伄伏伖伀仳仧仵仰Ⅲ伄仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼伲倍仧仰仳仧仱仹仼";
+		private string gjbPath = Application.StartupPath + "\\" + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰仦仲仭仩仯伩仩伿仼仧伡伆伲伂伷伇伏佻伔伷伇伏伖伄伏伖伀仳仧仵仰Ⅲ伄仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼伲倍仧仰仳仧仱仹仼") + "\\";
 
 		private static SoundPlayer player;
 
@@ -489,9 +489,9 @@ namespace UI
 				}
 				t_setup = (TableSetup)obj;
 				// Row heights below 30 are treated as invalid and reset to 44.
-				if (t_setup.lb_hg < 30)
+				if (t_setup.Lb_hg < 30)
 				{
-					t_setup.lb_hg = 44;
+					t_setup.Lb_hg = 44;
 				}
 				break;
 			}
@@ -546,15 +546,15 @@ namespace UI
 			toolTip.SetToolTip(button_Rework, "Ctrl+Y");
 			// A configured cover logo path that no longer exists falls back to the bundled image
 			// instead of throwing.
-			if (File.Exists(t_setup.fmdwmc))
+			if (File.Exists(t_setup.Fmdwmc))
 			{
-				pictureBox1.Image = Image.FromFile(t_setup.fmdwmc);
+				pictureBox1.Image = Image.FromFile(t_setup.Fmdwmc);
 			}
 			else
 			{
-				pictureBox1.Image = Image.FromFile(Application.StartupPath + "仏仌仧仾仼仭仱仯伣仼仾仰厀伖伣仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹伡仳仧仭仯伨伩仫仳伀仩伣仧仱任仼嗔仜仛仳積仳俖仳仾仱仼仧仼仹仹仰仰仳仧仱伈伡");
+				pictureBox1.Image = Image.FromFile(Application.StartupPath + "\\" + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰厀伖伣仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹伡仳仧仭仯伨伩仫仳伀仩伣仧仱任仼嗔仜仛仳積仳俖仳仾仱仼仧仼仹仹仰仰仳仧仱伈伡"));
 			}
-			pictureBox2.Image = Image.FromFile(Application.StartupPath + "仏仌仧仾仼仭仱仯伣仼仾仰厀伖伃仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹丠仭仱伣仳嗔仜仛仳積仳俖伣任仲仼仧仯並嵿伪代仮们仧任仩伇仲仧仱嗔仜仛仳積仳俖仾仼仼任伦仹仱仩伲伥伣仧仱任仼仭仯仧伣仮们仧任仩伇仲嵿伪代仮们仧任仩伇仲箑箑嚲伳伯伡伵伻伸伨伮伲伯伡伳伣仼佭伳伳伸伮伡伲伳伪伬");
+			pictureBox2.Image = Image.FromFile(Application.StartupPath + "\\" + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰厀伖伃仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹丠仭仱伣仳嗔仜仛仳積仳俖伣任仲仼仧仯並嵿伪代仮们仧任仩伇仲仧仱嗔仜仛仳積仳俖仾仼仼任伦仹仱仩伲伥伣仧仱任仼仭仯仧伣仮们仧任仩伇仲嵿伪代仮们仧任仩伇仲箑箑嚲伳伯伡伵伻伸伨伮伲伯伡伳伣仼佭伳伳伸伮伡伲伳伪伬"));
 
 			// 0 docks both tool strips at the top and any other value splits them left and right;
 			// FormClosing writes this back from the dock side of toolStrip1.
@@ -583,7 +583,7 @@ namespace UI
 			dataGridView2.RowHeightChanged += dataGridView_RowHeightChanged;
 			dataGridView1.KeyDown += dataGridView1_KeyDown;
 			splitContainer1.SplitterMoved += splitContainer1_SplitterMoved;
-			splitContainer1.SplitterDistance = t_setup.fgkkd;
+			splitContainer1.SplitterDistance = t_setup.Fgkkd;
 			treeView1.NodeMouseClick += treeView1_NodeMouseClick;
 			treeView1.BeforeLabelEdit += treeView1_BeforeLabelEdit;
 			treeView1.AfterLabelEdit += treeView1_AfterLabelEdit;
@@ -619,7 +619,7 @@ namespace UI
 					SaveDataGridView(dataGridView1, "");
 				}
 			}
-			string text2 = gjbPath + t_setup.open_xm + "\\" + t_setup.opens_lc;
+			string text2 = gjbPath + t_setup.Open_xm + "\\" + t_setup.Opens_lc;
 			// Deletes .zega files in the last-opened floor folder that have no .dat file beside
 			// them with the same name.
 			if (Directory.Exists(text2))

@@ -6,6 +6,17 @@ namespace q3uifC6dT931xg0UY6
     public static class KYJngMCOCJNSf8T7gH
     {
         public static string Ushn1vyok(int id) { return "#" + id.ToString("X"); }
+
+        /// <summary>
+        /// The same lookup for a text the code holds scrambled (the main window's folder and image
+        /// names): a token made from the scrambled text (its FNV-1a hash), e.g. "#1F0A33C2".
+        /// </summary>
+        public static string Ushn1vyok(string hidden)
+        {
+            uint h = 2166136261;
+            foreach (char c in hidden) h = (h ^ c) * 16777619;
+            return "#" + h.ToString("X8");
+        }
     }
 }
 
