@@ -508,7 +508,7 @@ namespace DataTables
                 else if (curRow < dgv.RowCount)
                 {
                     strArr = new string[] { "复制", "剪切", "粘贴", "插入行", "扣除一端", "扣除两端",
-                                 "求和","长度求和","删行","替换","显示大类"};
+                                 "求和","长度求和","删行","替换","查找替换","显示大类"};
                 }
 
                 contextMenuStrip1.Items.Clear();

@@ -9,12 +9,14 @@ namespace UI
 {
     /// <summary>
     /// 料表转换：把 料表转换文件 文件夹中的料表(.lb)按其 项目->功能层->构件 名称(可改)放入构件库
-    /// GJJisuan\项目\功能层\构件.lb，同名的加“-复制”，放入后删去原文件
+    /// 构件库(gjbPath)\项目\功能层\构件.lb，同名的加“-复制”，放入后删去原文件
     /// </summary>
     public class LiaoBiaoZhuanHuanForm : Form
     {
         DataGridView grid = new DataGridView { Dock = DockStyle.Top, Height = 260, AllowUserToAddRows = false, RowHeadersVisible = false };
         string src = Application.StartupPath + @"\料表转换文件\";
+        /// <summary>构件库，主窗口给出它的 gjbPath</summary>
+        public string gjbPath = Application.StartupPath + @"\GJJisuan\";
         Methods met = new Methods();
 
         public LiaoBiaoZhuanHuanForm()
@@ -51,7 +53,7 @@ namespace UI
             foreach (DataGridViewRow r in grid.Rows)
             {
                 string xm = r.Cells[1].Value + "", lc = r.Cells[2].Value + "", gj = r.Cells[3].Value + "";
-                string dir = Application.StartupPath + @"\GJJisuan\" + xm + @"\" + lc + @"\";
+                string dir = gjbPath + xm + @"\" + lc + @"\";
                 Directory.CreateDirectory(dir);
                 while (File.Exists(dir + gj + ".lb")) gj += "-复制";
                 LiaoBiao lb = (LiaoBiao)met.BinaryDeserialize(src + r.Cells[0].Value);

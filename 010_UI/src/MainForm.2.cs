@@ -151,7 +151,7 @@ namespace UI
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private void 打印ToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            if (t_setup.Dyfm && this.tabControl1.SelectedTab.Name == "封面")
+            if (t_setup.Dyfm && this.tabControl1.SelectedTab.Name == "tabPage_QESG")
             {
                 if (dataGridView1.RowCount < 2) return;
 
@@ -161,7 +161,7 @@ namespace UI
             }
             string[] data = new string[] { textBox_bh.Text, textBox_xm.Text, textBox_bw.Text, textBox_bz.Text, "", textBox_rq.Text };
             //--------封面-----------
-            if (tabControl1.SelectedTab.Name == "封面_Tab")
+            if (tabControl1.SelectedTab.Name == "tabPage_QESG")
             {
                 DataTables.Print_Cover pc = new DataTables.Print_Cover();
                 pc.t_setup = t_setup;  //print_setup测试
@@ -172,7 +172,7 @@ namespace UI
                 DataTables.Print_Table pt = new DataTables.Print_Table();
                 pt.t_setup = t_setup;  //print_setup测试
 
-                if (tabControl1.SelectedTab.Name != "钢筋表_Tab")
+                if (tabControl1.SelectedTab.Name != "tabPage_CL")
                 {
                     if (dataGridView1.RowCount < 2) return;
                     if (Publics.EssInfo.id == "0000000000000000" || (Publics.EssInfo.id.Length != 16 && Publics.EssInfo.state == 0 && this.Text == "橙色E-JIN钢筋统计系统"))

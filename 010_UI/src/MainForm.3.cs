@@ -287,7 +287,7 @@ namespace UI
                     // A new server instance is made for each message. At most 3 instances may
                     // share the pipe name, and disposing this one before the loop repeats frees
                     // its slot.
-                    using (NamedPipeServerStream pipeServer = new NamedPipeServerStream("TestPipe", PipeDirection.In, 3))
+                    using (NamedPipeServerStream pipeServer = new NamedPipeServerStream("PipeTest", PipeDirection.In, 3))
                     {
                         pipeServer.WaitForConnection();
                         BinaryFormatter serializer = new BinaryFormatter();
@@ -423,13 +423,13 @@ namespace UI
 		    		{
 						if(!t_setup.Fzblgg)
 						{    						
-							dataGridView1["箍筋规格", curRow].Value="";
+							dataGridView1["Number10", curRow].Value="";
 						}	
 						
 						if(!t_setup.Fzblgs)
 						{    						
-							dataGridView1["箍筋间距", curRow].Value="";
-							dataGridView1["箍筋肢数", curRow].Value="";
+							dataGridView1["Number12", curRow].Value="";
+							dataGridView1["Number13", curRow].Value="";
 						}	
 		    		}
 				    SaveTemp();
@@ -492,7 +492,7 @@ namespace UI
 			// Column 0 with a tagged row opens the beam form on a deep copy of the tag, so edits
 			// there do not change the stored row until it is imported again. boo_New false lets
 			// that import offer to replace the row.
-			if (e.ColumnIndex == 0 && dgv["TuFile", curRow].Tag != null)
+			if (e.ColumnIndex == 0 && dgv["Number8", curRow].Tag != null)
 		    {
 				if (liangForm == null || liangForm.IsDisposed)
           		{
@@ -502,7 +502,7 @@ namespace UI
 			    {
 			    	liangForm.WindowState = FormWindowState.Maximized;
 			    }
-			    object ob =Jaltenix.梁分析.DepthClone(dgv["TuFile", curRow].Tag);
+			    object ob =Jaltenix.梁分析.DepthClone(dgv["Number8", curRow].Tag);
 		    	liangForm.TuFile=ob;
 		    	boo_New=false;
 		    }		    
@@ -519,9 +519,9 @@ namespace UI
 		    	ssDD[4]="45";
 		    	ssDD[5]=curRow+"";
 		    	ssDD[6]=dgv["梁编号", curRow].Value.ToString();
-		    	if(dgv["TuFile", curRow].Value != null  && dgv["TuFile", curRow].Value.ToString() !="" )
+		    	if(dgv["Number8", curRow].Value != null  && dgv["Number8", curRow].Value.ToString() !="" )
 		    	{
-		    		String st=dgv["TuFile", curRow].Value.ToString();
+		    		String st=dgv["Number8", curRow].Value.ToString();
 		    		String[] strg=st.Split(';');		    		
 		    		ssDD[4]=Math.Max(met.IsNumeric(strg[0]),45)+"";
 		    	}
@@ -627,7 +627,7 @@ namespace UI
 
 		void pictureBox1_DoubleClick(object sender, EventArgs e)
 		{
-			string str= met.Open(Application.StartupPath+@"\image", "导入单位名称","PNG文件(*.png)|*.png|JPG文件(*.jpg)|*.jpg|位图文件(*.BMP)|*.bmp|所有文件(*.*)|*.*");
+			string str= met.Open(Application.StartupPath+@"\image", "PNG文件(*.png)|*.png|JPG文件(*.jpg)|*.jpg|位图文件(*.BMP)|*.bmp|所有文件(*.*)|*.*","导入单位名称");
 			if(str!="")
 			{
 				pictureBox1.Image = Image.FromFile(str);
@@ -687,9 +687,9 @@ namespace UI
 			// DataTable copy, so they are stored apart, keyed by row index.
 			for (int i = 0; i < dataGridView1.RowCount - 1; i++)
 			{
-				if (dataGridView1["TuFile", i].Tag != null)
+				if (dataGridView1["Number8", i].Tag != null)
 				{
-					ht1.Add(i, dataGridView1["TuFile", i].Tag);
+					ht1.Add(i, dataGridView1["Number8", i].Tag);
 				}
 			}
 			arr.Add(ht1);

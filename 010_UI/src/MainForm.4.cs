@@ -23,7 +23,7 @@ namespace UI
                 , textBox_bw.Text, textBox_bz.Text, "", textBox_rq.Text };//标注编号,标注姓名,标重,备注，日期
             DataTables.Export_PDF eP = new DataTables.Export_PDF();
             eP.t_setup = t_setup;
-            if (tabControl1.SelectedTab.Name == "明细表")
+            if (tabControl1.SelectedTab.Name == "tabPage_QESG")
             {
                 eP.Pdf_Only_Cover(dataGridView3, certificate, toolStripProgressBar1);
                 return;
@@ -37,11 +37,11 @@ namespace UI
                 s = label1.Text.Split('》');
                 people = "项目：" + s[0] + "  功能层：" + s[1] + "  核算：" + s[2];
             }
-            if (tabControl1.SelectedTab.Name != "工料表")
+            if (tabControl1.SelectedTab.Name != "tabPage_CL")
             {              
                 for (int i = 0; i < dataGridView1.RowCount - 1; i++)
                 {
-                    dataGridView1.Rows[i].Cells["agpszAll"].Value = i + 1;
+                    dataGridView1.Rows[i].Cells["Number9"].Value = i + 1;
                 }
                 if (!t_setup.Dygmz) p = textBox_ldbh.Text + "详细计算表";
                 else p = textBox_ldbh.Text + "详细计算表" + t_setup.Kzdj + "抗震构造" + t_setup.Tqd + "特强钢筋" + t_setup.Mgcs;              
@@ -65,7 +65,7 @@ namespace UI
             op.Filter = "班工记录工料配碎表(*.pbl)|*.pbl";
             if (op.ShowDialog(this) == DialogResult.OK)
             {
-                if (!op.FileName.Contains(@"\Worksheet\"))
+                if (!op.FileName.Replace('/', '\\').Contains(@"\Worksheet\"))
                 {
                     MessageBox.Show("请选择Worksheet下的记录表文件(*.bgl)！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
                     return;
@@ -88,13 +88,13 @@ namespace UI
                 {
                     Directory.CreateDirectory(pathmz);
                 }
-                string path = pathmz + textBox_ldbh1.Text + @"\";
+                string path = pathmz + textBox_ldbh1.Text + ".pbl";
                 met.BinarySerialize(path, met.DataGridViewToDataTable(dataGridView2));
             }
         }
         private void SS_Saveas_Click(object sender, EventArgs e)
         {
-            string path = met.Saveas(Application.StartupPath + @"\Worksheet", "打印详细表", "找不到相应目录", textBox_ldbh1.Text +".pbl");
+            string path = met.Saveas(Application.StartupPath + @"\Worksheet", "班工记录工料配碎表(*.pbl)|*.pbl", "打印详细表", textBox_ldbh1.Text +".pbl");
             if (path.Contains("-1"))
             {
                 MessageBox.Show("所选目录不存在！请重新选择。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
@@ -250,18 +250,18 @@ namespace UI
                         for (int i = 0; i < a.Length; i++)
                         {
                             TreeNode tn = new TreeNode();
-                            int n = a[i].LastIndexOf(@"\");
+                            int n = a[i].Replace('/', '\\').LastIndexOf(@"\");
                             string st = a[i].Substring((n + 1));
                             tn.Text = st;
                             tn.Name = st;
                             tn.ImageIndex = 2;
                             tn.SelectedImageIndex = 3;
                             e.Node.Nodes.Add(tn);
-                            string[] gjarr = Directory.GetFiles(gjbPath + sel_xm + @"\" + st, "*.dkb");
+                            string[] gjarr = Directory.GetFiles(gjbPath + sel_xm + @"\" + st, "*.lb");
                             for (int j = 0; j < gjarr.Length; j++)
                             {
                                 TreeNode tn1 = new TreeNode();
-                                int nn = gjarr[j].LastIndexOf(@"\");
+                                int nn = gjarr[j].Replace('/', '\\').LastIndexOf(@"\");
                                 string stt = gjarr[j].Substring((nn + 1));
                                 tn1.Text = stt.Substring(0,stt.Length -4);
                                 tn1.Name = tn1.Text;

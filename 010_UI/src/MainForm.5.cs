@@ -252,7 +252,7 @@ namespace UI
                 for (LouCengNameIndex = 0; LouCengNameIndex < LouCengFolderNames.Length; LouCengNameIndex++)
                 {
                     LouCengNode = new TreeNode();
-                    LouCengFilesNum = LouCengFolderNames[LouCengNameIndex].LastIndexOf(@"\");
+                    LouCengFilesNum = LouCengFolderNames[LouCengNameIndex].Replace('/', '\\').LastIndexOf(@"\");
                     LouCengName = LouCengFolderNames[LouCengNameIndex].Substring(LouCengFilesNum + 1);
                     LouCengNode.Text = LouCengName;
                     LouCengNode.Name = LouCengName;
@@ -263,7 +263,7 @@ namespace UI
                     for (LiaoBiaoNameIndex = 0; LiaoBiaoNameIndex < LiaoBiaoFileNames.Length; LiaoBiaoNameIndex++)
                     {
                         LiaoBiaoFileNode = new TreeNode();
-                        LiaoBiaoFileNum = LiaoBiaoFileNames[LiaoBiaoNameIndex].LastIndexOf(@"\");
+                        LiaoBiaoFileNum = LiaoBiaoFileNames[LiaoBiaoNameIndex].Replace('/', '\\').LastIndexOf(@"\");
                         LiaoBiaoFileName = LiaoBiaoFileNames[LiaoBiaoNameIndex].Substring(LiaoBiaoFileNum + 1);
                         LiaoBiaoFileNode.Text = LiaoBiaoFileName.Substring(0, LiaoBiaoFileName.Length - 4);
                         LiaoBiaoFileNode.Name = LiaoBiaoFileNode.Text;
@@ -296,7 +296,7 @@ namespace UI
                 for (LiaoBiaoNameIndex = 0; LiaoBiaoNameIndex < LiaoBiaoFileNames.Length; LiaoBiaoNameIndex++)
                 {
                     LiaoBiaoFileNode = new TreeNode();
-                    LiaoBiaoFileNum = LiaoBiaoFileNames[LiaoBiaoNameIndex].LastIndexOf(@"\");
+                    LiaoBiaoFileNum = LiaoBiaoFileNames[LiaoBiaoNameIndex].Replace('/', '\\').LastIndexOf(@"\");
                     LiaoBiaoFileName = LiaoBiaoFileNames[LiaoBiaoNameIndex].Substring(LiaoBiaoFileNum + 1);
                     LiaoBiaoFileNode.Text = LiaoBiaoFileName.Substring(0, LiaoBiaoFileName.Length - 4);
                     LiaoBiaoFileNode.Name = LiaoBiaoFileNode.Text;
@@ -396,7 +396,7 @@ namespace UI
                         }
                     }
                 }
-                int lastIndex = folderName[i].LastIndexOf(@"\");
+                int lastIndex = folderName[i].Replace('/', '\\').LastIndexOf(@"\");
                 string louceng = folderName[i].Substring(lastIndex + 1);
                 DataTable dt2 = doc.WeightStatistics(louceng, dt);
                 if (dtTemp.Rows.Count == 0)
@@ -427,7 +427,7 @@ namespace UI
             string[] files = Directory.GetFiles(path, "*.lb");
             for (int i = 0; i < files.Length; i++)
             {
-                int lastIndex = files[i].LastIndexOf(@"\");
+                int lastIndex = files[i].Replace('/', '\\').LastIndexOf(@"\");
                 string gjbh = louceng + "-" + files[i].Substring(lastIndex + 1, files[i].Length - lastIndex - 5);
                 liaobiao = (DataTables.LiaoBiao)met.BinaryDeserialize(files[i]);
                 DataTable dt = doc.WeightStatistics(gjbh, liaobiao.dataTable);
@@ -486,6 +486,7 @@ namespace UI
                 if (fileName.EndsWith(".lb"))
                 {
                     LiaoBiaoZhuanHuanForm liaoBiaoZhuanHuanForm = new LiaoBiaoZhuanHuanForm();
+                    liaoBiaoZhuanHuanForm.gjbPath = gjbPath;
                     liaoBiaoZhuanHuanForm.ShowDialog();
                     if (File.Exists(Application.StartupPath + @"\料表转换文件\料表转换文件.xml"))
                     {
@@ -525,7 +526,7 @@ namespace UI
                 TreeNode NewNode;
                 for (int i = 0; i < subFolders.Length; i++)
                 {
-                    int XiangMuNum = subFolders[i].LastIndexOf(@"\");
+                    int XiangMuNum = subFolders[i].Replace('/', '\\').LastIndexOf(@"\");
                     string XiangMuName = subFolders[i].Substring(XiangMuNum + 1);
                     NewNode = new TreeNode();
                     NewNode.Text = XiangMuName;
@@ -554,7 +555,7 @@ namespace UI
                     for (int j = 0; j < LouCengFolders.Length; j++)
                     {
                         TreeNode LouCengNode = new TreeNode();
-                        int LouCengNum = LouCengFolders[j].LastIndexOf(@"\");
+                        int LouCengNum = LouCengFolders[j].Replace('/', '\\').LastIndexOf(@"\");
                         string LouCengName = LouCengFolders[j].Substring(LouCengNum + 1);
                         LouCengNode.Text = LouCengName;
                         LouCengNode.Name = LouCengName;
@@ -565,7 +566,7 @@ namespace UI
                         for (int k = 0; k < LiaoBiaoFiles.Length; k++)
                         {
                             TreeNode LiaoBiaoFileNode = new TreeNode();
-                            int LiaoBiaoNameNum = LiaoBiaoFiles[k].LastIndexOf(@"\");
+                            int LiaoBiaoNameNum = LiaoBiaoFiles[k].Replace('/', '\\').LastIndexOf(@"\");
                             string LiaoBiaoName = LiaoBiaoFiles[k].Substring(LiaoBiaoNameNum + 1);
                             LiaoBiaoFileNode.Text = LiaoBiaoName.Substring(0, LiaoBiaoName.Length - 4);
                             LiaoBiaoFileNode.Name = LiaoBiaoFileNode.Text;

@@ -29,9 +29,9 @@ namespace UI
             try
             {
                 string path_open = gjbPath + open_xm + "\\" + open_lc + "\\" + open_gj;
-                if (!File.Exists(path_open + ".xml")) return;
+                if (!File.Exists(path_open + ".lb")) return;
 
-                this.liaobiao = (LiaoBiao)met.BinaryDeserialize(path_open + ".xml");
+                this.liaobiao = (LiaoBiao)met.BinaryDeserialize(path_open + ".lb");
                 if (this.liaobiao.wtbb != null && this.liaobiao.wtbb != "")
                 {
                     if (File.Exists(path_open + ".bak"))
@@ -61,9 +61,9 @@ namespace UI
                         try
                         {
                             dgv.Rows.Add();
-                            if (!string.IsNullOrEmpty(table.Rows[i][20].ToString()))
+                            if (!string.IsNullOrEmpty(table.Rows[i]["Number8"].ToString()))
                             {
-                                string[] hs = table.Rows[i][20].ToString().Split(';');
+                                string[] hs = table.Rows[i]["Number8"].ToString().Split(';');
                                 dgv.Rows[i].Height = Math.Max(met.IsNumeric(hs[0]), 30);
                             }
                             for (int j = 0; j < table.Columns.Count; j++)
@@ -85,7 +85,7 @@ namespace UI
                             try
                             {
                                 object row_index = en.Key;
-                                dgv[20, (int)row_index].Tag = en.Value;
+                                dgv["Number8", (int)row_index].Tag = en.Value;
                             }
                             catch
                             {
@@ -98,7 +98,7 @@ namespace UI
                     {
                         File.Delete(path_open + ".bak");
                     }
-                    File.Copy(path_open + ".xml", path_open + ".bak");
+                    File.Copy(path_open + ".lb", path_open + ".bak");
 
                 }
                 this.dataGridView1.CellValueChanged += new DataGridViewCellEventHandler(dataGridView1_CellValueChanged);
@@ -136,11 +136,11 @@ namespace UI
             {
                 for (int i = dgv.RowCount - 2; i > 0; i--)
                 {
-                    if (dgv["物料号", i].Value == null || dgv["物料号", i].Value.ToString() == "")
+                    if (dgv["Number3", i].Value == null || dgv["Number3", i].Value.ToString() == "")
                     {
-                        if (dgv["规格", i].Value == null || dgv["规格", i].Value.ToString() == "")
+                        if (dgv["Number10", i].Value == null || dgv["Number10", i].Value.ToString() == "")
                         {
-                            if (dgv["名称", i].Value == null || dgv["名称", i].Value.ToString() == "")
+                            if (dgv["Number1", i].Value == null || dgv["Number1", i].Value.ToString() == "")
                             {
                                 dgv.Rows.RemoveAt(i);
                             }
@@ -159,23 +159,23 @@ namespace UI
                 liaobiao.wtbb = tsxx;
                 Hashtable hasT = new Hashtable();
                 
-                //20列为隐藏列做母项使用
+                //Number8列(隐藏)的Tag做母项使用
                 for (int i = 0; i < dgv.RowCount - 1; i++)
                 {
-                    if (dgv[20, i].Tag != null)
+                    if (dgv["Number8", i].Tag != null)
                     {
-                        hasT.Add(i, dgv[20, i].Tag);
+                        hasT.Add(i, dgv["Number8", i].Tag);
                     }
                 }
                 liaobiao.hasT = hasT;
                 if (bc_bf == "")
                 {
-                    met.BinarySerialize(gjbPath + open_xm + "\\" + open_lc + "\\" + open_gj + ".xml", liaobiao);
+                    met.BinarySerialize(gjbPath + open_xm + "\\" + open_lc + "\\" + open_gj + ".lb", liaobiao);
 
                     t_setup.Open_xm = open_xm;
                     t_setup.Opens_lc = open_lc;
                     t_setup.Opens_gj = open_gj;
-                    met.BinarySerialize(EssInfo.dqszPath + "dqsz.dat", t_setup);
+                    met.BinarySerialize(EssInfo.dqszPath + "t.dat", t_setup);
                 }
                 else
                 {

@@ -64,7 +64,7 @@ namespace UI
 
 		private string gjbPath = Application.StartupPath + "\\" + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰仦仲仭仩仯伩仩伿仼仧伡伆伲伂伷伇伏佻伔伷伇伏伖伄伏伖伀仳仧仵仰Ⅲ伄仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼伲倍仧仰仳仧仱仹仼") + "\\";
 
-		private static SoundPlayer player;
+		private static SoundPlayer player = new SoundPlayer();
 
 		private DataGridView dgv;
 
@@ -471,8 +471,8 @@ namespace UI
 				timer2.Enabled = false;
 			}
 			// Retries until t.dat deserializes: if it is missing, the GJBTS folder is copied to
-			// NewTS once and the loop tries again from NewTS. If NewTS exists but still has no
-			// readable t.dat, this loop never ends.
+			// NewTS once and the loop tries again from NewTS; where NewTS still has no readable
+			// t.dat, the default table settings are written there.
 			while (true)
 			{
 				obj = met.BinaryDeserialize(EssInfo.dqszPath + "\\t.dat");
@@ -482,6 +482,12 @@ namespace UI
 					if (!Directory.Exists(text))
 					{
 						met.CopyDirectory(setPath + "\\GJBTS", setPath + "\\NewTS", "");
+					}
+					else if (essInfo.dqsz == "\\NewTS")
+					{
+						t_setup.SetValue(t_setup);
+						met.BinarySerialize(EssInfo.dqszPath + "t.dat", t_setup);
+						break;
 					}
 					essInfo.dqsz = "\\NewTS";
 					EssInfo.dqszPath = setPath + essInfo.dqsz + "\\";
@@ -663,7 +669,7 @@ namespace UI
 				// becomes "v2".
 				if (!text5.Contains("report") && !text5.Contains("_update") && !text5.Contains("zegagj"))
 				{
-					list.Add(text5.Substring(text5.LastIndexOf("\\") + 1, text5.Length - text5.LastIndexOf("\\") - 5));
+					list.Add(text5.Substring(text5.Replace('/', '\\').LastIndexOf("\\") + 1, text5.Length - text5.Replace('/', '\\').LastIndexOf("\\") - 5));
 				}
 			}
 			if (list.Count <= 0)
