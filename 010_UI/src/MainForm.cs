@@ -558,9 +558,9 @@ namespace UI
 			}
 			else
 			{
-				pictureBox1.Image = Image.FromFile(Application.StartupPath + "\\" + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰厀伖伣仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹伡仳仧仭仯伨伩仫仳伀仩伣仧仱任仼嗔仜仛仳積仳俖仳仾仱仼仧仼仹仹仰仰仳仧仱伈伡"));
+				pictureBox1.Image = Image.FromFile(Path.Combine(Application.StartupPath, q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰厀伖伣仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹伡仳仧仭仯伨伩仫仳伀仩伣仧仱任仼嗔仜仛仳積仳俖仳仾仱仼仧仼仹仹仰仰仳仧仱伈伡")));
 			}
-			pictureBox2.Image = Image.FromFile(Application.StartupPath + "\\" + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰厀伖伃仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹丠仭仱伣仳嗔仜仛仳積仳俖伣任仲仼仧仯並嵿伪代仮们仧任仩伇仲仧仱嗔仜仛仳積仳俖仾仼仼任伦仹仱仩伲伥伣仧仱任仼仭仯仧伣仮们仧任仩伇仲嵿伪代仮们仧任仩伇仲箑箑嚲伳伯伡伵伻伸伨伮伲伯伡伳伣仼佭伳伳伸伮伡伲伳伪伬"));
+			pictureBox2.Image = Image.FromFile(Path.Combine(Application.StartupPath, q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok("仏仌仧仾仼仭仱仯伣仼仾仰厀伖伃仧仮仹襵仧仱仴仱仼仩仧仭仭仺仺仧仯仵仧仱任仼仹丠仭仱伣仳嗔仜仛仳積仳俖伣任仲仼仧仯並嵿伪代仮们仧任仩伇仲仧仱嗔仜仛仳積仳俖仾仼仼任伦仹仱仩伲伥伣仧仱任仼仭仯仧伣仮们仧任仩伇仲嵿伪代仮们仧任仩伇仲箑箑嚲伳伯伡伵伻伸伨伮伲伯伡伳伣仼佭伳伳伸伮伡伲伳伪伬")));
 
 			// 0 docks both tool strips at the top and any other value splits them left and right;
 			// FormClosing writes this back from the dock side of toolStrip1.
