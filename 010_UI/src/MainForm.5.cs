@@ -361,7 +361,7 @@ namespace UI
                     File.Delete(path + @"\" + treeView1.SelectedNode.Text + ".lb");
                 }
                 dataGridView1.Rows.Clear();
-                treeView1.Nodes.Remove(treeView1.SelectedNode);
+                treeView1.SelectedNode.Remove();
             }
         }
 

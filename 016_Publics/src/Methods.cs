@@ -291,7 +291,7 @@ namespace Publics
                      Directory.CreateDirectory((desdir + Time).Trim());//先去除空格，再创建
                  }
                  //取出文件夹名，并把源地址与文件夹名附加到目标地址后面，用于递归循环目录时构造目标目录全称
-                 dirname = srcdir.Substring(srcdir.LastIndexOf(@"\") + 1);
+                 dirname = srcdir.Substring(srcdir.Replace('/', '\\').LastIndexOf(@"\") + 1);
                  //得到源文件或文件夹数组（将路径下所有目录段信息以名称形式放入以string类型为元素的数组中）
                  filesystemarry = Directory.GetFileSystemEntries(srcdir);
 
@@ -304,7 +304,7 @@ namespace Publics
                      if (Directory.Exists(s))
                      {
 
-                         rtIstr = desdir + @"\" + s.Substring(s.LastIndexOf(@"\") + 1);
+                         rtIstr = desdir + @"\" + s.Substring(s.Replace('/', '\\').LastIndexOf(@"\") + 1);
                          if (!Directory.Exists(rtIstr))
                          {
                              Directory.CreateDirectory(rtIstr);
@@ -315,7 +315,7 @@ namespace Publics
                      else
                      {
                          //构造新文件的全称（包含目录）
-                         p = s.Substring(s.LastIndexOf(@"\") + 1);//上层递归循环目录时构造的目标目录
+                         p = s.Substring(s.Replace('/', '\\').LastIndexOf(@"\") + 1);//上层递归循环目录时构造的目标目录
                          rtIstr = desdir + @"\" + p;//desdir = destdir
                          //如果存在文件
                          if (File.Exists(rtIstr))
