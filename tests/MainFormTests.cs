@@ -1,7 +1,13 @@
+using System.Collections;
+using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
+using DataTables;
+using Publics;
 using Xunit;
+using UI;
+using H = q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH;
 
 /// <summary>The main window's project tree and detail grid.</summary>
 public class MainFormTests : MainWindowTests
@@ -60,5 +66,147 @@ public class MainFormTests : MainWindowTests
         Assert.Equal(1, dgv.RowCount);
         Left(xm.Nodes[0].Nodes[0]);
         Assert.Equal("KL1|C25|6|" + weight, Cells(0, "Number1", "Number10", "Number13", "Number11", "Number14"));
+    }
+
+    [Fact]
+    public void The_program_starts_beside_its_companion_program_as_the_trial_edition()
+    {
+        string server = Path.Combine(Application.StartupPath, "WebBrowserServer.exe");
+        System.Func<Process> start = () => Process.Start(new ProcessStartInfo("mono", "UI.exe") { WorkingDirectory = Application.StartupPath, UseShellExecute = false });
+        File.Move(server, server + ".off");
+        try { Assert.True(start().WaitForExit(20000)); }
+        finally { File.Move(server + ".off", server); }
+        Process ui = start();
+        Assert.False(ui.WaitForExit(8000));
+        ui.Kill();
+        Assert.Equal("土建明细", main.Text);
+        Assert.False(F<ToolStripItem>("斜屋面梁").Enabled || F<ToolStripItem>("人防页面").Enabled || F<ToolStripItem>("分段通长筋ToolStripMenuItem").Enabled);
+    }
+
+    [Fact]
+    public void The_grid_is_filtered_by_a_column_edited_from_its_menu_found_and_replaced_and_backed_up()
+    {
+        NewComponent();
+        Bar(0, "10000", "325", "2");
+        Bar(1, "10000", "320", "3");
+        int spec = dgv.Columns["Number10"].Index;
+        Modal.Raise(dgv, "OnColumnHeaderMouseClick", new DataGridViewCellMouseEventArgs(spec, -1, 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)));
+        F<ComboBox>("comboBox1").SelectedItem = "C20";
+        Assert.Equal("False True", dgv.Rows[0].Visible + " " + dgv.Rows[1].Visible);
+        Modal.Raise(F<CheckBox>("checkBox1"), "OnClick", System.EventArgs.Empty);
+        Assert.True(dgv.Rows[0].Visible);
+
+        Modal.Raise(dgv, "OnCellMouseDown", new DataGridViewCellMouseEventArgs(spec, 0, 5, 5, new MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)));
+        ContextMenuStrip menu = F<ContextMenuStrip>("contextMenuStrip1");
+        Modal.Raise(menu, "OnItemClicked", new ToolStripItemClickedEventArgs(menu.Items.Cast<ToolStripItem>().First(i => i.Text == "插入行")));
+        Assert.Equal("C25||C20", string.Join("|", Enumerable.Range(0, 3).Select(r => "" + dgv["Number10", r].Value)));
+        Modal.Raise(dgv, "OnCellMouseDown", new DataGridViewCellMouseEventArgs(spec, 1, 5, 5, new MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)));
+        Modal.Raise(menu, "OnItemClicked", new ToolStripItemClickedEventArgs(menu.Items.Cast<ToolStripItem>().First(i => i.Text == "查找替换")));
+        dgv.CurrentCell = dgv["Number10", 1];
+        Form seek = Application.OpenForms.OfType<Tool.SeekReplaceForm>().Single();
+        seek.Controls.Find(H.Ushn1vyok(60), true)[0].Text = "C2";
+        seek.Controls.Find(H.Ushn1vyok(1676), true)[0].Text = "C3";
+        ((Button)seek.Controls.Find(H.Ushn1vyok(1740), true)[0]).PerformClick();
+        seek.Dispose();
+        Assert.Equal("C35||C30", string.Join("|", Enumerable.Range(0, 3).Select(r => "" + dgv["Number10", r].Value)));
+
+        string backups = Path.Combine(Application.StartupPath, "Liaobiao", F<string>("open_xm"), "层1");
+        Click("button_Backup");
+        Assert.Single(Directory.GetFiles(backups, "构件1*.xml"));
+    }
+
+    [Fact]
+    public void The_cover_and_the_statistics_weigh_each_spec_of_the_component_and_of_the_project()
+    {
+        TreeNode xm = NewComponent();
+        Bar(0, "10000", "325", "2");
+        Bar(1, "10000", "325", "3");
+        Click("button_Save");
+        TabControl tabs = F<TabControl>("tabControl1");
+        tabs.SelectedTab = F<TabPage>("封面");
+        DataGridView cover = F<DataGridView>("dataGridView3");
+        Assert.Equal("C25|5 合计|5", string.Join(" ", Enumerable.Range(0, 2).Select(r => cover["gg", r].Value + "|" + cover["ztgzxh", r].Value)));
+        Assert.Equal(xm.Text + " 层1-构件1", F<TextBox>("textBox_xm").Text + " " + F<TextBox>("textBox_bw").Text);
+
+        TreeMenu(xm, "项目统计");
+        DataGridView stat = F<DataGridView>("dataGridView4");
+        Assert.Same(F<TabPage>("统计表"), tabs.SelectedTab);
+        Assert.Equal("层1|C25|5", stat["mc", 0].Value + "|" + stat["gg", 0].Value + "|" + stat["ztgzxh", 0].Value);
+        Assert.Equal(cover["zl", 0].Value, stat["zl", 0].Value);
+    }
+
+    [Fact]
+    public void The_worksheet_is_saved_opened_and_saved_as_a_pbl_file()
+    {
+        NewComponent();
+        Bar(0, "10000", "325", "2");
+        Bar(1, "10000", "325", "3");
+        Bar(2, "10000", "320", "3");
+        Application.DoEvents();
+        Modal.Press("汇总");
+        Click("汇总料表");
+        DataGridView sheet = F<DataGridView>("dataGridView2");
+        Assert.Same(F<TabPage>("汇总表"), F<TabControl>("tabControl1").SelectedTab);
+        string dir = Path.Combine(Application.StartupPath, "Worksheet");
+        F<TextBox>("textBox_ldbh1").Text = "表一";
+        Click("SS_Save");
+        Assert.True(File.Exists(Path.Combine(dir, "表一.pbl")));
+        Modal.FileDialog(Path.Combine(dir, "表二.pbl"));
+        Click("SS_Saveas");
+        sheet.Rows.Clear();
+        Modal.FileDialog(Path.Combine(dir, "表二.pbl"));
+        Click("SS_Open");
+        Assert.Equal("表二", F<TextBox>("textBox_ldbh1").Text);
+        Assert.Equal("C25", sheet["Number10", 0].Value);
+    }
+
+    [Fact]
+    public void Rows_written_to_the_pipe_arrive_in_the_table_and_are_saved()
+    {
+        TreeNode xm = NewComponent();
+        CAD.Acad.arrL = new ArrayList { new[] { "KL9", "10000", "1500", "325", "4", "", "" } };
+        CAD.Acad.写入料表();
+        for (int i = 0; i < 50 && dgv.RowCount < 2; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(100); }
+        Assert.Equal("KL9|C25|1500|4", Cells(0, "Number1", "Number10", "Number11", "Number13"));
+        LiaoBiao saved = (LiaoBiao)new Methods().BinaryDeserialize(Path.Combine(lib, xm.Text, "层1", "构件1.lb"));
+        Assert.Equal("KL9", saved.dataTable.Rows[0]["Number1"]);
+    }
+
+    [Fact]
+    public void Auto_save_saves_an_edited_table_and_system_settings_set_its_interval()
+    {
+        TreeNode xm = NewComponent();
+        Bar(0, "10000", "325", "2");
+        Modal.Raise(F<Timer>("timer2"), "OnTick", System.EventArgs.Empty);
+        Assert.False(F<Button>("button_Save").Enabled);
+        LiaoBiao saved = (LiaoBiao)new Methods().BinaryDeserialize(Path.Combine(lib, xm.Text, "层1", "构件1.lb"));
+        Assert.Equal("C25", saved.dataTable.Rows[0]["Number10"]);
+
+        Click("系统设置ToolStripMenuItem");
+        Form setup = Application.OpenForms.OfType<SystemSetupForm>().Single();
+        setup.Controls.OfType<TextBox>().First().Text = "10";
+        setup.Controls.OfType<Button>().First(b => b.Text == "确定").PerformClick();
+        Assert.Equal("10", F<GlobalSetup>("g_setup").dszdbc);
+    }
+
+    [Fact]
+    public void Tables_left_for_conversion_join_the_library_and_the_tree()
+    {
+        string src = Path.Combine(Application.StartupPath, "料表转换文件", "外来.lb");
+        new Methods().BinarySerialize(src, new LiaoBiao { name = "转换项目->层A->构件A", dataTable = new System.Data.DataTable() });
+        Modal.Press("转换");
+        TreeMenu(null, "料表转换");
+        Assert.False(File.Exists(src));
+        Assert.True(File.Exists(Path.Combine(lib, "转换项目", "层A", "构件A.lb")));
+        Assert.Contains("转换项目", tree.Nodes.Cast<TreeNode>().Select(n => n.Text));
+    }
+
+    [Fact]
+    public void About_shows_the_edition()
+    {
+        Click("关于EJINToolStripMenuItem");
+        Form about = Application.OpenForms.OfType<VersionInfForm>().Single();
+        Assert.StartsWith("土建明细", about.Controls.OfType<Label>().Single().Text);
+        about.Dispose();
     }
 }

@@ -17,6 +17,12 @@ public class MainWindowFixture : IDisposable
 
     public MainWindowFixture()
     {
+        // As Program.Main: the dongle check first (no dongle here: the trial edition).
+        new Methods().kaijijiancha();
+        foreach (string dir in Directory.GetDirectories(Path.Combine(Application.StartupPath, "#37376DE8"))) Directory.Delete(dir, true);
+        foreach (string old in new[] { "Liaobiao", "Worksheet" })
+            if (Directory.Exists(Path.Combine(Application.StartupPath, old))) Directory.Delete(Path.Combine(Application.StartupPath, old), true);
+        foreach (string lb in Directory.GetFiles(Path.Combine(Application.StartupPath, "料表转换文件"), "*.lb")) File.Delete(lb);
         main = new MainForm();
         main.Show();
     }
@@ -63,6 +69,7 @@ public abstract class MainWindowTests
     /// <summary>Right-clicks a node (or the empty tree) and picks the context menu item.</summary>
     protected void TreeMenu(TreeNode node, string item)
     {
+        if (node == null) tree.CollapseAll();
         System.Drawing.Point p = node == null ? new System.Drawing.Point(5, tree.Height - 5) : new System.Drawing.Point(node.Bounds.X + 2, node.Bounds.Y + 2);
         Modal.Raise(tree, "OnMouseDown", new MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0));
         if (node != null) Modal.Raise(tree, "OnNodeMouseClick", new TreeNodeMouseClickEventArgs(node, MouseButtons.Right, 1, p.X, p.Y));
@@ -106,6 +113,8 @@ public abstract class MainWindowTests
     /// <summary>A new project with one floor and one component, opened in the grid.</summary>
     protected TreeNode NewComponent()
     {
+        F<TabControl>("tabControl1").SelectedTab = F<TabPage>("明细表");
+        if (F<Button>("button_Save").Enabled) Click("button_Save");
         TreeMenu(null, "新建项目");
         TreeNode xm = tree.Nodes[tree.Nodes.Count - 1];
         TreeMenu(xm, "新建功能层");

@@ -25,7 +25,6 @@ namespace CAD
                     pipeClient.Connect(1000);                                                          //开启管道通讯;
                     System.Runtime.Serialization.Formatters.Binary.BinaryFormatter bf = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
                     bf.Serialize(pipeClient, arrL);
-                    pipeClient.WaitForPipeDrain();                                                    //直到另一端读完.
                 }
             }
             catch (Exception err)

@@ -442,7 +442,7 @@ namespace UI
 
 		void dataGridView1_CellPainting(object sender, DataGridViewCellPaintingEventArgs e)
 		{			
-			detailTable.dgv_CellPainting(e);
+			if(sender==detailTable.dgv) detailTable.dgv_CellPainting(e);
 			if(drawDiagram!=null && !drawDiagram.IsDisposed)
 				drawDiagram.FormPaint();
 		}

@@ -579,6 +579,7 @@ namespace UI
 				toolStrip2.Location = new Point(0, 40);
 			}
 			dataGridView1.CellEndEdit += dataGridView_CellEndEdit;
+			dataGridView1.CellValueChanged += dataGridView1_CellValueChanged;
 			dataGridView2.CellEndEdit += dataGridView_CellEndEdit;
 			contextMenuStrip1.ItemClicked += contextMenuStrip1_ItemClicked;
 			dataGridView1.CellMouseDown += dataGridView_CellMouseDown;
