@@ -218,6 +218,13 @@ namespace UI
             label1.Text = "未选择构件！";
             checkBox1.Size = new Size(15, 14);
             comboBox1.Visible = checkBox1.Visible = false;
+            // 料表行高 45（同 011 的明细表），选中行淡绿
+            foreach (DataGridView g in new[] { dataGridView1, dataGridView2 })
+            {
+                g.RowTemplate.Height = 45;
+                g.RowTemplate.DefaultCellStyle.SelectionBackColor = Color.PaleGreen;
+                g.RowTemplate.DefaultCellStyle.SelectionForeColor = Color.Black;
+            }
             明细表.Padding = new Padding(0, 51, 0, 0);
             明细表.Controls.AddRange(new Control[] { comboBox1, checkBox1, dataGridView1, button_Save, button_Backup, button_Undo, button_Rework, label17, textBox_ldbh, label1 });
             // 汇总表
@@ -253,6 +260,7 @@ namespace UI
             label4.Font = label5.Font = label6.Font = textBox_bh.Font = textBox_xm.Font = textBox_bw.Font = fc;
             dataGridView3.SetBounds(125, 358, 872, 192);
             dataGridView3.RowHeadersVisible = false;
+            dataGridView3.RowTemplate.Height = 28;
             textBox_bz.Multiline = true;
             textBox_bz.ScrollBars = ScrollBars.Vertical;
             textBox_bz.SetBounds(164, 585, 784, 166);
