@@ -75,7 +75,7 @@ public class PartsTests : System.IDisposable
         Fill(f, "textBox_fbj=A8@250 textBox_at1=C10@200 textBox_at2=C12@150");
         Get<Button>(f, "生成料表").PerformClick();
         // 6 steps of 390 by 160: (150 + 150 + 2340 - 75) × 421.5 / 390.
-        Assert.Equal(new[] { "2770|C10|1005|6|横档-200", "180-2770-180|C12|3019|8|上踏档-150", "1050|A8|10000|22|立柱-250" }, Rows());
+        Assert.Equal(new[] { "2770|C10|1005|6|横档-200", "180;2770;180|C12|3019|8|上踏档-150", "1050|A8|10000|22|立柱-250" }, Rows());
         Assert.Equal("铁艺护栏", sent.Rows[0][0]);
         f.Dispose();
     }

@@ -355,12 +355,12 @@ namespace Parts
 			// Otherwise it is split at the landing and a separate lower row follows.
 			if (pj_3 == "")
 			{
-				dataRow[1] = zj * 15f + "-" + met.ceiling((double)((float)l1 + (float)l2 + tbdjc - 75f) * kxb, 10) + "-" + zj * 15f;
+				dataRow[1] = zj * 15f + ";" + met.ceiling((double)((float)l1 + (float)l2 + tbdjc - 75f) * kxb, 10) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 3208 : 3019);
 			}
 			else
 			{
-				dataRow[1] = bh - bhc + "-" + met.ceiling((double)((float)l2 - 50f + sfjcd) * kxb, 10) + "-" + zj * 15f;
+				dataRow[1] = bh - bhc + ";" + met.ceiling((double)((float)l2 - 50f + sfjcd) * kxb, 10) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 3101 : 3018);
 			}
 			if (gs == 0)
@@ -381,7 +381,7 @@ namespace Parts
 			{
 				met.gs_jb_zj_jj(pj_3, ref gs, ref jb, ref zj, ref jj);
 				dataRow = dt.NewRow();
-				dataRow[1] = zj * 15f + "-" + met.ceiling((double)((float)l1 - 50f + xfjcd) * kxb, 10) + "-" + (bh - bhc);
+				dataRow[1] = zj * 15f + ";" + met.ceiling((double)((float)l1 - 50f + xfjcd) * kxb, 10) + ";" + (bh - bhc);
 				dataRow[2] = jb + zj;
 				dataRow[3] = ((jb == "方钢") ? 3102 : 3020);
 				if (gs == 0)
@@ -442,7 +442,7 @@ namespace Parts
 			dataRow[0] = mc;
 			// l1 / 2 is integer division, so 151 gives 75. With l1 150, xpbjc 1000 and bh − bhc =
 			// 135, the first segment's argument is 1158.75.
-			dataRow[1] = met.ceiling(l1 / 2 + 50 + xpbjc + (bh - bhc) * 0.25, 10) + "-" + met.ceiling((double)(tbdjc + (float)l2 - (float)bhc) * kxb - (bh - bhc) * 0.3, 10);
+			dataRow[1] = met.ceiling(l1 / 2 + 50 + xpbjc + (bh - bhc) * 0.25, 10) + ";" + met.ceiling((double)(tbdjc + (float)l2 - (float)bhc) * kxb - (bh - bhc) * 0.3, 10);
 			dataRow[2] = jb + zj;
 			dataRow[3] = ((jb == "方钢") ? 2206 : 2007);
 			if (gs == 0)
@@ -464,12 +464,12 @@ namespace Parts
 			dataRow[2] = jb + zj;
 			if (pj_3 == "")
 			{
-				dataRow[1] = zj * 15f + "-" + met.ceiling((double)(l2 + tbdjc) * kxb + ((float)bh - (float)bhc * 2f) * gxb, 10) + "-" + zj * 15f;
+				dataRow[1] = zj * 15f + ";" + met.ceiling((double)(l2 + tbdjc) * kxb + ((float)bh - (float)bhc * 2f) * gxb, 10) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 3211 : 3027);
 			}
 			else
 			{
-				dataRow[1] = bh - bhc + "-" + met.ceiling((double)((float)l1 - 50f + sfjcd) * kxb, 10) + "-" + zj * 15f;
+				dataRow[1] = bh - bhc + ";" + met.ceiling((double)((float)l1 - 50f + sfjcd) * kxb, 10) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 3101 : 3018);
 			}
 			if (gs == 0)
@@ -490,7 +490,7 @@ namespace Parts
 			{
 				met.gs_jb_zj_jj(pj_3, ref gs, ref jb, ref zj, ref jj);
 				dataRow = dt.NewRow();
-				dataRow[1] = zj * 15f + "-" + met.ceiling(((float)bh - (float)bhc) * gxb + xfjcd * kxb, 10) + "-" + ((float)bh - (float)bhc);
+				dataRow[1] = zj * 15f + ";" + met.ceiling(((float)bh - (float)bhc) * gxb + xfjcd * kxb, 10) + ";" + ((float)bh - (float)bhc);
 				dataRow[2] = jb + zj;
 				dataRow[3] = ((jb == "方钢") ? 3103 : 3021);
 				if (gs == 0)
@@ -538,7 +538,7 @@ namespace Parts
 			dt.Rows.Add(dataRow);
 			met.gs_jb_zj_jj(pj_5, ref gs, ref jb, ref zj, ref jj);
 			dataRow = dt.NewRow();
-			dataRow[1] = zj * 15f + "-" + met.ceiling((double)(l1 + xpbjc) + ((float)bh - (float)bhc) * czkb - 120.0, 10) + "-" + zj * 15f;
+			dataRow[1] = zj * 15f + ";" + met.ceiling((double)(l1 + xpbjc) + ((float)bh - (float)bhc) * czkb - 120.0, 10) + ";" + zj * 15f;
 			dataRow[2] = jb + zj;
 			dataRow[3] = ((jb == "方钢") ? 3209 : 3022);
 			if (gs == 0)
@@ -563,7 +563,7 @@ namespace Parts
 			met.gs_jb_zj_jj(pj_1, ref gs, ref jb, ref zj, ref jj);
 			DataRow dataRow = dt.NewRow();
 			dataRow[0] = mc;
-			dataRow[1] = met.ceiling((double)((float)l1 + tbdjc + bs - (float)bhc * 2f) * kxb + (float)bh * gxb, 10) + "-" + zj * 15f;
+			dataRow[1] = met.ceiling((double)((float)l1 + tbdjc + bs - (float)bhc * 2f) * kxb + (float)bh * gxb, 10) + ";" + zj * 15f;
 			dataRow[2] = jb + zj;
 			dataRow[3] = ((jb == "方钢") ? 2207 : 2008);
 			if (gs == 0)
@@ -586,12 +586,12 @@ namespace Parts
 			if (pj_3 == "")
 			{
 				// The third segment is written as a raw float and is not passed through ceiling.
-				dataRow[1] = zj * 15f + "-" + met.ceiling((double)((float)l1 + tbdjc + bs - (float)bhc * 2f) * kxb, 10) + "-" + (spbjc + (float)l2 - bs - (float)bhc * 3f) + "-" + zj * 15f;
+				dataRow[1] = zj * 15f + ";" + met.ceiling((double)((float)l1 + tbdjc + bs - (float)bhc * 2f) * kxb, 10) + ";" + (spbjc + (float)l2 - bs - (float)bhc * 3f) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 3204 : 4014);
 			}
 			else
 			{
-				dataRow[1] = bh - bhc + "-" + met.ceiling((double)(sfjcd + bs - (float)bhc) * kxb, 10) + "-" + (spbjc + (float)l2 - bs - (float)bhc * 3f) + "-" + zj * 15f;
+				dataRow[1] = bh - bhc + ";" + met.ceiling((double)(sfjcd + bs - (float)bhc) * kxb, 10) + ";" + (spbjc + (float)l2 - bs - (float)bhc * 3f) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 4101 : 4009);
 			}
 			if (gs == 0)
@@ -612,7 +612,7 @@ namespace Parts
 			{
 				met.gs_jb_zj_jj(pj_3, ref gs, ref jb, ref zj, ref jj);
 				dataRow = dt.NewRow();
-				dataRow[1] = zj * 15f + "-" + met.ceiling((double)((float)l1 - 50f + xfjcd) * kxb, 10) + "-" + (bh - bhc);
+				dataRow[1] = zj * 15f + ";" + met.ceiling((double)((float)l1 - 50f + xfjcd) * kxb, 10) + ";" + (bh - bhc);
 				dataRow[2] = jb + zj;
 				dataRow[3] = ((jb == "方钢") ? 3102 : 3020);
 				if (gs == 0)
@@ -661,7 +661,7 @@ namespace Parts
 			met.gs_jb_zj_jj(pj_5, ref gs, ref jb, ref zj, ref jj);
 			dataRow = dt.NewRow();
 			// l2 / 2 truncates as integer division here as well.
-			dataRow[1] = zj * 15f + "-" + met.ceiling((double)spbjc - ((float)hs - (float)bh + (float)bhc) * gkb + l2 / 2, 10);
+			dataRow[1] = zj * 15f + ";" + met.ceiling((double)spbjc - ((float)hs - (float)bh + (float)bhc) * gkb + l2 / 2, 10);
 			dataRow[2] = jb + zj;
 			dataRow[3] = ((jb == "方钢") ? 2208 : 2009);
 			if (gs == 0)
@@ -686,7 +686,7 @@ namespace Parts
 			met.gs_jb_zj_jj(pj_1, ref gs, ref jb, ref zj, ref jj);
 			DataRow dataRow = dt.NewRow();
 			dataRow[0] = mc;
-			dataRow[1] = met.ceiling(l1 / 2 + 50 + xpbjc + (bh - bhc) * 0.25, 10) + "-" + met.ceiling((double)((tbdjc + bs) * kxb) + ((float)bh - (float)bhc * 2f) * gxb, 10) + "-" + zj * 15f;
+			dataRow[1] = met.ceiling(l1 / 2 + 50 + xpbjc + (bh - bhc) * 0.25, 10) + ";" + met.ceiling((double)((tbdjc + bs) * kxb) + ((float)bh - (float)bhc * 2f) * gxb, 10) + ";" + zj * 15f;
 			dataRow[2] = jb + zj;
 			dataRow[3] = ((jb == "方钢") ? 3207 : 3017);
 			if (gs == 0)
@@ -711,12 +711,12 @@ namespace Parts
 			dataRow[2] = jb + zj;
 			if (pj_3 == "")
 			{
-				dataRow[1] = zj * 15f + "-" + met.ceiling((double)((tbdjc + bs) * kxb) + ((float)bh - (float)bhc * 2f) * gxb, 10) + "-" + (spbjc + (float)l2 - bs - (float)bhc * 3f) + "-" + zj * 15f;
+				dataRow[1] = zj * 15f + ";" + met.ceiling((double)((tbdjc + bs) * kxb) + ((float)bh - (float)bhc * 2f) * gxb, 10) + ";" + (spbjc + (float)l2 - bs - (float)bhc * 3f) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 3203 : 4013);
 			}
 			else
 			{
-				dataRow[1] = bh - bhc + "-" + met.ceiling((double)(sfjcd + bs - (float)bhc) * kxb, 10) + "-" + (spbjc + (float)l2 - bs - (float)bhc * 3f) + "-" + zj * 15f;
+				dataRow[1] = bh - bhc + ";" + met.ceiling((double)(sfjcd + bs - (float)bhc) * kxb, 10) + ";" + (spbjc + (float)l2 - bs - (float)bhc * 3f) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 4101 : 4009);
 			}
 			if (gs == 0)
@@ -740,7 +740,7 @@ namespace Parts
 			{
 				met.gs_jb_zj_jj(pj_3, ref gs, ref jb, ref zj, ref jj);
 				dataRow = dt.NewRow();
-				dataRow[1] = zj * 15f + "-" + met.ceiling((double)((float)bh - (float)bhc) * gxb + xfjcd * kxb, 10) + "-" + ((float)bh - (float)bhc);
+				dataRow[1] = zj * 15f + ";" + met.ceiling((double)((float)bh - (float)bhc) * gxb + xfjcd * kxb, 10) + ";" + ((float)bh - (float)bhc);
 				dataRow[2] = jb + zj;
 				dataRow[3] = ((jb == "方钢") ? 3103 : 3021);
 				if (gs == 0)
@@ -791,7 +791,7 @@ namespace Parts
 			dt.Rows.Add(dataRow);
 			met.gs_jb_zj_jj(pj_5, ref gs, ref jb, ref zj, ref jj);
 			dataRow = dt.NewRow();
-			dataRow[1] = zj * 15f + "-" + met.ceiling((double)(l1 + xpbjc) + ((float)bh - (float)bhc) * czkb - 120.0, 10) + "-" + zj * 15f;
+			dataRow[1] = zj * 15f + ";" + met.ceiling((double)(l1 + xpbjc) + ((float)bh - (float)bhc) * czkb - 120.0, 10) + ";" + zj * 15f;
 			dataRow[2] = jb + zj;
 			dataRow[3] = ((jb == "方钢") ? 3209 : 3022);
 			if (gs == 0)
@@ -810,7 +810,7 @@ namespace Parts
 			dt.Rows.Add(dataRow);
 			met.gs_jb_zj_jj(pj_6, ref gs, ref jb, ref zj, ref jj);
 			dataRow = dt.NewRow();
-			dataRow[1] = zj * 15f + "-" + met.ceiling((double)spbjc - ((float)hs - (float)bh + (float)bhc) * gkb + l2 / 2, 10);
+			dataRow[1] = zj * 15f + ";" + met.ceiling((double)spbjc - ((float)hs - (float)bh + (float)bhc) * gkb + l2 / 2, 10);
 			dataRow[2] = jb + zj;
 			dataRow[3] = ((jb == "方钢") ? 2208 : 2009);
 			if (gs == 0)
@@ -856,7 +856,7 @@ namespace Parts
 			dt.Rows.Add(dataRow);
 			met.gs_jb_zj_jj(pj_2, ref gs, ref jb, ref zj, ref jj);
 			dataRow = dt.NewRow();
-			dataRow[1] = zj * 15f + "-" + length + "-" + zj * 15f;
+			dataRow[1] = zj * 15f + ";" + length + ";" + zj * 15f;
 			dataRow[2] = jb + zj;
 			dataRow[3] = ((jb == "方钢") ? 3208 : 3019);
 			if (gs == 0)

@@ -1,0 +1,124 @@
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Xunit;
+
+/// <summary>Each module window opened from the main window's menu or tool bar, its rows arriving in the detail grid.</summary>
+public class ModuleWindowTests : MainWindowTests
+{
+    public ModuleWindowTests(MainWindowFixture fixture) : base(fixture) { }
+
+    /// <summary>Clicks the main window's item and returns the window it opened.</summary>
+    T Open<T>(string item) where T : Form
+    {
+        NewComponent();
+        Click(item);
+        return Application.OpenForms.OfType<T>().Last();
+    }
+
+    static T C<T>(Form f, string name) { return (T)(object)f.Controls.Find(name, true)[0]; }
+
+    /// <summary>A tool strip item, menu item or control of a window, by its field (VB: its property).</summary>
+    static T M<T>(Form f, string name)
+    {
+        const BindingFlags any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance;
+        PropertyInfo p = f.GetType().GetProperty(name, any);
+        return (T)(p != null ? p.GetValue(f) : f.GetType().GetField(name, any).GetValue(f));
+    }
+
+    static void Fill(Form f, string boxes)
+    {
+        foreach (string kv in boxes.Split(' ')) C<Control>(f, kv.Split('=')[0]).Text = kv.Split('=')[1];
+    }
+
+    /// <summary>The detail grid's filled rows: name|data|spec|count.</summary>
+    string[] Rows() { return Enumerable.Range(0, dgv.RowCount - 1).Select(r => Cells(r, "Number1", "Number6", "Number10", "Number13")).ToArray(); }
+
+    [Fact]
+    public void Tie_beam_table_sends_a_ticked_beam()
+    {
+        Form f = Open<Wall.TieBeamForm>("连梁ToolStripMenuItem");
+        DataGridView g = C<DataGridView>(f, "dataGridView1");
+        g.Rows.Clear();
+        g.Rows.Add("", "LL2", "", "转换梁", "1", "600+3000+600", "300×700", "", "6C25 4/2", "6C25(x4)", "", "", "", "", "", "", true);
+        f.Controls.OfType<ToolStrip>().Single().Items["tButton_生成料表"].PerformClick();
+        f.Dispose();
+        Assert.Equal("LL2|375;4100;375|C25|4", Rows()[0]);
+    }
+
+    [Fact]
+    public void Stairs_send_their_bars()
+    {
+        Form f = Open<Parts.StairsForm>("楼梯页面");
+        Fill(f, "textBox_fbj=A8@250 textBox_at1=C10@200 textBox_at2=C12@150");
+        C<Button>(f, "生成料表").PerformClick();
+        f.Dispose();
+        Assert.Equal(new[] { "铁艺护栏|2770|C10|6", "|180;2770;180|C12|8", "|1050|A8|22" }, Rows());
+        Assert.Equal("3130", Cells(1, "Number11"));
+    }
+
+    [Fact]
+    public void Pile_cap_sends_its_bars()
+    {
+        Form f = Open<Parts.CushionCapForm>("承台ToolStripMenuItem");
+        Fill(f, "textBox_mc=CT1 textBox_bhc=50 textBox_sl=1 jx_xcc=2500 jx_ycc=2000 jx_xpj=C12@150 jx_ypj=C14@200");
+        C<Button>(f, "生成料表").PerformClick();
+        f.Dispose();
+        Assert.Equal(new[] { "CT1|2250|C12|11", "|2400|C12|2", "|1900|C14|13" }, Rows());
+    }
+
+    [Fact]
+    public void Floor_slab_sends_a_slab_picked_in_CAD()
+    {
+        CadDrawing.Open("AcDbLine|from=0,0|to=0,4400\nAcDbLine|from=200,0|to=200,4400\nAcDbLine|from=3200,0|to=3200,4400\nAcDbLine|from=3400,0|to=3400,4400\n"
+            + "AcDbLine|from=0,0|to=3400,0\nAcDbLine|from=0,200|to=3400,200\nAcDbLine|from=0,4200|to=3400,4200\nAcDbLine|from=0,4400|to=3400,4400\n"
+            + "AcDbText|at=1000,2000|height=200|text=C10(150)\nAcDbText|at=1000,1500|height=200|text=C8(200)", "select all", "point 1700,2200");
+        Form f = Open<Floor.FloorForm>("楼层板ToolStripMenuItem");
+        Modal.Reply(box => { Modal.FileDialog(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Guid.NewGuid() + ".ztzbbw")); box.Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick(); });
+        C<Button>(f, "tButton_new").PerformClick(); // a new slab project, named
+        C<Button>(f, "tBoxButton_方形板").PerformClick();
+        C<Button>(f, "tBoxButton_生成料表").PerformClick();
+        f.Dispose();
+        Assert.Equal(new[] { "1X|3250|C10|27", "|4250|C8|16" }, Rows());
+    }
+
+    [Fact]
+    public void Beam_picked_in_CAD_sends_its_bars()
+    {
+        CadDrawing.Open("AcDbLine|from=0,0|to=13500,0\nAcDbLine|from=0,-300|to=13500,-300\n" +
+            string.Join("", new[] { 0, 6500, 13000 }.Select(x => "AcDbPolyline|points=" + x + ",200 " + (x + 500) + ",200 " + (x + 500) + ",-500 " + x + ",-500|closed=1\n")) +
+            "AcDbText|at=-2000,2000|height=250|text=KL1(2) 300x600\nAcDbText|at=-2000,1700|height=250|text=C8@100/200(2)\nAcDbText|at=-2000,1400|height=250|text=2C25;4C25\nAcDbText|at=6500,100|height=250|text=4C25", "select all");
+        Form f = Open<Jaltenix.Lang_Form>("梁页面");
+        M<ToolStripItem>(f, "拾取ToolStripButton").PerformClick();
+        M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
+        f.Dispose();
+        Assert.Equal("KL1(2)|600+13300+600|C25|2", Rows()[0]);
+    }
+
+    [Fact]
+    public void Column_plan_opens()
+    {
+        Form f = Open<Jaltenix.Qiang>("平面图ToolStripMenuItem");
+        f.Dispose();
+    }
+
+    [Fact]
+    public void Raft_opens_and_sends_its_list()
+    {
+        Form f = Open<Jaltenix.FabanForm>("筏板ToolStripMenuItem");
+        M<ToolStripItem>(f, "输出ToolStripMenuItem").PerformClick();
+        f.Dispose();
+        Assert.Equal("下皮筋根数|||", Rows()[0]);
+    }
+
+    [Fact]
+    public void Full_edition_modules_are_refused_in_the_trial()
+    {
+        foreach (string item in new[] { "斜屋面梁ToolStripMenuItem", "斜屋面梁", "分段通长筋ToolStripMenuItem", "分段通长筋ToolStripMenuItem1", "人防页面" })
+            Assert.False(F<ToolStripItem>(item).Enabled);
+        int open = Application.OpenForms.Count;
+        foreach (string h in new[] { "斜屋面梁ToolStripMenuItem_Click", "分段通长筋ToolStripMenuItem_Click", "人防页面_Click" })
+            typeof(UI.MainForm).GetMethod(h, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(main, new object[] { null, null });
+        Assert.Equal(open, Application.OpenForms.Count);
+    }
+}
