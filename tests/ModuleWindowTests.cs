@@ -47,6 +47,37 @@ public class ModuleWindowTests : MainWindowTests
     }
 
     [Fact]
+    public void Column_table_sends_a_ticked_column_with_its_hoops()
+    {
+        Form f = Open<Pillar.PillarForm>("数据表ToolStripMenuItem1");
+        DataGridView g = C<DataGridView>(f, "dataGridView1");
+        int r = g.Rows.Add();
+        foreach (string c in ("类型=KZ1 构件分类=框架柱 名称=1层 数量=1 标高差=3000 收头=500 模式=600×600 角筋=4C25 bxmq=2C20 hxmq=2C20 保护层=35,35,35,35 "
+            + "箍筋=C10@100/200 jtlx=4C25+8C20 中间层上伸缩距=600 底部节点设置=500 顶部节点设置=1200").Split(' ')) g[c.Split('=')[0], r].Value = c.Split('=')[1];
+        g[g.ColumnCount - 1, r].Value = true;
+        C<Button>(f, "tBoxButton_生成料表").PerformClick();
+        f.Dispose();
+        Assert.Equal("1层KZ1|C25|1100", Cells(0, "Number1", "Number10", "Number11"));
+        // the hoop: 2 × (560 + 560) and its two 135° hooks, 23.8d, to 10 mm
+        Assert.Equal("560;560|C10|2480", Cells(12, "Number6", "Number10", "Number11"));
+    }
+
+    [Fact]
+    public void Wall_table_sends_a_ticked_wall()
+    {
+        Form f = Open<Wall.WallForm>("墙ToolStripMenuItem");
+        DataGridView g = C<DataGridView>(f, "dataGridView1");
+        g.Rows.Clear();
+        int r = g.Rows.Add();
+        foreach (DataGridViewCell cell in g.Rows[r].Cells) cell.Value = "";
+        foreach (string c in "bianhao=1 spjxs=16 gjsl=1 cg=2900 bh=100 wlc=200+3000+200 wgd=200 nxb=C12@200 nspjsj=C10@200 lcbhc=50 ldbhc=25 lgsj=C6@600*600".Split(' ')) g[c.Split('=')[0], r].Value = c.Split('=')[1];
+        g[g.ColumnCount - 1, r].Value = true;
+        f.Controls.OfType<ToolStrip>().Single().Items["tButton_生成料表"].PerformClick();
+        f.Dispose();
+        Assert.Equal(new[] { "1|150;3375|C10|15", "骨架|2900;|C12|30", "|160|C6|41" }, Rows());
+    }
+
+    [Fact]
     public void Stairs_send_their_bars()
     {
         Form f = Open<Parts.StairsForm>("楼梯页面");
