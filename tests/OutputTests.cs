@@ -64,10 +64,10 @@ public class OutputTests : IDisposable
         }
     }
 
-    static string PdfText(string file) { return Run("pdftotext", "-layout \"" + file + "\" -"); }
+    internal static string PdfText(string file) { return Run("pdftotext", "-layout \"" + file + "\" -"); }
 
     /// <summary>Answers the print dialog with OK, presses the preview's print button and closes the preview; returns the text of the PDF that the queue writes.</summary>
-    static string Printed(Action print)
+    internal static string Printed(Action print)
     {
         string dir = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF");
         Func<string[]> pdfs = () => Directory.Exists(dir) ? Directory.GetFiles(dir, "*.pdf") : new string[0];
@@ -94,13 +94,13 @@ public class OutputTests : IDisposable
         return "";
     }
 
-    static ISheet Sheet(string dir, string pattern, int n = 0)
+    internal static ISheet Sheet(string dir, string pattern, int n = 0)
     {
         string file = Directory.GetFiles(dir, pattern).OrderBy(File.GetLastWriteTime).Last();
         using (FileStream fs = File.OpenRead(file)) return new HSSFWorkbook(fs).GetSheetAt(n);
     }
 
-    static string Row(ISheet s, int r) { return string.Join("|", s.GetRow(r).Cells.Select(c => c.ToString())); }
+    internal static string Row(ISheet s, int r) { return string.Join("|", s.GetRow(r).Cells.Select(c => c.ToString())); }
 
     [Fact]
     public void The_cover_and_the_statistics_weigh_each_spec()

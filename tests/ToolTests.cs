@@ -34,13 +34,13 @@ public class ToolTests : IDisposable
 
     static IEnumerable<Button> Buttons(Control c) { return c.Controls.OfType<Button>().Concat(c.Controls.Cast<Control>().SelectMany(Buttons)); }
 
-    static string Field(string entity, string key)
+    internal static string Field(string entity, string key)
     {
         return entity.Split('\t').First(kv => kv.StartsWith(key + "=")).Substring(key.Length + 1);
     }
 
     /// <summary>The texts written on a layer, as "x,y text" with the point rounded.</summary>
-    static string[] Texts(string layer)
+    internal static string[] Texts(string layer)
     {
         return CadDrawing.Entities().Where(l => l.StartsWith("AcDbText") && Field(l, "layer") == layer)
             .Select(l => string.Join(",", Field(l, "at").Split(',').Select(v => Math.Round(double.Parse(v)))) + " " + Field(l, "text")).ToArray();

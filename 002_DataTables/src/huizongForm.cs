@@ -34,9 +34,10 @@ namespace DataTables
 
         private void ok_Click(object sender, EventArgs e)
         {
-            detailTable.MergeSameData_Beam(new Methods().DataGridViewToDataTable(dgv1), dgv2);
+            // Closed first: the main grid repaints as the window closes, while it is still the current grid.
             DialogResult = DialogResult.OK;
             Close();
+            detailTable.MergeSameData_Beam(new Methods().DataGridViewToDataTable(dgv1), dgv2);
         }
     }
 }

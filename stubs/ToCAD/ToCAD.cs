@@ -33,6 +33,8 @@ namespace ToCAD
         internal static readonly Queue<string> Picks = new Queue<string>();
         /// <summary>The command lines sent to CAD (Document.SendCommand), in order; none of them runs here.</summary>
         public static readonly List<string> Commands = new List<string>();
+        /// <summary>The prompts of the number picks (Utility.GetInteger), in order.</summary>
+        public static readonly List<string> Prompts = new List<string>();
         internal static string CurrentLayer = "0";
         internal static string CurrentStyle = "Standard";
         static string loaded;
@@ -54,7 +56,7 @@ namespace ToCAD
             string picks = Environment.GetEnvironmentVariable("TOCAD_PICKS") ?? "";
             if (loaded == drawing + "|" + picks) return;
             loaded = drawing + "|" + picks;
-            Entities.Clear(); LayerList.Clear(); Styles.Clear(); Picks.Clear(); Commands.Clear();
+            Entities.Clear(); LayerList.Clear(); Styles.Clear(); Picks.Clear(); Commands.Clear(); Prompts.Clear();
             CurrentLayer = "0";
             Layers.Add("0");
             if (drawing != "" && File.Exists(drawing)) Parse(File.ReadAllLines(drawing, Encoding.UTF8));
@@ -254,6 +256,7 @@ namespace ToCAD
         }
         public static int GetInteger(string prompt)
         {
+            Drawing.Prompts.Add(prompt);
             string v = Drawing.NextPick("integer");
             return v == "" ? -1 : int.Parse(v, CultureInfo.InvariantCulture);
         }
