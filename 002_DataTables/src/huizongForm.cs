@@ -34,10 +34,9 @@ namespace DataTables
 
         private void ok_Click(object sender, EventArgs e)
         {
-            // Closed first: the main grid repaints as the window closes, while it is still the current grid.
+            detailTable.MergeSameData_Beam(new Methods().DataGridViewToDataTable(dgv1), dgv2);
             DialogResult = DialogResult.OK;
             Close();
-            detailTable.MergeSameData_Beam(new Methods().DataGridViewToDataTable(dgv1), dgv2);
         }
     }
 }

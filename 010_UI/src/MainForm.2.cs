@@ -19,7 +19,7 @@ namespace UI
             try
             {
                 SaveDataGridView(dataGridView1, Publics.E_Json.Bak_file);
-                string Path = "C:\\ProgramData\\Buffer\\";
+                string Path = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\Buffer\\";
                 float maxtime = essInfo.time;
                 float maxtime1 = 0;
                 string is_connected_id = "";
