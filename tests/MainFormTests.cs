@@ -72,7 +72,10 @@ public class MainFormTests : MainWindowTests
     public void The_program_starts_beside_its_companion_program_as_the_trial_edition()
     {
         string server = Path.Combine(Application.StartupPath, "WebBrowserServer.exe");
-        System.Func<Process> start = () => Process.Start(new ProcessStartInfo("mono", "UI.exe") { WorkingDirectory = Application.StartupPath, UseShellExecute = false });
+        // its own temp folder, where its pipe server makes its socket, so this window's server keeps the name
+        ProcessStartInfo info = new ProcessStartInfo("mono", "UI.exe") { WorkingDirectory = Application.StartupPath, UseShellExecute = false };
+        info.EnvironmentVariables["TMPDIR"] = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ui-start")).FullName;
+        System.Func<Process> start = () => Process.Start(info);
         File.Move(server, server + ".off");
         try { Assert.True(start().WaitForExit(20000)); }
         finally { File.Move(server + ".off", server); }
