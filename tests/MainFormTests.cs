@@ -22,6 +22,10 @@ public class MainFormTests : MainWindowTests
         Assert.True(File.Exists(Path.Combine(dir, "构件1.lb")));
         Assert.Equal(xm.Text + "》层1》构件1", F<Label>("label1").Text);
         Assert.Equal(16, dgv.ColumnCount);
+        // a project not yet listed (as after a restart) lists its floors and components when clicked
+        xm.Nodes.Clear();
+        Left(xm);
+        Assert.Equal("层1/构件1", xm.Nodes[0].Text + "/" + xm.Nodes[0].Nodes[0].Text);
 
         TreeNode lc = xm.Nodes[0], gj = lc.Nodes[0];
         Modal.Raise(tree, "OnBeforeLabelEdit", new NodeLabelEditEventArgs(gj));
@@ -136,6 +140,8 @@ public class MainFormTests : MainWindowTests
         Assert.Same(F<TabPage>("统计表"), tabs.SelectedTab);
         Assert.Equal("层1|C25|5", stat["mc", 0].Value + "|" + stat["gg", 0].Value + "|" + stat["ztgzxh", 0].Value);
         Assert.Equal(cover["zl", 0].Value, stat["zl", 0].Value);
+        TreeMenu(xm.Nodes[0], "项目统计");
+        Assert.Equal("层1-构件1|C25", stat["mc", 0].Value + "|" + stat["gg", 0].Value);
     }
 
     [Fact]

@@ -263,7 +263,7 @@ namespace UI
                                 TreeNode tn1 = new TreeNode();
                                 int nn = gjarr[j].Replace('/', '\\').LastIndexOf(@"\");
                                 string stt = gjarr[j].Substring((nn + 1));
-                                tn1.Text = stt.Substring(0,stt.Length -4);
+                                tn1.Text = stt.Substring(0,stt.Length -3);
                                 tn1.Name = tn1.Text;
                                 tn1.ImageIndex = 4;
                                 tn1.SelectedImageIndex = 5;

@@ -265,7 +265,7 @@ namespace UI
                         LiaoBiaoFileNode = new TreeNode();
                         LiaoBiaoFileNum = LiaoBiaoFileNames[LiaoBiaoNameIndex].Replace('/', '\\').LastIndexOf(@"\");
                         LiaoBiaoFileName = LiaoBiaoFileNames[LiaoBiaoNameIndex].Substring(LiaoBiaoFileNum + 1);
-                        LiaoBiaoFileNode.Text = LiaoBiaoFileName.Substring(0, LiaoBiaoFileName.Length - 4);
+                        LiaoBiaoFileNode.Text = LiaoBiaoFileName.Substring(0, LiaoBiaoFileName.Length - 3);
                         LiaoBiaoFileNode.Name = LiaoBiaoFileNode.Text;
                         LiaoBiaoFileNode.ImageIndex = 4;
                         LiaoBiaoFileNode.SelectedImageIndex = 5;
@@ -298,7 +298,7 @@ namespace UI
                     LiaoBiaoFileNode = new TreeNode();
                     LiaoBiaoFileNum = LiaoBiaoFileNames[LiaoBiaoNameIndex].Replace('/', '\\').LastIndexOf(@"\");
                     LiaoBiaoFileName = LiaoBiaoFileNames[LiaoBiaoNameIndex].Substring(LiaoBiaoFileNum + 1);
-                    LiaoBiaoFileNode.Text = LiaoBiaoFileName.Substring(0, LiaoBiaoFileName.Length - 4);
+                    LiaoBiaoFileNode.Text = LiaoBiaoFileName.Substring(0, LiaoBiaoFileName.Length - 3);
                     LiaoBiaoFileNode.Name = LiaoBiaoFileNode.Text;
                     LiaoBiaoFileNode.ImageIndex = 4;
                     LiaoBiaoFileNode.SelectedImageIndex = 5;
@@ -428,7 +428,7 @@ namespace UI
             for (int i = 0; i < files.Length; i++)
             {
                 int lastIndex = files[i].Replace('/', '\\').LastIndexOf(@"\");
-                string gjbh = louceng + "-" + files[i].Substring(lastIndex + 1, files[i].Length - lastIndex - 5);
+                string gjbh = louceng + "-" + files[i].Substring(lastIndex + 1, files[i].Length - lastIndex - 4);
                 liaobiao = (DataTables.LiaoBiao)met.BinaryDeserialize(files[i]);
                 DataTable dt = doc.WeightStatistics(gjbh, liaobiao.dataTable);
                 if (dtTemp.Rows.Count == 0)
@@ -568,7 +568,7 @@ namespace UI
                             TreeNode LiaoBiaoFileNode = new TreeNode();
                             int LiaoBiaoNameNum = LiaoBiaoFiles[k].Replace('/', '\\').LastIndexOf(@"\");
                             string LiaoBiaoName = LiaoBiaoFiles[k].Substring(LiaoBiaoNameNum + 1);
-                            LiaoBiaoFileNode.Text = LiaoBiaoName.Substring(0, LiaoBiaoName.Length - 4);
+                            LiaoBiaoFileNode.Text = LiaoBiaoName.Substring(0, LiaoBiaoName.Length - 3);
                             LiaoBiaoFileNode.Name = LiaoBiaoFileNode.Text;
                             LiaoBiaoFileNode.ImageIndex = 4;
                             LiaoBiaoFileNode.SelectedImageIndex = 5;
