@@ -86,6 +86,8 @@ public class MainFormTests : MainWindowTests
         Process ui = start();
         Assert.False(ui.WaitForExit(8000));
         ui.Kill();
+        ui.WaitForExit();
+        System.Threading.Thread.Sleep(500); // its windows gone before this window asks X where the pointer is
         Assert.Equal("土建明细", main.Text);
         Assert.False(F<ToolStripItem>("斜屋面梁").Enabled || F<ToolStripItem>("人防页面").Enabled || F<ToolStripItem>("分段通长筋ToolStripMenuItem").Enabled);
     }
