@@ -204,11 +204,15 @@ public class MainFormTests : MainWindowTests
     public void Tables_left_for_conversion_join_the_library_and_the_tree()
     {
         string src = Path.Combine(Application.StartupPath, "料表转换文件", "外来.lb");
-        new Methods().BinarySerialize(src, new LiaoBiao { name = "转换项目->层A->构件A", dataTable = new System.Data.DataTable() });
+        System.Data.DataTable rows = new System.Data.DataTable();
+        rows.Columns.Add("Number1");
+        rows.Rows.Add("KL1");
+        new Methods().BinarySerialize(src, new LiaoBiao { name = "转换项目->层A->构件A", dataTable = rows });
         Modal.Press("转换");
         TreeMenu(null, "料表转换");
         Assert.False(File.Exists(src));
-        Assert.True(File.Exists(Path.Combine(lib, "转换项目", "层A", "构件A.lb")));
+        LiaoBiao moved = (LiaoBiao)new Methods().BinaryDeserialize(Path.Combine(lib, "转换项目", "层A", "构件A.lb"));
+        Assert.Equal("KL1", moved.dataTable.Rows[0]["Number1"]);
         Assert.Contains("转换项目", tree.Nodes.Cast<TreeNode>().Select(n => n.Text));
     }
 

@@ -113,22 +113,6 @@ public class TableWindowsTests : IDisposable
     }
 
     [Fact]
-    public void Tables_left_for_conversion_go_into_the_project_library_under_their_names()
-    {
-        string src = Path.Combine(Application.StartupPath, "料表转换文件"), lib = Path.Combine(Application.StartupPath, "GJJisuan", "转换测试");
-        Directory.CreateDirectory(src);
-        met.BinarySerialize(Path.Combine(src, "a.lb"), new LiaoBiao { name = "转换测试->一层->KL1", dataTable = met.DataGridViewToDataTable(dgv) });
-        try
-        {
-            Modal.Press("转换");
-            new UI.LiaoBiaoZhuanHuanForm().ShowDialog();
-            Assert.False(File.Exists(Path.Combine(src, "a.lb")));
-            Assert.Equal(3, ((LiaoBiao)met.BinaryDeserialize(Path.Combine(lib, "一层", "KL1.lb"))).dataTable.Rows.Count);
-        }
-        finally { Directory.Delete(lib, true); }
-    }
-
-    [Fact]
     public void The_civil_engineering_calculation_checks_values_against_limits_and_keeps_its_column_widths()
     {
         CivilEngineeringCalculation f = new CivilEngineeringCalculation { g_setup = new GlobalSetup() };

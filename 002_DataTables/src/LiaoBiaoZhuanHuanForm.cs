@@ -16,7 +16,7 @@ namespace UI
         DataGridView grid = new DataGridView { Dock = DockStyle.Top, Height = 260, AllowUserToAddRows = false, RowHeadersVisible = false };
         string src = Application.StartupPath + @"\料表转换文件\";
         /// <summary>构件库，主窗口给出它的 gjbPath</summary>
-        public string gjbPath = Application.StartupPath + @"\GJJisuan\";
+        public string gjbPath;
         Methods met = new Methods();
 
         public LiaoBiaoZhuanHuanForm()
