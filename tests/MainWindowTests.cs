@@ -44,18 +44,32 @@ public class MainWindowCollection : ICollectionFixture<MainWindowFixture> { }
 
 /// <summary>Tests through the one main window: its fields, menus, tree and grid as a user works them.</summary>
 [Collection("Main window")]
-public abstract class MainWindowTests
+public abstract class MainWindowTests : IDisposable
 {
     protected readonly MainForm main;
     protected readonly DataGridView dgv;
     protected readonly TreeView tree;
     protected static readonly string lib = Path.Combine(Application.StartupPath, "#37376DE8");
+    readonly string[] projects;
 
     protected MainWindowTests(MainWindowFixture fixture)
     {
         main = fixture.main;
         dgv = main.dataGridView1;
         tree = F<TreeView>("treeView1");
+        projects = tree.Nodes.Cast<TreeNode>().Select(n => n.Text).ToArray();
+    }
+
+    /// <summary>The table is saved and the projects the test made leave the library, so the tree keeps room below its nodes.</summary>
+    public void Dispose()
+    {
+        F<TabControl>("tabControl1").SelectedTab = F<TabPage>("明细表");
+        if (F<Button>("button_Save").Enabled) Click("button_Save");
+        foreach (TreeNode n in tree.Nodes.Cast<TreeNode>().Where(n => !projects.Contains(n.Text)).ToArray())
+        {
+            Directory.Delete(Path.Combine(lib, n.Text), true);
+            n.Remove();
+        }
     }
 
     protected T F<T>(string field) { return MainWindowFixture.Get<T>(main, field); }
@@ -113,8 +127,6 @@ public abstract class MainWindowTests
     /// <summary>A new project with one floor and one component, opened in the grid.</summary>
     protected TreeNode NewComponent()
     {
-        F<TabControl>("tabControl1").SelectedTab = F<TabPage>("明细表");
-        if (F<Button>("button_Save").Enabled) Click("button_Save");
         TreeMenu(null, "新建项目");
         TreeNode xm = tree.Nodes[tree.Nodes.Count - 1];
         TreeMenu(xm, "新建功能层");

@@ -9,28 +9,9 @@ using Xunit;
 /// The tools and outputs, each started from the main window's own menu item, tool button or button.
 /// 删除0根数行, 计算构件重量, 清除构件重量 and 生成料牌 name their grid column by a hidden string, so they stop there.
 /// </summary>
-public class ToolMenuTests : MainWindowTests, IDisposable
+public class ToolMenuTests : MainWindowTests
 {
-    readonly int projects;
-    static TreeNode kept;
-
-    public ToolMenuTests(MainWindowFixture fixture) : base(fixture) { projects = tree.Nodes.Count; }
-
-    /// <summary>
-    /// Keeps the project made, saved, as the one the main window opens next time, and deletes the one kept before,
-    /// so that the tree keeps room below its nodes.
-    /// </summary>
-    public void Dispose()
-    {
-        if (tree.Nodes.Count == projects) return;
-        if (kept != null)
-        {
-            Modal.Press("OK");
-            TreeMenu(kept, "删除");
-        }
-        kept = tree.Nodes[tree.Nodes.Count - 1];
-        if (F<Button>("button_Save").Enabled) Click("button_Save");
-    }
+    public ToolMenuTests(MainWindowFixture fixture) : base(fixture) { }
 
     static T Open<T>() where T : Form { return Application.OpenForms.OfType<T>().Last(); }
 
