@@ -54,7 +54,7 @@ Public Class XueForm
                         ' 12.5 ; 墙体 ;".
                         txt = txt + " " + (If(UOY <> "", "洞口", If(LayerNo <> -1, "墙体", "户界墙"))) + " ;"
                     Else
-                        MsgBox(Tm + "为无效图作，\n请重新点击！", MsgBoxStyle.OkOnly, "提示")
+                        MsgBox(Tm + "为无效图作，" + vbLf + "请重新点击！", MsgBoxStyle.OkOnly, "提示")
                     End If
                     bre = False
                 Catch ex As Exception

@@ -48,12 +48,12 @@ Public Class ZszDialog
         For a = 0 To ZuShen.主筋接头.Count - 1
 
             Dim Key = ZuShen.主筋接头.Keys(a), Value = ZuShen.主筋接头.Values(a)
-            F = Mid(Value, 1, 1)
+            F = Mid(Value, 1, If(Value.StartsWith("H_"), 3, 1))
             Select Case F
                 Case "D" : Str上铁 += Key & If(Value.Length > 1, Mid(Value, 2), "") & "࿧"
                 Case "C" : Str下铁 += Key & If(Value.Length > 1, Mid(Value, 2), "") & "࿧"
-                Case "H_长" : Str箍筋长 += Key & If(Value.Length > 1, Mid(Value, 2), "") & "࿧"
-                Case "H_短" : Str箍筋短 += Key & If(Value.Length > 1, Mid(Value, 2), "") & "࿧"
+                Case "H_长" : Str箍筋长 += Key & If(Value.Length > 1, Mid(Value, 4), "") & "࿧"
+                Case "H_短" : Str箍筋短 += Key & If(Value.Length > 1, Mid(Value, 4), "") & "࿧"
             End Select
             TextBox4.Text = Str上铁
             TextBox5.Text = Str下铁

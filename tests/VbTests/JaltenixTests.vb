@@ -120,12 +120,42 @@ Public Class JaltenixTests
                         Assert.Equal("25", f.Controls.Find("TextBox1", True)(0).Text)
                         f.Controls.Find("TextBox1", True)(0).Text = "30"
                         f.Controls.Find("TextBox3", True)(0).Text = "60"
+                        f.Controls.Find("TextBox6", True)(0).Text = "࿧25"
+                        f.Controls.Find("TextBox7", True)(0).Text = "࿧28"
                         CType(f.Controls.Find("OK_Button", True)(0), Button).PerformClick()
                     End Sub)
         Assert.Equal(DialogResult.OK, New ZszDialog().ShowDialog())
         ZuShen.BF = 0
         ZuShen.NewSZ()
         Assert.Equal({30, 60}, {ZuShen.BF, ZuShen.FindL})
+        '再打开、确定：箍筋上、下的接头仍在
+        Modal.Press("确定")
+        Call New ZszDialog().ShowDialog()
+        ZuShen.NewSZ()
+        Assert.Equal({"H_长", "H_短"}, ZuShen.主筋接头.Values.Select(Function(v) Left(v, 3)))
+    End Sub
+
+    <Fact>
+    Public Sub The_information_dialog_reads_walls_and_a_depth_from_CAD()
+        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
+        IO.File.WriteAllLines(dir & "/1.txt", {"variable lastlayer=Q-KJ-RED", "variable lastcolor=red", "variable perimeter=12.5", "variable lasterrorno=-1"})
+        IO.File.WriteAllLines(dir & "/2.txt", {"variable lastlayer=Q-KJ-BLUE", "variable lasterrorno=0", "variable userl5=1"})
+        IO.File.WriteAllLines(dir & "/3.txt", {"variable lastlayer=WALL"})
+        Dim q = OpenQiang(), got As New List(Of String)
+        Modal.Reply(Sub(f)
+                        For i = 1 To 4
+                            Environment.SetEnvironmentVariable("TOCAD_PICKS", dir & "/" & Math.Min(i, 3) & ".txt")
+                            If i = 3 Then Modal.Press("OK")
+                            CType(f.Controls.Find("Button" & "1213"(i - 1), True)(0), Button).PerformClick()
+                            got.Add(f.Controls.Find("TextBox1", True)(0).Text)
+                        Next
+                        f.Close()
+                    End Sub)
+        Ui.ClickItem(q, "ToolStripButton10")
+        '开间（AREA2）不抹去墙体面积（AREA1）；别的层上的墙只得一句提示；进深示出所选的层
+        Dim area = " AREA1= 原墙  ;red ; 12.5 ; 户界墙 ;  AREA2= 新墙  ;red ; 12.5 ; 洞口 ;"
+        Assert.Equal({area, area, "WALL"}, got.Skip(1))
+        q.Close()
     End Sub
 
     ''' <summary>柱 → 平面图 as 010 opens it: New Qiang, its onSetDataTable joined, 设置路径 set, shown.</summary>
