@@ -25,7 +25,7 @@ Partial Public Class Qiang
             DataGridView2.DataSource = DataGridView1.Rows(Row).Tag.中标筋
             DataGridView2.Columns(0).DataPropertyName = "记录"
             DataGridView2.Columns(1).DataPropertyName = "记录3"
-            Dim ts As IEnumerable(Of CAD_Text) = DirectCast(Cform.Layers, SortedList(Of String, CadApplication.CADDraw.Layer)).Item("文字").OfType(Of CAD_Text)()
+            Dim ts As IEnumerable(Of CAD_Text) = DirectCast(Cform.Layers, SortedList(Of String, CadApplication.CADDraw.Layer)).Item("柱名").OfType(Of CAD_Text)()
             For Each t In ts
                 If InStr(t.Text, Cao) > 0 Then
                     If ComboBox1.Items.IndexOf(t.Text) < 0 Then ComboBox1.Items.Add(t.Text)

@@ -14,8 +14,8 @@ Partial Public Class Qiang
             Dim 其他序列 As Integer = 0
             Dim DJ As New SortedList(Of String, List(Of String))
             DJ.Add("柱编号", New List(Of String))
-            For d = 0 To JX.Item("柱编号").Count - 1
-                Dim LNG As String = CType(JX.Item("柱编号").Item(d), 柱区域).Name
+            For d = 0 To JX.Item("柱区域").Count - 1
+                Dim LNG As String = CType(JX.Item("柱区域").Item(d), 柱区域).Name
                 If DJ.ContainsKey(LNG) = False Then
                     DJ.Add(LNG, New List(Of String))
                 End If
@@ -74,8 +74,8 @@ Partial Public Class Qiang
     End Sub
     Private Function Qname(ByVal FZ As QZhu) As 柱区域
         Dim SB As 柱区域 = Nothing
-        For g = 0 To Cform.Layers.Item("柱编号").Count - 1
-            Dim BG As System.Drawing.RectangleF = CType(Cform.Layers.Item("柱编号").Item(g), 柱区域).Rectangle
+        For g = 0 To Cform.Layers.Item("柱区域").Count - 1
+            Dim BG As System.Drawing.RectangleF = CType(Cform.Layers.Item("柱区域").Item(g), 柱区域).Rectangle
             Dim CK As Boolean = False
             For h = 0 To FZ.LineS.PointS.Count - 1
                 If BG.Contains(FZ.LineS.PointS.Item(h)) Then
@@ -88,7 +88,7 @@ Partial Public Class Qiang
                 End If
             Next
             If CK Then
-                SB = CType(Cform.Layers.Item("柱编号").Item(g), 柱区域)
+                SB = CType(Cform.Layers.Item("柱区域").Item(g), 柱区域)
                 Exit For
             End If
         Next

@@ -121,8 +121,8 @@ Partial Public Class Qiang
                 If LTL.ContainsKey(Qname) = False Then LTL.Add(Qname, New List(Of String))
             Next
             If Cn = "共出了1个料表：" Then
-                For A = 0 To CHEN("柱编号").Count - 1
-                    Dim ZHU As QZhu = CHEN("柱编号")(A)
+                For A = 0 To CHEN("柱筋").Count - 1
+                    Dim ZHU As QZhu = CHEN("柱筋")(A)
                     If ZHU.Name = "" Then
                         CNT += 1
                         Continue For
@@ -216,19 +216,19 @@ Partial Public Class Qiang
                     Dim CadLisp As String = ""
                     Dim lisp_East = AutoCADopen.AcadDet.utility.GetInteger(, vbCr & "选择一个点么")
                     Dim LSA As String = "" & AutoCADopen.AcadDet.Eval("pickset") & ""
-                    For I = 0 To Cform.Layers("多边形").Count - 1
-                        Dim LXM As String = Cform.Layers("多边形")(I).GetType.Name
+                    For I = 0 To Cform.Layers(Pub_layer).Count - 1
+                        Dim LXM As String = Cform.Layers(Pub_layer)(I).GetType.Name
                         ' Items are dispatched by runtime type name. Any other type is not sent.
                         If LXM = "J_Line" Then
-                            CadLisp &= CType(Cform.Layers("多边形")(I), J_Line).Lisp(lisp_East(0), lisp_East(1))
+                            CadLisp &= CType(Cform.Layers(Pub_layer)(I), J_Line).Lisp(lisp_East(0), lisp_East(1))
                         ElseIf LXM = "J_LineS" Then
-                            CadLisp &= CType(Cform.Layers("多边形")(I), J_LineS).Lisp(lisp_East(0), lisp_East(1))
+                            CadLisp &= CType(Cform.Layers(Pub_layer)(I), J_LineS).Lisp(lisp_East(0), lisp_East(1))
                         ElseIf LXM = "CAD_Text" Then
-                            CadLisp &= CType(Cform.Layers("多边形")(I), CAD_Text).Lisp(lisp_East(0), lisp_East(1), LSA)
+                            CadLisp &= CType(Cform.Layers(Pub_layer)(I), CAD_Text).Lisp(lisp_East(0), lisp_East(1), LSA)
                         End If
                     Next
-                    For I = 0 To Cform.Layers("柱编号").Count - 1
-                        CadLisp &= CType(Cform.Layers("柱编号")(I), QZhu).Lisp(lisp_East(0), lisp_East(1), LSA)
+                    For I = 0 To Cform.Layers("柱筋").Count - 1
+                        CadLisp &= CType(Cform.Layers("柱筋")(I), QZhu).Lisp(lisp_East(0), lisp_East(1), LSA)
                     Next
                     If Cform.Layers.ContainsKey("柱区域") Then
                         For I = 0 To Cform.Layers("柱区域").Count - 1

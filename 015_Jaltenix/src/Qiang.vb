@@ -56,7 +56,7 @@ Partial Public Class Qiang
         End If
     End Sub
     ''' <summary>
-    ''' 从 CAD 拾取本层的图：选中的直线、多段线、文字（Update = True）带着 CAD 图层名放进 Pub_layer 层，
+    ''' 从 CAD 拾取本层的图：选中的直线、多段线带着 CAD 图层名放进 Pub_layer 层，文字（Update = True）放进“柱名”层，
     ''' 替换上次拾取的；画布移到图的中心。什么也没选时原图不变。
     ''' </summary>
     Private Sub 拾取图()
@@ -69,7 +69,7 @@ Partial Public Class Qiang
         Dim SelSet As Object = AutoCADopen.AcadDet.SelectionSets.Add("拾取图")
         SelSet.SelectOnScreen()
         AutoCADopen.MinCAD()
-        Dim L As New CadApplication.CADDraw.Layer, Ps As New List(Of PointF)
+        Dim L As New CadApplication.CADDraw.Layer, Ts As New CadApplication.CADDraw.Layer, Ps As New List(Of PointF)
         For i = 0 To SelSet.Count - 1
             Dim en As Object = SelSet.Item(i), s As BaseShape = Nothing
             Select Case en.EntityName
@@ -91,12 +91,13 @@ Partial Public Class Qiang
             End Select
             If s IsNot Nothing Then
                 s.Layer = en.Layer
-                L.Add(s)
+                If TypeOf s Is CAD_Text Then Ts.Add(s) Else L.Add(s)
             End If
         Next
         SelSet.Delete()
-        If L.Count = 0 Then Exit Sub
+        If Ps.Count = 0 Then Exit Sub
         Cform.Layers(Pub_layer) = L
+        Cform.Layers("柱名") = Ts
         Cform.SetCenterMatrix(New PointF(Ps.Min(Function(p) p.X), Ps.Min(Function(p) p.Y)), New PointF(Ps.Max(Function(p) p.X), Ps.Max(Function(p) p.Y)))
     End Sub
     ''' <summary>文字是柱的编号：含本层的识别标记（Data(2)，如 Z），且在柱旁（QZhu.isNameText）</summary>
@@ -130,8 +131,8 @@ Partial Public Class Qiang
         If Cform.Layers IsNot Nothing Then
             ' This query is deferred, so it is re-evaluated for every column in the loop below.
             ' Only texts with Update = True are candidates.
-            Dim texts = From ent In Cform.Layers("type-11").OfType(Of CAD_Text)() Where ent.Update = True
-            For Each ent As QZhu In Cform.Layers("type-1")
+            Dim texts = From ent In Cform.Layers("柱名").OfType(Of CAD_Text)() Where ent.Update = True
+            For Each ent As QZhu In Cform.Layers(QandZTu.柱标注)
                 ' Each column gets only the texts that XGTextAndZhu pairs with it. The column may
                 ' receive an empty list.
                 Dim texts1 = From item In texts Where XGTextAndZhu(ent, item)
@@ -143,7 +144,7 @@ Partial Public Class Qiang
     End Sub
     Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
         If Cform.Layers IsNot Nothing Then
-            Cform.Layers("type-11").Show = ToolStripMenuItem2.Checked
+            Cform.Layers("柱名").Show = ToolStripMenuItem2.Checked
             Cform.DrawShap()
         Else
             梁分析.MsgRadio("请先创建或打开图纸")

@@ -39,7 +39,7 @@ Public Class QiangTooL1
                 b.Visible = True
                 ' The panel keeps the column's max point in Tag for use when the edit is applied.
                 b.Tag = p
-                b.Controls(5).Text = CAD_Draw.SeleBaseShape(0).Text
+                b.Controls(5).Text = CAD_Draw.SeleBaseShape(0).类型
 
                 ' Without 设置 the length boxes are cleared and disabled, so they never show another
                 ' column's values.

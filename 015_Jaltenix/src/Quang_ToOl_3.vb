@@ -140,7 +140,7 @@ Public Class QiangTooL3
 
                             js_Line.PointS.Add(pt5)
                             js_Line.PointS.Add(pt6)
-                            CAD_Draw.Layers(Qz_Layer).Add(New Qqing(js_Line))
+                            CAD_Draw.Layers("识别线").Add(New Qqing(js_Line))
                         End If
                     End If
                 End If

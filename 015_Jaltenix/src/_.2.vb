@@ -6,6 +6,8 @@ End Class
 Public Class QZhu
     Inherits CadApplication.CADDraw.BaseShape
     Public LineS As J_LineS
+    '柱的类型（柱号面板的下拉框，取自图中含“柱”的文字）
+    Public 类型 As String = ""
     Private _Name As String = ""
     ''' <summary>
     ''' Returns Nothing when there are no settings. The setter ignores Nothing and stores into the
@@ -219,14 +221,17 @@ Public Class QandZTu
     Public Height As Long = 3000
     Public BaoG As Long = 0
     Public Data As New List(Of S_Value)
+    '楼层表旁列出的柱筋：描述（记录）与支数（记录3）
+    Public 中标筋 As New List(Of 柱筋记录)
     '图层名：柱标注放编好号的柱（QZhu），柱大样放柱区域（放置区域）
-    Public Const 柱标注 As String = "柱标注", 柱大样 As String = "柱区域"
+    Public Const 柱标注 As String = "柱筋", 柱大样 As String = "柱区域"
     Public Sub New()
         Add("柱", New CadApplication.CADDraw.Layer)
         Add("柱名", New CadApplication.CADDraw.Layer)
         Add("柱筋", New CadApplication.CADDraw.Layer)
         Add("识别线", New CadApplication.CADDraw.Layer)
         Add("柱标注", New CadApplication.CADDraw.Layer)
+        Add(柱大样, New CadApplication.CADDraw.Layer)
         ' Recognition lines stay visible but cannot be picked.
         Item("识别线").IsPickup = False
         ' The properties below read Data by position: index 0 is 柱筋长度 and index 1 is 插筋长度. Keep
@@ -373,4 +378,9 @@ Public Class QandZTuS
             End If
         Next
     End Sub
+End Class
+<Serializable()>
+Public Class 柱筋记录
+    Public Property 记录 As String
+    Public Property 记录3 As Integer
 End Class

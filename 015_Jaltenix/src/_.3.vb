@@ -29,21 +29,21 @@ Public Class 识别柱框
         End If
     End Sub
     Sub 识别柱(ByVal lay As String)
-        Dim Bs = CAD_Draw.Layers("0").Where(Function(B) B.Layer = lay)
+        Dim Bs = CAD_Draw.Layers(Pub_layer).Where(Function(B) B.Layer = lay)
         Dim Bzu As IEnumerable(Of J_Line) = Bs.OfType(Of J_Line)
         Dim Bzs As IEnumerable(Of J_LineS) = Bs.OfType(Of J_LineS)
         ' Only closed polylines become columns. Open ones on this layer are ignored here.
         For i As Integer = 0 To Bzs.Count - 1
-            If Bzs(i).Closed Then CAD_Draw.Layers("实体OK").Add(New QZhu(Bzs(i)))
+            If Bzs(i).Closed Then CAD_Draw.Layers(QandZTu.柱标注).Add(New QZhu(Bzs(i)))
         Next
         ' Overlap removal. A column that still has an outline clears the outline of every other
-        ' column it intersects, so the one met first survives. Columns already on "实体OK" from
+        ' column it intersects, so the one met first survives. Columns already on the 柱标注 layer from
         ' earlier runs take part too.
-        For i As Integer = 0 To CAD_Draw.Layers("实体OK").Count - 1
-            Dim ZT As QZhu = CAD_Draw.Layers("实体OK")(i)
+        For i As Integer = 0 To CAD_Draw.Layers(QandZTu.柱标注).Count - 1
+            Dim ZT As QZhu = CAD_Draw.Layers(QandZTu.柱标注)(i)
             If ZT.LineS IsNot Nothing Then
-                For i2 As Integer = 0 To CAD_Draw.Layers("实体OK").Count - 1
-                    Dim ZT2 As QZhu = CAD_Draw.Layers("实体OK")(i2)
+                For i2 As Integer = 0 To CAD_Draw.Layers(QandZTu.柱标注).Count - 1
+                    Dim ZT2 As QZhu = CAD_Draw.Layers(QandZTu.柱标注)(i2)
                     If ZT.LineS IsNot Nothing And Not ZT.Equals(ZT2) Then
                         If ZT.LineS.isIntersect(ZT2.LineS) Then
                             ZT2.LineS = Nothing
@@ -55,10 +55,10 @@ Public Class 识别柱框
             End If
         Next
         ' Walk backwards so RemoveAt does not shift the entries still to be checked.
-        For i As Integer = CAD_Draw.Layers("实体OK").Count - 1 To 0 Step -1
-            Dim ZT As QZhu = CAD_Draw.Layers("实体OK")(i)
+        For i As Integer = CAD_Draw.Layers(QandZTu.柱标注).Count - 1 To 0 Step -1
+            Dim ZT As QZhu = CAD_Draw.Layers(QandZTu.柱标注)(i)
             If ZT.LineS Is Nothing Then
-                CAD_Draw.Layers("实体OK").RemoveAt(i)
+                CAD_Draw.Layers(QandZTu.柱标注).RemoveAt(i)
                 Continue For
             End If
         Next
@@ -88,7 +88,7 @@ Public Class 识别引线
         End If
     End Sub
     Sub 识别柱(ByVal lay As String)
-        Dim Bs = CAD_Draw.Layers("0").Where(Function(B) B.Layer = lay)
+        Dim Bs = CAD_Draw.Layers(Pub_layer).Where(Function(B) B.Layer = lay)
         Dim Bzu As IEnumerable(Of J_Line) = Bs.OfType(Of J_Line)
         Dim Bhi As New List(Of X_Line())
         Dim Bzi As List(Of X_Line) = (From xl As J_Line In Bzu Select xl.Line).ToList
@@ -111,7 +111,7 @@ Public Class 识别引线
         Loop
         Dim Bzs As IEnumerable(Of J_LineS) = Bs.OfType(Of J_LineS)
         Dim Bzsi As List(Of J_LineS) = (From w As J_LineS In Bzs Where w.Closed = False).ToList
-        Dim yan = CAD_Draw.Layers("0").OfType(Of CAD_Text)
+        Dim yan = CAD_Draw.Layers("柱名").OfType(Of CAD_Text)
         ' Only texts containing "Φ" count as diameter labels.
         Dim yanZ = From w As CAD_Text In yan Where InStr(w.Text, "Φ") > 0
         For i As Integer = 0 To yanZ.Count - 1
@@ -158,8 +158,8 @@ Public Class 识别引线
                 Next
             End If
             If JL IsNot Nothing Then
-                For j = 0 To CAD_Draw.Layers("实体OK").Count - 1
-                    Dim ST As QZhu = CAD_Draw.Layers("实体OK")(j)
+                For j = 0 To CAD_Draw.Layers(QandZTu.柱标注).Count - 1
+                    Dim ST As QZhu = CAD_Draw.Layers(QandZTu.柱标注)(j)
                     ' Only unnamed columns take a label, so the first label to reach a column
                     ' keeps it. One leader can name several columns.
                     If ST.Name = "" Then

@@ -194,14 +194,14 @@ Public Class JaltenixTests
         Ui.ClickItem(q, "新建楼层ToolStripMenuItem")
         Dim floors As DataGridView = Ui.Member(q, "DataGridView1")
         floors.Rows(0).Selected = True
-        '选楼层：画布换成这一层（其后读 QandZTu.中标筋 的一步尚缺，issue 15）
-        Record.Exception(Sub() GetType(DataGridView).GetMethod("OnRowHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(floors, {New DataGridViewCellMouseEventArgs(-1, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))}))
+        '选楼层：画布换成这一层
+        GetType(DataGridView).GetMethod("OnRowHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(floors, {New DataGridViewCellMouseEventArgs(-1, 0, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))})
         Assert.Same(floors.Rows(0).Tag, cad.Layers)
         Ui.ClickItem(q, "ToolStripButton1")
         Dim L = cad.Layers(Wb_bangzhu.Pub_layer)
-        Assert.Equal({"COLU", "AXIS", "TEXT"}, L.Select(Function(s) s.Layer))
+        Assert.Equal({"COLU", "AXIS"}, L.Select(Function(s) s.Layer))
         Assert.True(CType(L(0), J_LineS).Closed)
-        Dim t = CType(L(2), CAD_Text)
+        Dim t = CType(Assert.Single(cad.Layers("柱名")), CAD_Text)
         Assert.Equal({"KZ1 Φ25", "True"}, {t.Text, CStr(t.Update)})
         '画布以 1:50 显示图的中心
         Assert.Equal(0.02F, cad.Zoom)

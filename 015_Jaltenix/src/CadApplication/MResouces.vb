@@ -7,9 +7,9 @@ Namespace Global.Wb_bangzhu
         '柱类型文字都含“柱”
         Public Const Cao As String = "柱"
         Public Const Hao As String = " "
-        '拾取的图、柱、识别线所在的图层
-        Public Const Pub_layer As String = "0"
-        Public Const Qz_Layer As String = "柱"
-        Public Const Zs_Layer As String = "识别线"
+        '拾取的图（其文字在“柱名”）、柱（QZhu）、基点标记所在的图层
+        Public Const Pub_layer As String = "柱"
+        Public Const Qz_Layer As String = "柱筋"
+        Public Const Zs_Layer As String = "柱标注"
     End Module
 End Namespace
