@@ -4,7 +4,7 @@ Imports CadApplication
 Public Class GGujin
     Inherits CADDraw.BaseShape
     Public GPoint1, GPoint2, GPoint3, GPoint4 As GPoint
-    Public GuLab As BiaoZhuSB.Gujing
+    Public GuLab As New BiaoZhuSB.Gujing("")
     Public Sub New(ByVal gpt1 As GPoint, ByVal gpt2 As GPoint, ByVal gpt3 As GPoint, ByVal gpt4 As GPoint)
         Dim pts As New List(Of GPoint), Pt123 As New List(Of GPoint), Pt34 As New List(Of GPoint)
         pts.Add(gpt1) : pts.Add(gpt2) : pts.Add(gpt3) : pts.Add(gpt4)
@@ -20,6 +20,12 @@ Public Class GGujin
         GPoint1 = pt1(0) : GPoint2 = pt1(1)
         GPoint3 = pt2(1) : GPoint4 = pt2(0)
         Weight = 6
+    End Sub
+
+    '箍筋框：四个主筋点连成的闭合线，选中为黄色
+    Public Overrides Sub Draw(ByVal g As System.Drawing.Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
+        Dim pts = {GPoint1, GPoint2, GPoint3, GPoint4}.Select(Function(p) New PointF(p.X * zoom, p.Y * zoom)).ToArray
+        g.DrawPolygon(New Pen(If(Show = CADDraw.DisplayMode.Select, Color.Yellow, PenColor), Weight * zoom), pts)
     End Sub
 
     ''' <summary>

@@ -4,7 +4,7 @@ Imports CadApplication
 Public Class GLagou
     Inherits CADDraw.BaseShape
     Public GPoint1, GPoint2 As GPoint
-    Public GuLab As BiaoZhuSB.Gujing
+    Public GuLab As New BiaoZhuSB.Gujing("")
 
     Private PtS(5) As PointF
     ''' <summary>

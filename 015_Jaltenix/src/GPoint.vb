@@ -15,7 +15,7 @@ Public Class GPoint
     Public Event onPointChange(ByVal P As GPoint)
     Private _X, _Y As Single
 
-    Public sTyp As BiaoZhuSB.Jb_Zj
+    Public sTyp As New BiaoZhuSB.Jb_Zj("")
     Public Property Typ As BiaoZhuSB.Jb_Zj
         Get
             Return sTyp
@@ -90,13 +90,18 @@ Public Class GPoint
         X = X + mox : Y = Y + moy
     End Sub
 
+    '主筋：半径 15 的圆点（拾取范围），选中、框选中为黄色；旁边写钢筋
+    Public Overrides Sub Draw(ByVal g As System.Drawing.Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
+        g.FillEllipse(New SolidBrush(If(Show = CADDraw.DisplayMode.Select Or Show = CADDraw.DisplayMode.内定点, Color.Yellow, PenColor)), (X - 15) * zoom, (Y - 15) * zoom, 30 * zoom, 30 * zoom)
+        ZGDI.ZGDI.DrawString(g, sTyp.Text, (X + 20) * zoom, (Y + 20) * zoom, 40 * zoom, Color.White, 0, 0, 0, "Arial")
+    End Sub
+
     Public Overrides Function IntersectsWith(ByVal rect As System.Drawing.RectangleF) As Boolean
-        ' Circle of radius 15 around the point; only the top-left and bottom-right corners of the
-        ' selection are tested against it.
+        ' Circle of radius 15 around the point; any part of the pick box touching it picks it.
         Dim r As New RectangleF(X - 15, Y - 15, 30, 30)
         AreaPath = New Drawing2D.GraphicsPath
         AreaPath.AddArc(r, 0, 360)
-        If AreaRegion.IsVisible(rect.Location) Or AreaRegion.IsVisible(rect.Right, rect.Bottom) Then Return True
+        If AreaRegion.IsVisible(rect) Then Return True
 
         Return False
     End Function

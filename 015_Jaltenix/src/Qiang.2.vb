@@ -100,7 +100,7 @@ Partial Public Class Qiang
 
             ZhuGui.TextBox1.Enabled = False
             If ZhuGui.ShowDialog = DialogResult.OK Then
-                TreeView2.SelectedNode.Text = TreeView2.SelectedNode.Tag.柱号 & Hao & TreeView2.SelectedNode.Tag.Name.记录
+                TreeView2.SelectedNode.Text = TreeView2.SelectedNode.Tag.Name & "," & TreeView2.SelectedNode.Tag.Bgao.Text
             End If
         End If
     End Sub
@@ -319,7 +319,7 @@ Partial Public Class Qiang
         If TreeView2.SelectedNode Is Nothing OrElse Not TypeOf (TreeView2.SelectedNode.Tag) Is 柱大样 Then b = 0 Else b = 1
         If b Then
             If TreeView2.SelectedNode.Parent Is Nothing Then
-                层集.柱表.Remove(TreeView2.SelectedNode.Tag.柱号)
+                层集.柱表.Remove(TreeView2.SelectedNode.Tag.Name)
                 TreeView2.Nodes.Remove(TreeView2.SelectedNode)
             Else
                 Dim ar As ArrayList = TreeView2.SelectedNode.Parent.Tag

@@ -78,7 +78,7 @@ Public Class ZhuForm
         Cform.SetNewMatrix(0.25, -800, -200)
     End Sub
     Private Sub ZhuForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Cform.Name = "CForm"
+        Cform.Name = "Cform1"
         TextBox5.Text = My.Settings.Z_Zoom
         Panel1.Controls.Add(Cform)
         AddHandler Cform.onDrawEnd, AddressOf onDrawEnd
@@ -486,7 +486,7 @@ Public Class ZhuForm
                 Panel2.Height = 250
 
                 Cform2 = New CAD_Draw
-                Cform2.Name = "C"
+                Cform2.Name = "Cform2"
                 Panel2.Controls.Add(Cform2)
                 Cform2.Dock = DockStyle.Fill
                 Cform2.Cursor = 梁分析.Cursor十

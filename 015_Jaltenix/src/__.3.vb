@@ -1,5 +1,5 @@
 ''' <summary>
-''' Tool that locks shapes: two left clicks span a box.
+''' Tool that marks shapes: two left clicks span a box.
 ''' </summary>
 Public Class 框选
     Inherits CadApplication.CADDraw.ToolBase
@@ -39,8 +39,8 @@ Public Class 框选
                 CAD_Draw.CADTU = Nothing
                 For i As Integer = 0 To CAD_Draw.Document.Count - 1
                     If CAD_Draw.Document(i).SurroundedBy(r) Then
-                        ' Shapes with SurroundedBy(r) become 非编辑. Nothing else is changed.
-                        CAD_Draw.Document(i).Show = CadApplication.CADDraw.DisplayMode.非编辑
+                        ' Shapes with SurroundedBy(r) become 内定点: ZhuForm's 标注 gives such bars its bar type.
+                        CAD_Draw.Document(i).Show = CadApplication.CADDraw.DisplayMode.内定点
                     End If
                 Next
             End If
@@ -51,7 +51,7 @@ Public Class 框选
     End Sub
     Public Overrides Sub MouseMove(ByVal e As MouseEventArgs)
         If (CAD_Draw.CADTU IsNot Nothing) Then
-            CAD_Draw.CADTU.CopyTo = CAD_Draw.MousePoint
+            CAD_Draw.CADTU.EndPoint = CAD_Draw.MousePoint
         End If
     End Sub
 End Class

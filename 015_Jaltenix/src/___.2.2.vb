@@ -1,5 +1,5 @@
 ''' <summary>
-''' Tool for placing rebar dots. txt is the dot type carried by the preview dot in del_Point.
+''' Tool for placing rebar dots. txt is the dot type carried by the preview dot as its Typ.
 ''' </summary>
 Public Class 放圆点
     Inherits CadApplication.CADDraw.ToolBase
@@ -13,7 +13,7 @@ Public Class 放圆点
             CAD_Draw.Document.Remove(CAD_Draw.CADTU)
         End If
         CAD_Draw.CADTU = New GPoint(CAD_Draw.MousePoint)
-        CAD_Draw.CADTU.del_Point = txt
+        CAD_Draw.CADTU.Typ = txt
         ' This snapshot is popped on right-click, which undoes the preview dot.
         CType(CAD_Draw.ParentForm, ZhuForm).SaveCX()
         CAD_Draw.Document.Add(CAD_Draw.CADTU)
@@ -40,7 +40,7 @@ Public Class 放圆点
                     ' A click within 30 units of an existing dot retypes that dot instead of
                     ' adding a new one. Only the first match found is changed.
                     If Geometry.GetLength(baseshapeE(i).Point, qidian) <= 30 Then
-                        baseshapeE(i).Typ = DirectCast(CAD_Draw.CADTU.del_Point, BiaoZhuSB.Jb_Zj)
+                        baseshapeE(i).Typ = DirectCast(CAD_Draw.CADTU.Typ, BiaoZhuSB.Jb_Zj)
                         flag = False
                         Exit For
                     End If
@@ -81,7 +81,7 @@ Public Class 放圆点
                     End If
                 Next
                 Dim ZZZ As New GPoint(qidian)
-                ZZZ.Typ = DirectCast(CAD_Draw.CADTU.del_Point, BiaoZhuSB.Jb_Zj)
+                ZZZ.Typ = DirectCast(CAD_Draw.CADTU.Typ, BiaoZhuSB.Jb_Zj)
                 CAD_Draw.Document.Add(ZZZ)
                 柱模块.圆点定位(CAD_Draw)
             End If
@@ -94,7 +94,7 @@ Public Class 放圆点
 
     Public Overrides Sub MouseMove(ByVal e As MouseEventArgs)
         If (CAD_Draw.CADTU IsNot Nothing) Then
-            CAD_Draw.CADTU.CopyTo = CAD_Draw.MousePoint
+            CAD_Draw.CADTU.Point = CAD_Draw.MousePoint
         End If
     End Sub
 End Class

@@ -324,13 +324,13 @@ Public Class ZhuTooL3
     Public Overrides Sub MouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
 
         Dim PPX As Panel = cad_draw.Parent
-        ' The parent must be a Panel holding a child named after this control plus
-        ' "MouseRight", or the lookups return Nothing and the next lines throw.
-        Dim PPA As Panel = PPX.Controls(cad_draw.Name & "MouseRight")
-        Dim PPB As Panel = PPX.Controls(cad_draw.Name & "MouseRight")
-        Dim textB As TextBox = PPA.Controls(PPA.Name & "TextBox1")
-        Dim textc As TextBox = PPA.Controls(PPA.Name & "TextBox2")
-        Dim Texta As TextBox = PPB.Controls(PPB.Name & "TextBox1")
+        ' The parent Panel holds this control's pop-ups, named after it: _Panel1 (上接, 下插 of a
+        ' bar) and _Panel2 (箍 of a stirrup or tie), as ZhuForm's designer makes them.
+        Dim PPA As Panel = PPX.Controls(cad_draw.Name & "_Panel1")
+        Dim PPB As Panel = PPX.Controls(cad_draw.Name & "_Panel2")
+        Dim textB As TextBox = PPA.Controls(PPA.Name & "_上")
+        Dim textc As TextBox = PPA.Controls(PPA.Name & "_下")
+        Dim Texta As TextBox = PPB.Controls(PPB.Name & "_箍")
 
 
         ' Every press first hides the pop-up and clears its Tags, so an edit can never be

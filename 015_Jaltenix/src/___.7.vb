@@ -71,7 +71,7 @@ Public Class 放拉钩
 
     Public Overrides Sub MouseMove(ByVal e As MouseEventArgs)
         If (CAD_Draw.CADTU IsNot Nothing) Then
-            CAD_Draw.CADTU.CopyTo = CAD_Draw.MousePoint
+            CAD_Draw.CADTU.EndPoint = CAD_Draw.MousePoint
         End If
     End Sub
 End Class

@@ -3,7 +3,7 @@ Imports System.Drawing
 <Serializable()>
 Public Class 柱大样 : Inherits List(Of CadApplication.CADDraw.BaseShape)
     Private _Name As String = ""
-    Public Bgao As BiaoZhuSB.ZhuBdao, GuLab As BiaoZhuSB.Gujing
+    Public Bgao As New BiaoZhuSB.ZhuBdao(""), GuLab As New BiaoZhuSB.Gujing("")
     Public Bao1 As Integer = 25, Bao2 As Integer = 15
 
     Public Property Name As String

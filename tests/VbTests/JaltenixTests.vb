@@ -159,7 +159,7 @@ Public Class JaltenixTests
     End Sub
 
     ''' <summary>柱 → 平面图 as 010 opens it: New Qiang, its onSetDataTable joined, 设置路径 set, shown.</summary>
-    Private Function OpenQiang() As Qiang
+    Friend Shared Function OpenQiang() As Qiang
         Dim q As New Qiang()
         AddHandler q.onSetDataTable, Sub(d) Assert.NotNull(d)
         梁分析.设置路径 = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
