@@ -22,9 +22,9 @@ Partial Public Class Qiang
             Cform.Layers = DataGridView1.Rows(Row).Tag
             Cform.Layers.SelectUp()
             ComboBox1.Items.Clear()
-            DataGridView2.DataSource = DataGridView1.Rows(Row).Tag.中标筋
-            DataGridView2.Columns(0).DataPropertyName = "记录"
-            DataGridView2.Columns(1).DataPropertyName = "记录3"
+            DataGridView2.DataSource = DataGridView1.Rows(Row).Tag.Data
+            DataGridView2.Columns(0).DataPropertyName = "Text"
+            DataGridView2.Columns(1).DataPropertyName = "Value"
             Dim ts As IEnumerable(Of CAD_Text) = DirectCast(Cform.Layers, SortedList(Of String, CadApplication.CADDraw.Layer)).Item("柱名").OfType(Of CAD_Text)()
             For Each t In ts
                 If InStr(t.Text, Cao) > 0 Then

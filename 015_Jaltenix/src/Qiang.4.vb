@@ -214,7 +214,7 @@ Partial Public Class Qiang
             If AutoCADopen.连接CAD() Then
                 Try
                     Dim CadLisp As String = ""
-                    Dim lisp_East = AutoCADopen.AcadDet.utility.GetInteger(, vbCr & "选择一个点么")
+                    Dim lisp_East = AutoCADopen.AcadDet.utility.GetPoint(, vbCr & "选择一个点么")
                     Dim LSA As String = "" & AutoCADopen.AcadDet.Eval("pickset") & ""
                     For I = 0 To Cform.Layers(Pub_layer).Count - 1
                         Dim LXM As String = Cform.Layers(Pub_layer)(I).GetType.Name

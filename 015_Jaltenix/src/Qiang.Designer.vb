@@ -219,7 +219,8 @@ Partial Class Qiang
         Me.TreeView2.Name = "TreeView2"
         Me.TreeView2.TabIndex = 1
         '
-        'DataGridView2：本层的柱筋
+        'DataGridView2：本层的设置（QandZTu.Data：柱筋长度、插筋长度、识别标记…），只用这两列
+        Me.DataGridView2.AutoGenerateColumns = False
         '
         Me.DataGridView2.AllowUserToAddRows = False
         Me.DataGridView2.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column4, Me.Column5})
@@ -228,8 +229,10 @@ Partial Class Qiang
         Me.DataGridView2.RowHeadersVisible = False
         Me.DataGridView2.Size = New System.Drawing.Size(230, 150)
         Me.DataGridView2.TabIndex = 2
+        Me.Column4.DataPropertyName = "Text"
         Me.Column4.HeaderText = "柱筋描述"
         Me.Column4.Name = "Column4"
+        Me.Column5.DataPropertyName = "Value"
         Me.Column5.HeaderText = "柱筋支数"
         Me.Column5.Name = "Column5"
         '

@@ -221,8 +221,6 @@ Public Class QandZTu
     Public Height As Long = 3000
     Public BaoG As Long = 0
     Public Data As New List(Of S_Value)
-    '楼层表旁列出的柱筋：描述（记录）与支数（记录3）
-    Public 中标筋 As New List(Of 柱筋记录)
     '图层名：柱标注放编好号的柱（QZhu），柱大样放柱区域（放置区域）
     Public Const 柱标注 As String = "柱筋", 柱大样 As String = "柱区域"
     Public Sub New()
@@ -378,9 +376,4 @@ Public Class QandZTuS
             End If
         Next
     End Sub
-End Class
-<Serializable()>
-Public Class 柱筋记录
-    Public Property 记录 As String
-    Public Property 记录3 As Integer
 End Class

@@ -82,11 +82,14 @@ public class AcadDocument
         }
     }
     public object GetVariable(string name) { return variables.TryGetValue(name.ToLower(), out object v) ? v : ""; }
+    /// <summary>The expression (Lisp the plan sends, a variable it asks for) runs nowhere: it is kept in Drawing.Commands; its value is empty.</summary>
+    public object Eval(string expr) { Drawing.Commands.Add(expr); return ""; }
 }
 
 public class AcadUtility
 {
     public AcadSelection GetEntity(string prompt) { return new AcadSelection("AcDb"); }
+    public double[] GetPoint(object basePoint = null, string prompt = "") { return Utility.GetPoint(prompt); }
 }
 
 public class AcadSets

@@ -4,7 +4,7 @@ Imports Jaltenix
 ''' <summary>柱大样 editor (ZhuForm) as the column plan (Qiang) opens it.</summary>
 Public Class ColumnDetailTests
     ''' <summary>The CAD drawing: a 400 square column (four bars, one stirrup), its labels above it, a line 5000 long (entity 9); the picks.</summary>
-    Private Shared Sub Drawing(ParamArray picks() As String)
+    Friend Shared Sub Drawing(ParamArray picks() As String)
         Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
         Dim ents As New List(Of String)
         For Each p In {New PointF(1000, 2000), New PointF(1400, 2000), New PointF(1400, 2400), New PointF(1000, 2400)}
@@ -34,7 +34,7 @@ Public Class ColumnDetailTests
     End Sub
 
     ''' <summary>柱大样 → 新建柱大样 at scale 1, the pick button pressed.</summary>
-    Private Function NewDetail(q As Qiang, Optional pick As String = "Button1") As ZhuForm
+    Friend Shared Function NewDetail(q As Qiang, Optional pick As String = "Button1") As ZhuForm
         Ui.ClickItem(q, "新建柱大样ToolStripMenuItem")
         Dim z = Application.OpenForms.OfType(Of ZhuForm).Last
         CType(Ui.Member(z, "TextBox5"), TextBox).Text = "1"

@@ -100,4 +100,129 @@ Public Class ColumnPlanTests
         Assert.Single(c.Layers(Wb_bangzhu.Zs_Layer))
         q.Close()
     End Sub
+    <Fact>
+    Public Sub A_clicked_column_shows_its_type_and_lengths_and_marks_regions_and_deletes_take_effect()
+        Dim q = OpenPlan()
+        Dim c = Cad(q)
+        SwitchTo(q, 0)
+        '放置标记：点 KZ1 放下标记，再点空处落定
+        Ui.ClickItem(q, "ToolStripButton7")
+        Ui.Click(c, 300, 300)
+        Ui.Click(c, 1500, -1500)
+        Ui.Click(c, 1500, -1500, MouseButtons.Right)
+        Dim kz1 As QZhu = c.Layers(QandZTu.柱标注)(0)
+        Assert.InRange(kz1.设置.Point.X, 1450, 1550)
+        '右键柱：面板显示其类型与本层的长度；改动只记在这根柱上
+        Ui.Click(c, 300, 300)
+        Ui.Click(c, 300, 300, MouseButtons.Right)
+        Dim panel As Panel = Ui.Member(q, "Panel1"), type As ComboBox = Ui.Member(q, "ComboBox1"), len As TextBox = Ui.Member(q, "TextBox1")
+        Assert.True(panel.Visible)
+        Assert.Equal({"框架柱"}, type.Items.Cast(Of String))
+        Assert.Equal("×.×", len.Text)
+        type.SelectedIndex = 0
+        len.Text = "(3000、H3000)"
+        Assert.Equal({"框架柱", "(3000、H3000)"}, {kz1.类型, kz1.柱筋长度})
+        len.Text = "×.×"
+        Assert.Equal("", kz1.柱筋长度)
+        '放置区域：两点框一个区域；与之相交的第二个框不放
+        Ui.ClickItem(q, "ToolStripButton8")
+        Ui.Click(c, -1000, -1000)
+        Ui.Click(c, 1000, 1000)
+        Ui.Click(c, 500, 500)
+        Ui.Click(c, 2000, 2000)
+        Dim region = Assert.Single(c.Layers(QandZTu.柱大样).Cast(Of 柱区域))
+        Assert.Equal("柱区域1", region.Name)
+        '删除：选中的柱删去
+        Ui.Click(c, 0, 0, MouseButtons.Right)
+        Ui.Click(c, 6300, 300)
+        Ui.ClickItem(q, "ToolStripButton4")
+        Assert.Equal({kz1}, c.Layers(QandZTu.柱标注).Cast(Of QZhu))
+        q.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Floors_are_made_copied_switched_deleted_saved_and_opened()
+        Dim q = OpenPlan()
+        Dim c = Cad(q)
+        Dim floors As DataGridView = Ui.Member(q, "DataGridView1")
+        Ui.ClickItem(q, "按柱号识别ToolStripMenuItem")
+        '复制楼层：第一行复制成上一层，标高在下层之上
+        floors.CurrentCell = floors(0, 0)
+        Ui.ClickItem(q, "复制楼层ToolStripMenuItem")
+        Ui.ClickItem(q, "新建楼层ToolStripMenuItem")
+        Assert.Equal({"0", "3", "6"}, Enumerable.Range(0, 3).Reverse.Select(Function(i) CStr(floors(1, i).Value)))
+        Dim copy As QandZTu = floors.Rows(1).Tag
+        Assert.Equal("KZ1", CType(copy(QandZTu.柱标注)(0), QZhu).Name)
+        Assert.NotSame(floors.Rows(2).Tag, copy)
+        '层高改为 4 m：上面的标高随之改变
+        floors(2, 1).Value = 4
+        Assert.Equal("7", CStr(floors(1, 0).Value))
+        '显示下层柱：换到复制出的一层，下层的柱叠在图上
+        SwitchTo(q, 1)
+        Assert.Same(copy, c.Layers)
+        Ui.ClickItem(q, "下层柱ToolStripMenuItem")
+        Assert.Same(CType(floors.Rows(2).Tag, QandZTu)(QandZTu.柱标注), c.Document)
+        '保存，删去当前的一层，再打开
+        Dim file = IO.Path.Combine(梁分析.设置路径, "plan.zpt")
+        Ui.SetMember(q, "FileString", file)
+        Ui.ClickItem(q, "保存ToolStripMenuItem")
+        floors.CurrentCell = floors(0, 1)
+        Ui.ClickItem(q, "删除楼层ToolStripMenuItem")
+        Assert.Equal(2, floors.RowCount)
+        Modal.Reply(Sub(box)
+                        Ui.AnswerFile(file)
+                        Modal.Controls(box).OfType(Of Button).First(Function(b) b.Text.Contains("Yes")).PerformClick()
+                    End Sub)
+        Ui.ClickItem(q, "打开ToolStripMenuItem")
+        Assert.Equal({"0", "3", "7"}, Enumerable.Range(0, 3).Reverse.Select(Function(i) CStr(floors(1, i).Value)))
+        Assert.Equal("KZ1", CType(CType(floors.Rows(1).Tag, QandZTu)(QandZTu.柱标注)(0), QZhu).Name)
+        q.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Details_are_placed_and_the_floor_goes_to_the_detail_table_and_to_CAD()
+        Dim q = OpenPlan()
+        Dim c = Cad(q)
+        Ui.ClickItem(q, "按柱号识别ToolStripMenuItem")
+        '新建柱大样：四边取图（其外框即柱的轮廓），保存
+        ColumnDetailTests.Drawing("point 900,1900", "point 1600,2800", "cancel", "point 0,0")
+        Dim zf = ColumnDetailTests.NewDetail(q, "Button4")
+        CType(Ui.Member(zf, "Button2"), Button).PerformClick()
+        zf.Close()
+        '放置柱：选柱大样，点图上的角点；新柱替下与之相交的柱
+        Dim tree As TreeView = Ui.Member(q, "TreeView2")
+        tree.SelectedNode = tree.Nodes(0)
+        Ui.Click(c, 6000, 0)
+        Ui.Click(c, 6000, 0, MouseButtons.Right)
+        Dim cols = c.Layers(QandZTu.柱标注).Cast(Of QZhu).ToList
+        Assert.Equal({"KZ1", "KZ1"}, cols.Select(Function(z) z.Name))
+        Assert.Equal(New PointF(6000, 0), cols(1).LineS.PointS(0))
+        Ui.ClickItem(q, "ToolStripButton8")
+        Ui.Click(c, -1000, -1000)
+        Ui.Click(c, 7000, 1000)
+        '本层设置：柱筋长度、插筋长度
+        Dim settings As DataGridView = Ui.Member(q, "DataGridView2")
+        For Each v In {"(3000、H3000)", "(1000、H1000)"}
+            settings.CurrentCell = settings(1, settings.CurrentCell.RowIndex + If(v.StartsWith("(1"), 1, 0))
+            settings.BeginEdit(True)
+            settings.EditingControl.Text = v
+            settings.EndEdit()
+        Next
+        Assert.Equal("(3000、H3000)", CType(CType(Ui.Member(q, "DataGridView1"), DataGridView).Rows(0).Tag, QandZTu).柱筋长度)
+        '出料表：区域里的柱，先是区域的标题行
+        Ui.ClickItem(q, "导出柱料表ToolStripMenuItem")
+        Assert.Equal({"柱区域1", "", "", "", "", "", ""}, Rows.Last()(0))
+        Modal.Reply(Sub(box)
+                        Modal.Controls(box).OfType(Of TextBox).First.Text = "0"
+                        Modal.Controls(box).OfType(Of Button).First(Function(b) b.Text.Contains("OK")).PerformClick()
+                    End Sub)
+        Ui.ClickItem(q, "导出插筋料表ToolStripMenuItem")
+        Assert.Equal({"柱区域1", "", "", "", "", "", ""}, Rows.Last()(0))
+        '送到CAD：点一个基点，图、柱和区域以 Lisp 送去
+        ToCAD.Drawing.Commands.Clear()
+        Ui.ClickItem(q, "ToolStripButton9")
+        Assert.Equal("pickset", ToCAD.Drawing.Commands(0))
+        Assert.Contains("(list 6000,0)", ToCAD.Drawing.Commands(1))
+        q.Close()
+    End Sub
 End Class
