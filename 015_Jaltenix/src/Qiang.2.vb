@@ -15,7 +15,7 @@ Partial Public Class Qiang
     Dim Set3 As Boolean, SetValDGV As Boolean
 
 
-    Private Sub DataGridView1_RowHeaderMouseClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.RowHeaderMouseClick
+    Private Sub DataGridView1_RowHeaderMouseClick(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.RowHeaderMouseClick, DataGridView1.CellMouseClick
         If DataGridView1.SelectedRows.Count > 0 Then
             Dim Row As Integer
             Row = DataGridView1.SelectedRows(0).Index

@@ -245,6 +245,8 @@ Partial Class Qiang
         Me.DataGridView1.Dock = System.Windows.Forms.DockStyle.Top
         Me.DataGridView1.Name = "DataGridView1"
         Me.DataGridView1.RowHeadersWidth = 24
+        '点楼层的格子即选中这一层（Mono 点行头不发 RowHeaderMouseClick）
+        Me.DataGridView1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DataGridView1.Size = New System.Drawing.Size(230, 180)
         Me.DataGridView1.TabIndex = 0
         Me.Column1.HeaderText = "楼层"

@@ -43,12 +43,11 @@ Public Class ColumnPlanTests
         Return Ui.Member(q, "Cform")
     End Function
 
-    ''' <summary>A click on the floor's row header.</summary>
+    ''' <summary>A click on the floor's name.</summary>
     Private Sub SwitchTo(q As Qiang, row As Integer)
         Dim floors As DataGridView = Ui.Member(q, "DataGridView1")
-        floors.ClearSelection()
-        floors.Rows(row).Selected = True
-        GetType(DataGridView).GetMethod("OnRowHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(floors, {New DataGridViewCellMouseEventArgs(-1, row, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))})
+        floors.CurrentCell = floors(0, row)
+        GetType(DataGridView).GetMethod("OnCellMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(floors, {New DataGridViewCellMouseEventArgs(0, row, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
     End Sub
 
     <Fact>
