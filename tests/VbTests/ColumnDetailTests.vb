@@ -27,6 +27,8 @@ Public Class ColumnDetailTests
         Drawing("select all")
         Dim q = JaltenixTests.OpenQiang(), z = NewDetail(q)
         Assert.Equal(4, z(0).GPointS.Count)
+        Assert.Single(z(0).Gujin)
+        Assert.Equal("C8@100/200", CType(Ui.Member(z, "TextBox3"), TextBox).Text)
         CType(Ui.Member(z, "Button2"), Button).PerformClick()
         Dim tree As TreeView = Ui.Member(q, "TreeView2")
         Assert.Equal("KZ1,-0.05,3.55", tree.Nodes.Cast(Of TreeNode).Single.Text)

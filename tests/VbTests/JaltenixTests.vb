@@ -84,35 +84,6 @@ Public Class JaltenixTests
     End Sub
 
     <Fact>
-    Public Sub A_column_detail_is_read_from_the_CAD_drawing()
-        '柱截面：四根主筋（短粗线）、一个箍筋框（宽 2 的闭合线）、柱名、箍筋、标高
-        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
-        Dim ents As New List(Of String)
-        For Each p In {New PointF(1000, 2000), New PointF(1400, 2000), New PointF(1400, 2400), New PointF(1000, 2400)}
-            ents.Add("AcDbPolyline" & vbTab & $"points={p.X - 10},{p.Y} {p.X + 10},{p.Y}")
-        Next
-        ents.Add("AcDbPolyline" & vbTab & "points=1000,2000 1400,2000 1400,2400 1000,2400" & vbTab & "closed=1" & vbTab & "width=2")
-        ents.AddRange({"AcDbText" & vbTab & "text=KZ1", "AcDbText" & vbTab & "text=%%1328@100/200", "AcDbText" & vbTab & "text=-0.050~3.550"})
-        IO.File.WriteAllLines(dir & "/d.txt", ents)
-        IO.File.WriteAllLines(dir & "/p.txt", {"select all"})
-        Environment.SetEnvironmentVariable("TOCAD_DRAWING", dir & "/d.txt")
-        Environment.SetEnvironmentVariable("TOCAD_PICKS", dir & "/p.txt")
-        Post.Execution.Zom = 1
-        Post.Execution.AllChoice()
-        Assert.Equal(4, Post.Execution.GPointS.Count)
-        Dim box = Assert.Single(Post.Execution.BoxS)
-        Assert.Equal({New PointF(0, 0), New PointF(400, 400)}, {box.LBpt.Pt, box.RTpt.Pt})
-        Assert.Equal("KZ1", Post.Execution.Name)
-        Assert.Equal("C8@100/200", Post.Execution.GetGuCyvatix.Text)
-        Assert.Equal(New PointF(-0.05, 3.55), Post.Execution.Elevation)
-        '柱大样取出主筋和箍筋
-        Dim dy As New 柱大样
-        dy.GetElement()
-        Assert.Equal(4, dy.GPointS.Count)
-        Assert.Single(dy.Gujin)
-    End Sub
-
-    <Fact>
     Public Sub The_joint_settings_dialog_saves_and_reloads_the_search_sizes()
         梁分析.设置路径 = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
         ZuShen.NewSZ()
