@@ -201,10 +201,11 @@ Public Class ColumnPlanTests
         Ui.Click(c, 7000, 1000)
         '本层设置：柱筋长度、插筋长度
         Dim settings As DataGridView = Ui.Member(q, "DataGridView2")
-        For Each v In {"(3000、H3000)", "(1000、H1000)"}
-            settings.CurrentCell = settings(1, settings.CurrentCell.RowIndex + If(v.StartsWith("(1"), 1, 0))
+        Dim values = {"(3000、H3000)", "(1000、H1000)"}
+        For row = 0 To 1
+            settings.CurrentCell = settings(1, row)
             settings.BeginEdit(True)
-            settings.EditingControl.Text = v
+            settings.EditingControl.Text = values(row)
             settings.EndEdit()
         Next
         Assert.Equal("(3000、H3000)", CType(CType(Ui.Member(q, "DataGridView1"), DataGridView).Rows(0).Tag, QandZTu).柱筋长度)
