@@ -4,7 +4,7 @@ Imports System.Text.RegularExpressions ' 引入命名空间
 Partial Public Class DialogSZ
     Inherits System.Windows.Forms.Form
 
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim st As 设置 = 梁分析.设置
 
         ' The slash form is rewritten before the "h.*" pass runs. Swapping the two would let "h.*"
@@ -178,7 +178,8 @@ Partial Public Class DialogSZ
         DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
-    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        If 原设置 IsNot Nothing Then 梁分析.设置 = 原设置
         DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
@@ -187,7 +188,7 @@ Partial Public Class DialogSZ
 
     End Sub
 
-    Private Sub DialogSZ_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DialogSZ_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Find stays False while the fields are filled, so TxtReplace does not rewrite the loaded
         ' values through TextChanged.
@@ -317,7 +318,7 @@ Partial Public Class DialogSZ
         TextBox4.Text = st.PaiJu
     End Sub
 
-    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
         Panel1.Visible = False
         ' The character "筋" is removed from the combo text before it is passed to GetAbe.
         Dim s As String = ComboBox3.Text.Replace("筋", "")
@@ -336,7 +337,7 @@ Partial Public Class DialogSZ
         End If
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         Panel1.Visible = True
         ' -1 means nothing was picked yet in this dialog, so the lists start from the stored ABE.
         If Combo1 = -1 Then
@@ -349,7 +350,7 @@ Partial Public Class DialogSZ
 
     End Sub
 
-    Private Sub GroupBox1_MouseDown(sender As System.Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub GroupBox1_MouseDown(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles GroupBox1.MouseDown
         Panel1.Visible = False
     End Sub
 
@@ -407,8 +408,47 @@ Partial Public Class DialogSZ
     ''' <summary>
     ''' Runs on every keystroke, so the expansion happens while the user types.
     ''' </summary>
-    Private Sub TextBox2_TextChanged(sender As Object, e As System.EventArgs)
+    Private Sub TextBox2_TextChanged(sender As Object, e As System.EventArgs) Handles TextBox2.TextChanged, TextBox1.TextChanged
         TxtReplace(CType(sender, TextBox))
     End Sub
 
+    ''' <summary>默认：各项换成默认设置再填入（确定才保存，取消时还原原来的设置）</summary>
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
+        If 原设置 Is Nothing Then 原设置 = 梁分析.设置
+        梁分析.设置 = New 设置
+        Combo1 = -1 : Combo2 = -1
+        DialogSZ_Load(sender, e)
+    End Sub
+
+    ''' <summary>拉筋表的行（GetLL 按名称找）：名称后 a 梁宽≤350、b 梁宽>350；s 是非加密区的箍筋间距</summary>
+    Private Const 拉筋推荐 As String = "KLa A6@2s" & vbCrLf & "KLb A8@2s" & vbCrLf & "La A6@2s" & vbCrLf & "Lb A8@2s"
+    Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles Button2.Click
+        TextBox42.Text = 拉筋推荐
+    End Sub
+    ''' <summary>示例：在光标处插入一行</summary>
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        TextBox42.SelectedText = "WKLb A8@2s" & vbCrLf
+    End Sub
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
+        Dim Fr As New Wb_bangzhu.Form_help
+        Fr.FileName = "拉筋"
+        Fr.Show()
+    End Sub
+
+    ''' <summary>▼ ▲：光标所在的一行与下一行（上一行）对调；箍筋表、腰筋表里先符合的行先用</summary>
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click, Button7.Click, Button8.Click, Button9.Click
+        Dim t = If(sender Is Button6 Or sender Is Button7, TextBox27, TextBox32), d = If(sender Is Button6 Or sender Is Button9, 1, -1)
+        Dim L = t.Text.Split({vbCrLf}, StringSplitOptions.None), i = t.Text.Take(t.SelectionStart).Count(Function(c) c = vbLf)
+        If i + d < 0 Or i + d >= L.Length Then Return
+        Dim s = L(i) : L(i) = L(i + d) : L(i + d) = s
+        t.Text = String.Join(vbCrLf, L)
+        t.SelectionStart = L.Take(i + d).Sum(Function(x) x.Length + 2)
+    End Sub
+
+    ''' <summary>大小列表（自画）：各项的文字</summary>
+    Private Sub ComboBox1_DrawItem(sender As Object, e As DrawItemEventArgs) Handles ComboBox1.DrawItem
+        e.DrawBackground()
+        If e.Index >= 0 Then TextRenderer.DrawText(e.Graphics, ComboBox1.Items(e.Index), e.Font, e.Bounds, e.ForeColor, TextFormatFlags.Left)
+        e.DrawFocusRectangle()
+    End Sub
 End Class

@@ -375,7 +375,6 @@ Partial Class DialogSZ
         'MaskedTextBox1
         '
         Me.MaskedTextBox1.Location = New System.Drawing.Point(26, 15)
-        Me.MaskedTextBox1.Mask = "00"
         Me.MaskedTextBox1.Name = "MaskedTextBox1"
         Me.MaskedTextBox1.Size = New System.Drawing.Size(41, 21)
         Me.MaskedTextBox1.TabIndex = 53
@@ -457,7 +456,7 @@ Partial Class DialogSZ
         '
         Me.ComboBox3.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ComboBox3.FormattingEnabled = True
-        Me.ComboBox3.Items.AddRange(New Object() {"管制区内", "管制区-内(6m)", "管制区-内(6m)<管制区-内(3m)", "管制区-内(3m)", "管制区内<管制区外", "管制区-外(1m)", "管制区-外(3m)", "管制区-外(6m)", "管制区外"})
+        Me.ComboBox3.Items.AddRange(New Object() {"30a", "30b", "30c", "40a", "40b", "40c", "50a", "50b", "50c"})
         Me.ComboBox3.Location = New System.Drawing.Point(42, 32)
         Me.ComboBox3.Name = "ComboBox3"
         Me.ComboBox3.Size = New System.Drawing.Size(62, 20)
@@ -485,7 +484,6 @@ Partial Class DialogSZ
         'MaskedTextBox7
         '
         Me.MaskedTextBox7.Location = New System.Drawing.Point(34, 45)
-        Me.MaskedTextBox7.Mask = "###"
         Me.MaskedTextBox7.Name = "MaskedTextBox7"
         Me.MaskedTextBox7.Size = New System.Drawing.Size(109, 21)
         Me.MaskedTextBox7.TabIndex = 57
@@ -513,7 +511,6 @@ Partial Class DialogSZ
         'MaskedTextBox4
         '
         Me.MaskedTextBox4.Location = New System.Drawing.Point(34, 140)
-        Me.MaskedTextBox4.Mask = "00"
         Me.MaskedTextBox4.Name = "MaskedTextBox4"
         Me.MaskedTextBox4.Size = New System.Drawing.Size(109, 21)
         Me.MaskedTextBox4.TabIndex = 56
@@ -787,7 +784,6 @@ Partial Class DialogSZ
         'MaskedTextBox21
         '
         Me.MaskedTextBox21.Location = New System.Drawing.Point(30, 113)
-        Me.MaskedTextBox21.Mask = "# ###"
         Me.MaskedTextBox21.Name = "MaskedTextBox21"
         Me.MaskedTextBox21.Size = New System.Drawing.Size(54, 21)
         Me.MaskedTextBox21.TabIndex = 74
@@ -807,7 +803,6 @@ Partial Class DialogSZ
         'MaskedTextBox20
         '
         Me.MaskedTextBox20.Location = New System.Drawing.Point(30, 140)
-        Me.MaskedTextBox20.Mask = "# ###"
         Me.MaskedTextBox20.Name = "MaskedTextBox20"
         Me.MaskedTextBox20.Size = New System.Drawing.Size(54, 21)
         Me.MaskedTextBox20.TabIndex = 73
@@ -837,7 +832,6 @@ Partial Class DialogSZ
         'MaskedTextBox13
         '
         Me.MaskedTextBox13.Location = New System.Drawing.Point(267, 108)
-        Me.MaskedTextBox13.Mask = "##0"
         Me.MaskedTextBox13.Name = "MaskedTextBox13"
         Me.MaskedTextBox13.Size = New System.Drawing.Size(54, 21)
         Me.MaskedTextBox13.TabIndex = 72
@@ -900,7 +894,6 @@ Partial Class DialogSZ
         'MaskedTextBox25
         '
         Me.MaskedTextBox25.Location = New System.Drawing.Point(106, 115)
-        Me.MaskedTextBox25.Mask = "00"
         Me.MaskedTextBox25.Name = "MaskedTextBox25"
         Me.MaskedTextBox25.Size = New System.Drawing.Size(38, 21)
         Me.MaskedTextBox25.TabIndex = 82
@@ -910,7 +903,6 @@ Partial Class DialogSZ
         'MaskedTextBox24
         '
         Me.MaskedTextBox24.Location = New System.Drawing.Point(337, 115)
-        Me.MaskedTextBox24.Mask = "00"
         Me.MaskedTextBox24.Name = "MaskedTextBox24"
         Me.MaskedTextBox24.Size = New System.Drawing.Size(38, 21)
         Me.MaskedTextBox24.TabIndex = 80
@@ -920,7 +912,6 @@ Partial Class DialogSZ
         'MaskedTextBox15
         '
         Me.MaskedTextBox15.Location = New System.Drawing.Point(232, 115)
-        Me.MaskedTextBox15.Mask = "0.0"
         Me.MaskedTextBox15.Name = "MaskedTextBox15"
         Me.MaskedTextBox15.Size = New System.Drawing.Size(38, 21)
         Me.MaskedTextBox15.TabIndex = 71
@@ -1326,7 +1317,6 @@ Partial Class DialogSZ
         'MaskedTextBox23
         '
         Me.MaskedTextBox23.Location = New System.Drawing.Point(241, 121)
-        Me.MaskedTextBox23.Mask = "# ###"
         Me.MaskedTextBox23.Name = "MaskedTextBox23"
         Me.MaskedTextBox23.Size = New System.Drawing.Size(54, 21)
         Me.MaskedTextBox23.TabIndex = 76
@@ -1335,7 +1325,6 @@ Partial Class DialogSZ
         'MaskedTextBox22
         '
         Me.MaskedTextBox22.Location = New System.Drawing.Point(241, 76)
-        Me.MaskedTextBox22.Mask = "# ###"
         Me.MaskedTextBox22.Name = "MaskedTextBox22"
         Me.MaskedTextBox22.Size = New System.Drawing.Size(54, 21)
         Me.MaskedTextBox22.TabIndex = 75
@@ -1847,5 +1836,7 @@ Partial Class DialogSZ
     Private Combo1 As Integer = -1
     Private Combo2 As Integer = -1
     Private Msg As String = Tishi
+    '默认 前的设置，取消时还原
+    Private 原设置 As 设置
 
 End Class

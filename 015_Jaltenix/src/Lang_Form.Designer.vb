@@ -27,13 +27,14 @@ Partial Class Lang_Form
         Me.打印区域ToolStripButton = New System.Windows.Forms.ToolStripButton()
         Me.分界线ToolStripButton = New System.Windows.Forms.ToolStripButton()
         Me.撤销ToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.设置ToolStripButton = New System.Windows.Forms.ToolStripButton()
         Me.CAD = New CadApplication.CADDraw.CAD_Draw()
         Me.ToolStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
         'ToolStrip1
         '
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.拾取ToolStripButton, Me.料表ToolStripButton, Me.打印区域ToolStripButton, Me.分界线ToolStripButton, Me.撤销ToolStripButton})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.拾取ToolStripButton, Me.料表ToolStripButton, Me.打印区域ToolStripButton, Me.分界线ToolStripButton, Me.撤销ToolStripButton, Me.设置ToolStripButton})
         Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip1.Name = "ToolStrip1"
         Me.ToolStrip1.Size = New System.Drawing.Size(900, 25)
@@ -69,6 +70,11 @@ Partial Class Lang_Form
         Me.撤销ToolStripButton.Name = "撤销ToolStripButton"
         Me.撤销ToolStripButton.Text = "撤销"
         '
+        '设置ToolStripButton
+        '
+        Me.设置ToolStripButton.Name = "设置ToolStripButton"
+        Me.设置ToolStripButton.Text = "设置"
+        '
         'CAD
         '
         Me.CAD.Dock = System.Windows.Forms.DockStyle.Fill
@@ -96,5 +102,6 @@ Partial Class Lang_Form
     Friend WithEvents 打印区域ToolStripButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents 分界线ToolStripButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents 撤销ToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents 设置ToolStripButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents CAD As CadApplication.CADDraw.CAD_Draw
 End Class

@@ -116,10 +116,8 @@ Public Class Lang_Form
     End Sub
 
     Private Sub 料表ToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 料表ToolStripButton.Click
-        Dim rows As New ArrayList, name = BiaoZhuSB.Get_Lname(梁分析.集注.Text)
-        For Each g In 梁分析.梁图.Where(Function(b) b.Gjing.SL > 0)
-            rows.Add(g.Row(If(rows.Count = 0, name, "")))
-        Next
+        Dim rows As New ArrayList(梁分析.梁图.Where(Function(b) b.Gjing.SL > 0).Select(Function(g) g.Row("")).Concat(梁分析.箍筋分析()).ToArray)
+        If rows.Count > 0 Then rows(0)(0) = BiaoZhuSB.Get_Lname(梁分析.集注.Text)
         RaiseEvent onSetDataTable(rows)
     End Sub
 
@@ -159,6 +157,10 @@ Public Class Lang_Form
     End Sub
     Private Sub 打印区域ToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 打印区域ToolStripButton.Click
         CAD.BaseTool = New Tool打印区域(CAD)
+    End Sub
+    ''' <summary>梁的设置（DialogSZ）；确定后按新设置重新分析这道梁</summary>
+    Private Sub 设置ToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 设置ToolStripButton.Click
+        If New DialogSZ().ShowDialog(Me) = DialogResult.OK AndAlso 梁分析.梁.Count > 0 Then 分析()
     End Sub
     Private Sub 分界线ToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 分界线ToolStripButton.Click
         CAD.BaseTool = New Tool放置分界线(CAD)

@@ -32,7 +32,7 @@ Public Class 设置
     Public YanCyvatix2 As String = "4C12"
 
     Public GuCyvatixW As Integer = 50, GuCyvatixH As Integer = 50, GuCyvatixL As Integer = 30, LaGouW As Integer = 30
-    Public LaGou As String = "((H-20)/200-1)*2b10@400", JiaMiQu As String = "1.5*h"
+    Public LaGou As String = "((H-20)/200-1)*2b10@400", JiaMiQu As String = "1.5*H"
     Public KLsgou As String = "45De", WKLsgou As String = "35De", KZLsgou As String = "H"
     Public Taosgou As String = "45De", Lxgou As String = "45De", KLxgou As String = "45De", NGxgou As String = "45De"
     Public F23() As Integer = {12, 15, 10}, F24 As Integer = 10

@@ -123,4 +123,22 @@ Partial Public Class 梁分析
         Loop
         Return g.JeTou.Count > 0
     End Function
+    ''' <summary>
+    ''' 各跨的箍筋（跨.箍筋：原位、集中标注或设置的箍筋表）料表行：两端有支座的跨两端各一段加密区（Jamiqu，
+    ''' 起步 50），悬挑跨全长按加密间距；箍筋框为梁宽、梁高减去 GuCyvatixW、GuCyvatixH，备注是跨号。
+    ''' </summary>
+    Shared Function 箍筋分析() As List(Of String())
+        Dim rows As New List(Of String())
+        For Each k In 梁
+            Dim g As BiaoZhuSB.Gujing = k.箍筋, n As Integer, D = 设置.Jamiqu(k.梁高)
+            If g Is Nothing Then Continue For
+            If k.Left Is Nothing Or k.Right Is Nothing Or g.J1 = g.J2 Or k.Width <= 2 * D Then
+                n = Math.Ceiling((k.Width - 100) / g.J1) + 1
+            Else
+                n = 2 * (Math.Ceiling((D - 50) / g.J1) + 1) + Math.Ceiling((k.Width - 2 * D) / g.J2) - 1
+            End If
+            rows.Add({"", 简图编号.箍筋, (k.梁宽 - 设置.GuCyvatixW) & ";" & (k.梁高 - 设置.GuCyvatixH), g.JB & g.ZJ, n, "第" & k.ID & "跨箍筋", ""})
+        Next
+        Return rows
+    End Function
 End Class

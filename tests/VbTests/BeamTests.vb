@@ -17,6 +17,7 @@ Public Class BeamTests
     <Fact>
     Public Sub A_two_span_beam_gets_through_and_support_top_bars_bottom_bars_and_joints()
         NewSettings()
+        梁分析.梁图.Clear()
         '柱 500 宽，两跨各 6000（图上自 200 起）；中柱上 4C25，集中标注 2C25;4C25
         Dim z = {New 柱(500), New 柱(500), New 柱(500)}, ks As New List(Of 跨)
         For i = 0 To 1
@@ -71,7 +72,9 @@ Public Class BeamTests
         Dim rows As New List(Of ArrayList), f = OpenBeam(rows)
         Ui.ClickItem(f, "拾取ToolStripButton")
         Ui.ClickItem(f, "料表ToolStripButton")
-        Dim expected = {"KL1(2)|20000|600+14300+600|C25|2|上部1排 接头1|", "|10000|4500|C25|2|上部1排|", "|20000|600+6800+600|C25|4|下部1排|", "|20000|600+6800+600|C25|4|下部1排|"}
+        Dim expected = {"KL1(2)|20000|600+14300+600|C25|2|上部1排 接头1|", "|10000|4500|C25|2|上部1排|", "|20000|600+6800+600|C25|4|下部1排|", "|20000|600+6800+600|C25|4|下部1排|",
+            "|22|250;550|C8|40|第1跨箍筋|", "|22|250;550|C8|40|第2跨箍筋|"}
+        '箍筋 C8@100/200：两端加密区 1.5h = 900 各 10 根，中间 4200 按 200 得 20 根
         Assert.Equal(expected, rows(0).Cast(Of String()).Select(Function(r) String.Join("|", r)))
         Assert.Equal(2, 梁分析.LCount)
         Assert.Equal(0, 梁分析.分段数)
@@ -107,5 +110,116 @@ Public Class BeamTests
         梁分析.设置 = Nothing
         梁分析.Open_SZ()
         Assert.Equal({200, 9000}, {梁分析.设置.JaLi, 梁分析.设置.Ycai(25)})
+    End Sub
+    <Fact>
+    Public Sub The_print_area_and_dividing_line_tools_mark_the_beam_drawing()
+        NewSettings()
+        OpenDrawing()
+        Dim rows As New List(Of ArrayList), f = OpenBeam(rows), cad As CadApplication.CADDraw.CAD_Draw = Ui.Member(f, "CAD")
+        Ui.ClickItem(f, "拾取ToolStripButton")
+        '打印区域：第一点前右键不改；两点（任意方向）框出的范围存为 PrintTU，保存梁图按它出图
+        Ui.ClickItem(f, "打印区域ToolStripButton")
+        Ui.Click(cad, 100, 100, MouseButtons.Right)
+        Assert.True(f.PrintTU.IsEmpty)
+        Ui.ClickItem(f, "打印区域ToolStripButton")
+        Ui.Click(cad, 6000, 6000) : Ui.Click(cad, 1000, 3000)
+        Dim r = f.PrintTU
+        Assert.Equal({1000, 3000, 5000, 3000}, {r.X, r.Y, r.Width, r.Height}.Select(Function(v) CInt(Math.Round(v / 10) * 10)))
+        Assert.Empty(cad.Document)
+        f.保存梁图(梁分析.设置路径 & "/part.jpg")
+        Using b As New Bitmap(梁分析.设置路径 & "/part.jpg")
+            Assert.Equal({501, 301}, {b.Width, b.Height})
+        End Using
+        '分界线：左键逐点，右键放下（只点了一点的不放）；撤销取回
+        Ui.ClickItem(f, "分界线ToolStripButton")
+        Ui.Click(cad, 7000, 3000) : Ui.Click(cad, 100, 100, MouseButtons.Right)
+        Assert.Equal(0, 梁分析.分段数)
+        Ui.ClickItem(f, "分界线ToolStripButton")
+        Ui.Click(cad, 7000, 3000) : Ui.Click(cad, 7000, 6000) : Ui.Click(cad, 100, 100, MouseButtons.Right)
+        Assert.Equal(1, 梁分析.分段数)
+        Assert.Equal(2, cad.Document.OfType(Of Jaltenix.J_LineS2).Single.Count)
+        Ui.ClickItem(f, "撤销ToolStripButton")
+        Assert.Equal(0, 梁分析.分段数)
+        f.Close()
+    End Sub
+
+    ''' <summary>DialogSZ from the beam window's 设置 button; answer runs on the open dialog.</summary>
+    Private Sub Settings(f As Lang_Form, answer As Action(Of Form))
+        Modal.Reply(answer)
+        Ui.ClickItem(f, "设置ToolStripButton")
+    End Sub
+    Private Function C(Of T)(d As Form, name As String) As T
+        Return Ui.Member(d, name)
+    End Function
+
+    <Fact>
+    Public Sub The_settings_dialog_edits_its_tables_resets_and_saves_and_the_beam_is_worked_out_again()
+        NewSettings()
+        OpenDrawing()
+        Dim rows As New List(Of ArrayList), f = OpenBeam(rows)
+        Ui.ClickItem(f, "拾取ToolStripButton")
+        Settings(f, Sub(d)
+                        Assert.Equal("25,9000", C(Of TextBox)(d, "TextBox1").Text)
+                        '▼ ▲ 移动光标所在的行（到头不动）
+                        Dim tabs = C(Of TabControl)(d, "TabControl1"), t27 = C(Of TextBox)(d, "TextBox27"), t32 = C(Of TextBox)(d, "TextBox32")
+                        tabs.SelectedTab = C(Of TabPage)(d, "TabPage4")
+                        t27.Text = "A" & vbCrLf & "B" & vbCrLf & "C" : t27.SelectionStart = 3
+                        C(Of Button)(d, "Button6").PerformClick()
+                        Assert.Equal("A" & vbCrLf & "C" & vbCrLf & "B", t27.Text)
+                        tabs.SelectedTab = C(Of TabPage)(d, "TabPage5")
+                        t32.Text = "A" & vbCrLf & "B" : t32.SelectionStart = 0
+                        C(Of Button)(d, "Button8").PerformClick()
+                        Assert.Equal("A" & vbCrLf & "B", t32.Text)
+                        t32.SelectionStart = 3
+                        C(Of Button)(d, "Button8").PerformClick()
+                        Assert.Equal("B" & vbCrLf & "A", t32.Text)
+                        '拉筋表：推荐、示例（插在光标处）、示意图
+                        Dim t42 = C(Of TextBox)(d, "TextBox42")
+                        tabs.SelectedTab = C(Of TabPage)(d, "TabPage6")
+                        C(Of Button)(d, "Button2").PerformClick()
+                        t42.SelectionStart = 0
+                        C(Of Button)(d, "Button3").PerformClick()
+                        Assert.StartsWith("WKLb A8@2s" & vbCrLf & "KLa A6@2s", t42.Text)
+                        C(Of Button)(d, "Button5").PerformClick()
+                        Application.OpenForms.OfType(Of Wb_bangzhu.Form_help).Single.Close()
+                        'TextBox1 也展开简写
+                        C(Of TextBox)(d, "TextBox1").Text = "25,9000;h根数"
+                        Assert.Equal("25,9000;n", C(Of TextBox)(d, "TextBox1").Text)
+                        '默认：各项回到默认；取消后原来的设置还在
+                        C(Of Button)(d, "Button10").PerformClick()
+                        Assert.Equal("10,5;12,6;16,8;20,10", C(Of TextBox)(d, "TextBox1").Text)
+                        C(Of Button)(d, "Cancel_Button").PerformClick()
+                    End Sub)
+        Assert.Equal("25,9000", 梁分析.设置.GYcai)
+        Assert.False(IO.File.Exists(梁分析.设置路径 & "/梁设置.set"))
+        Settings(f, Sub(d)
+                        C(Of TabControl)(d, "TabControl1").SelectedTab = C(Of TabPage)(d, "TabPage1")
+                        '“...”：按抗震等级（行）与混凝土（GetAbe 的代号）取锚固倍数
+                        C(Of Button)(d, "Button1").PerformClick()
+                        Assert.Equal("40b", C(Of ComboBox)(d, "ComboBox3").Text)
+                        C(Of ComboBox)(d, "ComboBox2").SelectedIndex = 1
+                        C(Of ComboBox)(d, "ComboBox3").SelectedIndex = 2
+                        Modal.Press("No")
+                        C(Of Button)(d, "Button4").PerformClick()
+                        Assert.Equal("32+31+37+45", C(Of MaskedTextBox)(d, "MaskedTextBox7").Text)
+                        '自画的大小列表画出各项的文字
+                        Using bmp As New Bitmap(40, 20), g = Graphics.FromImage(bmp)
+                            g.Clear(Color.White)
+                            Dim cb = C(Of ComboBox)(d, "ComboBox1")
+                            GetType(ComboBox).GetMethod("OnDrawItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cb, {New DrawItemEventArgs(g, cb.Font, New Rectangle(0, 0, 40, 20), 0, DrawItemState.None, Color.Black, Color.White)})
+                            Assert.Contains(Enumerable.Range(0, 40 * 20).Select(Function(i) bmp.GetPixel(i Mod 40, i \ 40).R), Function(r) r < 128)
+                        End Using
+                        C(Of MaskedTextBox)(d, "MaskedTextBox9").Text = "60"
+                        C(Of Button)(d, "OK_Button").PerformClick()
+                    End Sub)
+        梁分析.设置 = Nothing
+        梁分析.Open_SZ()
+        '改了的两项存下读回，其余各项经过对话框不变
+        Assert.Equal({60, 32, 31, 37, 45, 100, 150, 450, 100, 12, 10, 50, 80, 3}, {梁分析.设置.GuCyvatixW, 梁分析.设置.Mg(0), 梁分析.设置.Mg(1), 梁分析.设置.Mg(2), 梁分析.设置.Mg(3), 梁分析.设置._F2(0), 梁分析.设置.JaLi, 梁分析.设置.Fuban, 梁分析.设置.BanHou, 梁分析.设置.Lxmg, 梁分析.设置.F20, 梁分析.设置.TaoBao, 梁分析.设置.OTaoH, 梁分析.设置.Pan(0)})
+        Assert.Equal({"25b", "4C12"}, {梁分析.设置.YanBao, 梁分析.设置.YanCyvatix2})
+        '确定后这道梁按新设置重算：箍筋框宽 300 - 60
+        Ui.ClickItem(f, "料表ToolStripButton")
+        Assert.Equal("|22|240;550|C8|40|第1跨箍筋|", String.Join("|", CType(rows(0)(4), String())))
+        f.Close()
     End Sub
 End Class
