@@ -114,7 +114,7 @@ public class ModuleWindowTests : MainWindowTests
     }
 
     [Fact]
-    public void Beam_picked_in_CAD_sends_its_bars()
+    public void Beam_picked_in_CAD_sends_its_bars_reopens_from_its_row_and_keeps_its_picture()
     {
         CadDrawing.Open("AcDbLine|from=0,0|to=13500,0\nAcDbLine|from=0,-300|to=13500,-300\n" +
             string.Join("", new[] { 0, 6500, 13000 }.Select(x => "AcDbPolyline|points=" + x + ",200 " + (x + 500) + ",200 " + (x + 500) + ",-500 " + x + ",-500|closed=1\n")) +
@@ -123,7 +123,31 @@ public class ModuleWindowTests : MainWindowTests
         M<ToolStripItem>(f, "拾取ToolStripButton").PerformClick();
         M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
         f.Dispose();
-        Assert.Equal("KL1(2)|600+13300+600|C25|2", Rows()[0]);
+        Assert.Equal(6, Rows().Length);
+        Assert.Equal(new[] { "KL1(2)|600+13300+600|C25|2", "|250;550|C8|40" }, new[] { Rows()[0], Rows()[5] });
+        // Its name reopens the beam (TuFile) in a new beam window; sent again, it replaces its rows.
+        Modal.Raise(dgv, "OnCellDoubleClick", new DataGridViewCellEventArgs(0, 0));
+        f = Application.OpenForms.OfType<Jaltenix.Lang_Form>().Single();
+        Assert.Equal(2, Jaltenix.梁分析.LCount);
+        Modal.Press("Yes");
+        M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
+        Assert.Equal(6, Rows().Length);
+        // With a dividing line the beam's picture is kept under 图纸输出 and the rows carry no beam.
+        M<ToolStripItem>(f, "分界线ToolStripButton").PerformClick();
+        Chameleon.Film cad = M<Chameleon.Film>(f, "CAD");
+        foreach (var p in new[] { new[] { 7000, 3000, 1 }, new[] { 7000, 6000, 1 }, new[] { 7000, 6000, 2 } })
+        {
+            System.Drawing.Point pt = cad.GetFromPoint(p[0], p[1]);
+            Modal.Raise(cad, "OnMouseMove", new MouseEventArgs(MouseButtons.None, 0, pt.X, pt.Y, 0));
+            Modal.Raise(cad, "OnMouseDown", new MouseEventArgs(p[2] == 1 ? MouseButtons.Left : MouseButtons.Right, 1, pt.X, pt.Y, 0));
+        }
+        string[] parts = F<Label>("label1").Text.Split('》');
+        string pictures = System.IO.Path.Combine(Application.StartupPath, "图纸输出", parts[0] + parts[1]);
+        if (System.IO.Directory.Exists(pictures)) System.IO.Directory.Delete(pictures, true);
+        M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
+        f.Dispose();
+        Assert.True(System.IO.File.Exists(System.IO.Path.Combine(pictures, "KL1.jpg")));
+        Assert.Null(dgv["Number8", 6].Tag);
     }
 
     [Fact]

@@ -136,14 +136,15 @@ Public Class Lang_Form
     ''' <summary>梁图（打印区域或整道梁）白底黑线存为 jpg</summary>
     Public Sub 保存梁图(ByVal path As String)
         Dim r = If(PrintTU.IsEmpty, 图范围, PrintTU), z = Math.Min(0.1F, 4000 / r.Width)
-        Using bmp As New Bitmap(CInt(r.Width * z) + 1, CInt(r.Height * z) + 1), g = Graphics.FromImage(bmp)
+        '经文件流写出：主窗口给的路径用 \ 分隔
+        Using fs = IO.File.Create(path), bmp As New Bitmap(CInt(r.Width * z) + 1, CInt(r.Height * z) + 1), g = Graphics.FromImage(bmp)
             g.Clear(Color.White)
             g.TranslateTransform(-r.X * z, r.Bottom * z)
             g.ScaleTransform(1, -1)
             For Each s In CAD.Layers.Values.SelectMany(Function(L) L).Concat(CAD.Document)
                 s.Draw(g, z, True)
             Next
-            bmp.Save(path, Imaging.ImageFormat.Jpeg)
+            bmp.Save(fs, Imaging.ImageFormat.Jpeg)
         End Using
     End Sub
 
