@@ -37,6 +37,11 @@ Public Class BeamTests
         梁分析.梁图.Clear()
         梁分析.上部分析()
         Assert.Equal({"1C25 300~13600 600/600 4700:1000,11200:1000", "1C25 300~13600 600/600 4700:1000,11200:1000"}, Bars().Where(Function(b) b.Contains("13600")))
+        '箍筋 C8@100/200：两端有柱的跨两端各 1.5h 加密（起步 50），悬挑跨全长按加密间距
+        Dim t As New 跨(1500) With {.Width = 1500, .Left = z(2)}
+        z(2).Right = t : ks.Add(t)
+        梁分析.集注 = New 集中标注("KL1(3A) 300x600" & vbCrLf & "C8@100/200(2)")
+        Assert.Equal({40, 40, 15}, 梁分析.箍筋分析().Select(Function(r) CInt(r(4))))
     End Sub
 
     ''' <summary>The beam of the test above in CAD: beam lines, column boxes, the collective and the in-place labels.</summary>
@@ -117,6 +122,9 @@ Public Class BeamTests
         OpenDrawing()
         Dim rows As New List(Of ArrayList), f = OpenBeam(rows), cad As CadApplication.CADDraw.CAD_Draw = Ui.Member(f, "CAD")
         Ui.ClickItem(f, "拾取ToolStripButton")
+        '点选一根筋（上部通长筋画在 5400），下方提示它的料表行
+        Ui.Click(cad, 7000, 5400)
+        Assert.Equal("20000 600+14300+600 C25 2 上部1排 接头1", cad.EditeString)
         '打印区域：第一点前右键不改；两点（任意方向）框出的范围存为 PrintTU，保存梁图按它出图
         Ui.ClickItem(f, "打印区域ToolStripButton")
         Ui.Click(cad, 100, 100, MouseButtons.Right)
