@@ -160,10 +160,18 @@ public class ModuleWindowTests : MainWindowTests
     [Fact]
     public void Raft_opens_and_sends_its_list()
     {
+        // A 6000 x 3000 raft picked in CAD, its bottom and top bars worked out, the rows under the four headings.
+        CadDrawing.Open("AcDbPolyline|points=0,0 6000,0 6000,3000 0,3000|closed=1", "select all");
         Form f = Open<Jaltenix.FabanForm>("筏板ToolStripMenuItem");
+        M<ToolStripItem>(f, "拾取ToolStripMenuItem").PerformClick();
+        M<ToolStripItem>(f, "生成边线ToolStripMenuItem").PerformClick();
+        DataGridView specs = M<DataGridView>(f, "DataGridView1");
+        string[] spec = { "C14@200", "C12@250", "C16@150", "C12@300" };
+        for (int i = 0; i < 4; i++) specs[1, 3 + i].Value = spec[i];
+        M<ToolStripItem>(f, "计算ToolStripMenuItem").PerformClick();
         M<ToolStripItem>(f, "输出ToolStripMenuItem").PerformClick();
         f.Dispose();
-        Assert.Equal("下皮筋根数|||", Rows()[0]);
+        Assert.Equal(new[] { "下皮筋根数|||", "I1|5900|C14|15", "下皮筋根数距离|||", "J1|2900|C12|24", "上皮筋根数|||", "筏板锚固筋1|5900|C16|20", "上皮筋根数距离|||", "筏板锚固筋1|2900|C12|20" }, Rows());
     }
 
     [Fact]

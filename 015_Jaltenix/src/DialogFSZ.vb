@@ -36,21 +36,21 @@ Public Class DialogFSZ
                 Case 1
                     Me.DGV("标注").Value = FaBaiType.TType(1)
                 Case 2
-                    Me.DGV("标注").Value = FaBaiType.TType(1) : Me.DGV("标注2").Value = FaBaiType.TType(1)
+                    Me.DGV("标注").Value = FaBaiType.TType(1) : Me.DGV("标注2").Value = FaBaiType.TType(2)
                 Case 3
                     Me.DGV("标注").Value = FaBaiType.TType(1)
                 Case 4
-                    Me.DGV("标注").Value = FaBaiType.TType(1) : Me.DGV("标注2").Value = FaBaiType.TType(1)
+                    Me.DGV("标注").Value = FaBaiType.TType(1) : Me.DGV("标注2").Value = FaBaiType.TType(2)
             End Select
             Select Case CommBoxList2.SelectedIndex
                 Case 1
                     Me.DGV("标注3").Value = FaBaiType.BType(1)
                 Case 2
-                    Me.DGV("标注3").Value = FaBaiType.BType(1) : Me.DGV("标注4").Value = FaBaiType.BType(1)
+                    Me.DGV("标注3").Value = FaBaiType.BType(1) : Me.DGV("标注4").Value = FaBaiType.BType(2)
                 Case 3
                     Me.DGV("标注3").Value = FaBaiType.BType(1)
                 Case 4
-                    Me.DGV("标注3").Value = FaBaiType.BType(1) : Me.DGV("标注4").Value = FaBaiType.BType(1)
+                    Me.DGV("标注3").Value = FaBaiType.BType(1) : Me.DGV("标注4").Value = FaBaiType.BType(2)
             End Select
         End Set
     End Property

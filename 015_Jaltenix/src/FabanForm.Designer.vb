@@ -25,6 +25,7 @@ Partial Class FabanForm
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.拾取ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.生成边线ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.放置集水坑ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.计算ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.设置ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.显示ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -57,7 +58,7 @@ Partial Class FabanForm
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.拾取ToolStripMenuItem, Me.生成边线ToolStripMenuItem, Me.计算ToolStripMenuItem, Me.设置ToolStripMenuItem, Me.显示ToolStripMenuItem, Me.输出ToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.拾取ToolStripMenuItem, Me.生成边线ToolStripMenuItem, Me.放置集水坑ToolStripMenuItem, Me.计算ToolStripMenuItem, Me.设置ToolStripMenuItem, Me.显示ToolStripMenuItem, Me.输出ToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(984, 25)
@@ -72,6 +73,11 @@ Partial Class FabanForm
         '
         Me.生成边线ToolStripMenuItem.Name = "生成边线ToolStripMenuItem"
         Me.生成边线ToolStripMenuItem.Text = "生成边线"
+        '
+        '放置集水坑ToolStripMenuItem
+        '
+        Me.放置集水坑ToolStripMenuItem.Name = "放置集水坑ToolStripMenuItem"
+        Me.放置集水坑ToolStripMenuItem.Text = "放置集水坑"
         '
         '计算ToolStripMenuItem
         '
@@ -266,6 +272,7 @@ Partial Class FabanForm
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents 拾取ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 生成边线ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 放置集水坑ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 计算ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 设置ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 显示ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -45,6 +45,25 @@ Public Class FabanForm
         CAD.DrawShap()
     End Sub
 
+    Private Sub 放置集水坑ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 放置集水坑ToolStripMenuItem.Click
+        CAD.BaseTool = New 集水坑TooL(CAD)
+    End Sub
+    ''' <summary>加一个集水坑：坑底 box，坑口每边再出坑深（45° 的坡）；列在树中，点它在表中改它的数据</summary>
+    Public Sub AddPit(ByVal box As RectangleF)
+        Dim k As New FaKenFil With {.FaBan = JiChu.筏板, .WellBox = box}
+        k.Name = "ZK" & JiChu.筏板.JsList.Count + 1
+        k.WellBox1 = New WellBox(box, 0)
+        k.WellBox2 = New WellBox(box, k.Height)
+        JiChu.筏板.JsList.Add(k)
+        JiChu.筏板.LondKen()
+        TreeView1.Nodes(0).Nodes.Add(k.Name).Tag = k
+        集水坑ToolStripMenuItem.Checked = True
+        显示1_Click(Nothing, Nothing)
+    End Sub
+    Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TreeView1.AfterSelect
+        DataGridView1.DataSource = If(e.Node.Tag Is Nothing, JiChu.筏板.Data, CType(e.Node.Tag, FaKenFil).Data)
+    End Sub
+
     Private Sub 计算ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 计算ToolStripMenuItem.Click
         With JiChu.筏板
             .计算()
@@ -84,5 +103,27 @@ Public Class FabanForm
         End With
         JiChu.筏板.ShowJK = 集水坑筋网ToolStripMenuItem.Checked
         CAD.DrawShap()
+    End Sub
+End Class
+
+''' <summary>放置集水坑：左键两点框出坑底</summary>
+Public Class 集水坑TooL
+    Inherits ToolBase
+    Private P As PointF?
+    Public Sub New(ByVal e As CAD_Draw)
+        CAD_Draw = e
+        CAD_Draw.EditeString = "请选择坑底的一角"
+    End Sub
+    Public Overrides Sub MouseDown(ByVal e As MouseEventArgs)
+        If e.Button <> MouseButtons.Left Then Return
+        Dim b = CAD_Draw.MousePoint
+        If P Is Nothing Then
+            P = b
+            CAD_Draw.EditeString = "请选择对角"
+            Return
+        End If
+        CAD_Draw.EditeString = ""
+        CAD_Draw.BaseTool = New ToolBase
+        JiChu.FaBanForm.AddPit(RectangleF.FromLTRB(Math.Min(P.Value.X, b.X), Math.Min(P.Value.Y, b.Y), Math.Max(P.Value.X, b.X), Math.Max(P.Value.Y, b.Y)))
     End Sub
 End Class

@@ -21,6 +21,7 @@ Public Class JiChu
 
     Public Shared Sub Serva_SZ()
         ' FileMode.Create overwrites any existing settings file.
+        IO.Directory.CreateDirectory(梁分析.设置路径)
         Dim writeStream As New IO.FileStream(梁分析.设置路径 & "\筏板.set", IO.FileMode.Create)
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
         formatter.Serialize(writeStream, 筏设)
@@ -424,10 +425,11 @@ Public Class JiChu
         Dim Data As New ArrayList
 
 
-        Dim SL = (From g In 筏板.Layers.Item("下皮筋") Where g.Layer = "下皮筋").ToList           '集合通过下层，所有的数据
-        Dim XL = (From g In 筏板.Layers.Item("下皮筋") Where g.Layer = "下皮筋距离").ToList
-        Dim SH = (From g In 筏板.Layers.Item("上皮筋") Where g.Layer = "下皮筋").ToList
-        Dim XH = (From g In 筏板.Layers.Item("上皮筋") Where g.Layer = "下皮筋距离").ToList
+        '下层的筋在 06、上层的在 07（生成钢筋），X 向的 Layer 为 08筏板筋X、Y 向的为 09筏板筋Y
+        Dim SL = (From g In 筏板.Layers.Item("06筏板锚固X") Where g.Layer = "08筏板筋X").ToList           '集合通过下层，所有的数据
+        Dim XL = (From g In 筏板.Layers.Item("06筏板锚固X") Where g.Layer = "09筏板筋Y").ToList
+        Dim SH = (From g In 筏板.Layers.Item("07筏板锚固Y") Where g.Layer = "08筏板筋X").ToList
+        Dim XH = (From g In 筏板.Layers.Item("07筏板锚固Y") Where g.Layer = "09筏板筋Y").ToList
 
 
         ' Each group starts with a seven-column header row that has its title in the first cell.

@@ -6,7 +6,7 @@ Public Class RaftTests
     Private Function OpenRaft(rows As ArrayList) As FabanForm
         Dim f As New FabanForm()
         AddHandler f.onSetDataTable, Sub(d) rows.AddRange(d)
-        梁分析.设置路径 = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
+        梁分析.设置路径 = IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))
         f.Show()
         JiChu.筏设.F2 = "35*H" '筏板.set 中套筒接头的长：35 倍直径
         Return f
@@ -78,6 +78,68 @@ Public Class RaftTests
         Assert.NotEmpty(pit.Wang_X)
         Ui.ClickItem(f, "输出ToolStripMenuItem")
         Assert.Equal("下皮筋根数", rows(0)(0))
+        f.Close()
+    End Sub
+    <Fact>
+    Public Sub A_pit_placed_on_a_picked_raft_gets_its_bars_and_the_raft_hands_out_its_rows()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllLines(dir & "/d.txt", {"AcDbPolyline" & vbTab & "layer=FB" & vbTab & "points=100000,50000 130000,50000 130000,70000 100000,70000" & vbTab & "closed=1"})
+        IO.File.WriteAllLines(dir & "/p.txt", {"select all"})
+        Environment.SetEnvironmentVariable("TOCAD_DRAWING", dir & "/d.txt")
+        Environment.SetEnvironmentVariable("TOCAD_PICKS", dir & "/p.txt")
+        Dim rows As New ArrayList, f = OpenRaft(rows), cad As CadApplication.CADDraw.CAD_Draw = Ui.Member(f, "CAD")
+        Dim grid As DataGridView = Ui.Member(f, "DataGridView1"), tree As TreeView = Ui.Member(f, "TreeView1")
+        '筏板.set 写在还没有的设置文件夹里
+        Assert.True(IO.File.Exists(梁分析.设置路径 & "/筏板.set"))
+        JiChu.筏设.F4 = 12000 : JiChu.Serva_SZ()
+        JiChu.筏设 = Nothing : JiChu.Open_SZ()
+        Assert.Equal(12000, JiChu.筏设.F4)
+        Ui.ClickItem(f, "拾取ToolStripMenuItem")
+        Ui.ClickItem(f, "生成边线ToolStripMenuItem")
+        '放置集水坑：两点框出坑底；树中列出，点它表中是它的数据
+        Ui.ClickItem(f, "放置集水坑ToolStripMenuItem")
+        Ui.Click(cad, 16000, 11000) : Ui.Click(cad, 14000, 9000)
+        Dim pit = JiChu.筏板.JsList.Single
+        Dim box = pit.WellBox
+        Assert.Equal({14000, 9000, 2000, 2000}, {box.X, box.Y, box.Width, box.Height}.Select(Function(v) CInt(Math.Round(v / 100) * 100)))
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "ZK1")
+        Assert.Equal("ZK1", grid(1, 0).Value)
+        tree.SelectedNode = tree.Nodes(0)
+        Specs(f, "C14@200", "C12@250", "C16@150", "C12@300")
+        Ui.ClickItem(f, "计算ToolStripMenuItem")
+        Assert.NotEmpty(pit.Wang_X)
+        Assert.NotEmpty(pit.Wang_Y)
+        '显示：各层按菜单的勾
+        Ui.ClickItem(f, "下层钢筋ToolStripMenuItem")
+        Assert.False(JiChu.筏板.Layers("06筏板锚固X").Show)
+        '料表：下层、上层的 X、Y 筋各在其标题下，集水坑的筋在后
+        Ui.ClickItem(f, "输出ToolStripMenuItem")
+        Dim heads = rows.OfType(Of String()).Where(Function(r) r(1) = "").Select(Function(r) rows.IndexOf(r)).ToArray
+        Assert.Equal({"下皮筋根数", "下皮筋根数距离", "上皮筋根数", "上皮筋根数距离"}, heads.Select(Function(i) rows(i)(0)))
+        Assert.True(heads(1) - heads(0) > 1 And heads(3) - heads(2) > 1)
+        Assert.Equal("C14", rows(heads(0) + 1)(3))
+        Assert.Equal("ZK1_X", rows.OfType(Of ArrayList).First()(0)(0))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub The_edge_style_dialog_reads_back_both_values_of_a_double_flange()
+        Dim f = OpenRaft(New ArrayList)
+        For Each v In {"300", ""}
+            Modal.Reply(Sub(d)
+                            Dim top As ComboBox = Ui.Member(d, "CommBoxList1"), g As DataGridView = Ui.Member(d, "DataGridView1")
+                            If v = "" Then
+                                Assert.Equal({"300", "200"}, {g(1, 0).Value, g(1, 1).Value}.Select(Function(x) CStr(x)))
+                                Ui.Member(d, "Cancel_Button").PerformClick()
+                                Return
+                            End If
+                            top.SelectedIndex = 2
+                            g(1, 0).Value = v : g(1, 1).Value = "200"
+                            Ui.Member(d, "OK_Button").PerformClick()
+                        End Sub)
+            Ui.ClickItem(f, "设置ToolStripMenuItem")
+        Next
         f.Close()
     End Sub
 End Class
