@@ -70,12 +70,18 @@ Public Class BeamTests
         Return f
     End Function
 
-    <Fact>
-    Public Sub The_beam_window_picks_a_beam_from_CAD_and_hands_out_its_bars_as_rows()
+    ''' <summary>The beam of OpenDrawing picked in a beam window as 010 opens it.</summary>
+    Private Function PickedBeam(rows As List(Of ArrayList)) As Lang_Form
         NewSettings()
         OpenDrawing()
-        Dim rows As New List(Of ArrayList), f = OpenBeam(rows)
+        Dim f = OpenBeam(rows)
         Ui.ClickItem(f, "拾取ToolStripButton")
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub The_beam_window_picks_a_beam_from_CAD_and_hands_out_its_bars_as_rows()
+        Dim rows As New List(Of ArrayList), f = PickedBeam(rows)
         Ui.ClickItem(f, "料表ToolStripButton")
         Dim expected = {"KL1(2)|20000|600+14300+600|C25|2|上部1排 接头1|", "|10000|4500|C25|2|上部1排|", "|20000|600+6800+600|C25|4|下部1排|", "|20000|600+6800+600|C25|4|下部1排|",
             "|22|250;550|C8|40|第1跨箍筋|", "|22|250;550|C8|40|第2跨箍筋|"}
@@ -118,10 +124,7 @@ Public Class BeamTests
     End Sub
     <Fact>
     Public Sub The_print_area_and_dividing_line_tools_mark_the_beam_drawing()
-        NewSettings()
-        OpenDrawing()
-        Dim rows As New List(Of ArrayList), f = OpenBeam(rows), cad As CadApplication.CADDraw.CAD_Draw = Ui.Member(f, "CAD")
-        Ui.ClickItem(f, "拾取ToolStripButton")
+        Dim rows As New List(Of ArrayList), f = PickedBeam(rows), cad As CadApplication.CADDraw.CAD_Draw = Ui.Member(f, "CAD")
         '点选一根筋（上部通长筋画在 5400），下方提示它的料表行
         Ui.Click(cad, 7000, 5400)
         Assert.Equal("20000 600+14300+600 C25 2 上部1排 接头1", cad.EditeString)
@@ -162,10 +165,7 @@ Public Class BeamTests
 
     <Fact>
     Public Sub The_settings_dialog_edits_its_tables_resets_and_saves_and_the_beam_is_worked_out_again()
-        NewSettings()
-        OpenDrawing()
-        Dim rows As New List(Of ArrayList), f = OpenBeam(rows)
-        Ui.ClickItem(f, "拾取ToolStripButton")
+        Dim rows As New List(Of ArrayList), f = PickedBeam(rows)
         Settings(f, Sub(d)
                         Assert.Equal("25,9000", C(Of TextBox)(d, "TextBox1").Text)
                         '▼ ▲ 移动光标所在的行（到头不动）
