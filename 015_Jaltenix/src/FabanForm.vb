@@ -124,6 +124,6 @@ Public Class 集水坑TooL
         End If
         CAD_Draw.EditeString = ""
         CAD_Draw.BaseTool = New ToolBase
-        JiChu.FaBanForm.AddPit(RectangleF.FromLTRB(Math.Min(P.Value.X, b.X), Math.Min(P.Value.Y, b.Y), Math.Max(P.Value.X, b.X), Math.Max(P.Value.Y, b.Y)))
+        JiChu.FaBanForm.AddPit(New C_Box(P.Value, b).Rectangle)
     End Sub
 End Class
