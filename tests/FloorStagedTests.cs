@@ -118,6 +118,20 @@ public class FloorStagedTests : IDisposable
     }
 
     [Fact]
+    public void Staged_bars_picked_without_bent_ends_reach_the_detail_table_with_their_length_count_and_weight()
+    {
+        CadDrawing.Open("AcDbPolyline|points=50,0 5895,0 10895,0|thickness=1020000031200000\n", "point 0,0", "point 6000,0", "cancel", "select all", "point 3000,500");
+        Get<TabControl>("tabControl1").SelectedIndex = 1;
+        Click("拾取分段筋数据");
+        // as the main window hands them on: the two pieces, 31 bars of 0.888 kg/m
+        Form window = new Form();
+        DataGridView detail = new DataGridView();
+        MainWindow.Show(window, detail, "12=0.888").ArrayListToDetailTable(detail, rows, null);
+        Assert.Equal("5845;5000;0;>|10850|31|298.68|44", string.Join("|", new[] { "Number6", "Number11", "Number13", "Number14" }.Select(c => "" + detail[c, 0].Value)) + "|" + detail.Rows[0].Height);
+        window.Dispose();
+    }
+
+    [Fact]
     public void Flat_slab_bars_are_counted_from_the_corner_and_labelled_with_their_range()
     {
         CadDrawing.Open(Bar, "point 0,0", "point 0,6000", "point 6000,6000", "select all", "point 3000,6500");

@@ -83,9 +83,14 @@ public class ModuleWindowTests : MainWindowTests
         Form f = Open<Parts.StairsForm>("楼梯页面");
         Fill(f, "textBox_fbj=A8@250 textBox_at1=C10@200 textBox_at2=C12@150");
         C<Button>(f, "生成料表").PerformClick();
-        f.Dispose();
         Assert.Equal(new[] { "铁艺护栏|2770|C10|6", "|180;2770;180|C12|8", "|1050|A8|22" }, Rows());
         Assert.Equal("3130", Cells(1, "Number11"));
+        C<TabControl>(f, "tabControl1").SelectedTab = C<TabPage>(f, "BT");
+        Fill(f, "textBox_fbj=A8@250 textBox_bt1=C10@200 textBox_bt2=C12@150");
+        C<Button>(f, "生成料表").PerformClick();
+        f.Dispose();
+        // BT's bent tread bar (1160 + 2620), its upper bar with 15d legs, and the rail post's legs
+        Assert.Equal(new[] { "2007|3780|13.99", "3027|3340|23.73", "10000|1050|12.44", "3022|1630|19.32" }, Enumerable.Range(3, 4).Select(r => Cells(r, "Number3", "Number11", "Number14")));
     }
 
     [Fact]
@@ -94,8 +99,35 @@ public class ModuleWindowTests : MainWindowTests
         Form f = Open<Parts.CushionCapForm>("承台ToolStripMenuItem");
         Fill(f, "textBox_mc=CT1 textBox_bhc=50 textBox_sl=1 jx_xcc=2500 jx_ycc=2000 jx_xpj=C12@150 jx_ypj=C14@200");
         C<Button>(f, "生成料表").PerformClick();
-        f.Dispose();
         Assert.Equal(new[] { "CT1|2250|C12|11", "|2400|C12|2", "|1900|C14|13" }, Rows());
+        Fill(f, "textBox_mc=CT2 textBox_bhc=50 textBox_sl=2 jx_xcc=2000 jx_ycc=2000 jx_xpj=C12@150 jx_ypj=C14@200 jx_wg=10");
+        C<Button>(f, "生成料表").PerformClick();
+        C<TabControl>(f, "tabControl1").SelectedTab = C<TabPage>(f, "单桩承台");
+        Fill(f, "textBox_mc=CT3 textBox_sl=1 dz_xcc=1000 dz_ycc=1000 dz_gcc=1200 dz_ztcc=100 dz_xpj=C12@150 dz_ypj=C12@150 dz_spj=C10@150");
+        C<Button>(f, "生成料表").PerformClick();
+        f.Dispose();
+        // hooked bars 120 + 1900 + 120, two caps; the single pile's closed bars 2 × (1050 + 900) ...
+        Assert.Equal(new[] { "10202|2140|26|49.41", "10202|2180|20|52.76", "4201|3900|7|24.24", "4201|3860|7|23.99", "4201|3520|6|13.03" },
+            Enumerable.Range(3, 5).Select(r => Cells(r, "Number3", "Number11", "Number13", "Number14")));
+    }
+
+    [Fact]
+    public void Foundation_ditch_sends_its_bars()
+    {
+        Form f = Open<Parts.FoundationDitchForm>("基坑ToolStripMenuItem");
+        foreach (string type in new[] { "A型", "F型" })
+        {
+            Fill(f, "comboBox_xs=" + type + " textBox_mc=JK" + type + " textBox_sl=2 t_ks=1300 t_bh=300 comboBox_pd=60 textBox_bhc=50 " +
+                "t_b1=750 t_b2=200 t_b3=1000 t_b4=200 t_b5=750 t_h1=750 t_h2=200 t_h3=1200 t_h4=200 t_h5=750 " +
+                "textBox_pj1=C12@200 textBox_pj2=C12@200 textBox_pj3=C12@200 textBox_pj4=C12@200 textBox_pj5=C10@200 textBox_pj6=C10@200");
+            C<Button>(f, "生成料表").PerformClick();
+        }
+        f.Dispose();
+        string[] rows = Enumerable.Range(0, dgv.RowCount - 1).Select(r => Cells(r, "Number1", "Number3", "Number6", "Number11", "Number13", "Number14")).ToArray();
+        // two of each: the legs, slopes (or walls) and bottom summed; the ring round the walls 2 × (1480 + 1280)
+        Assert.Equal("JKA型|5012|200;1660;1350;1660;200;1450|5070|16|72.03", rows[0]);
+        Assert.Equal(new[] { "JKF型|5015|200;1460;1300;1460;200|4620|16|65.64", "|5015|200;1460;1500;1460;200|4820|14|59.92", "|4201|1480;1280|5520|12|58.82" }, rows.Skip(18).Take(3));
+        Assert.All(rows, r => Assert.DoesNotContain("||", r));
     }
 
     [Fact]

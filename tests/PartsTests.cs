@@ -20,6 +20,8 @@ public class PartsTests : System.IDisposable
         setup.SetValue(setup);
         setup.Has_gjzl["12"] = "0.888";
         setup.Has_gjzl["14"] = "1.21";
+        foreach (string d in new[] { "6=0.222", "8=0.395", "20=2.47" }) setup.Has_gjzl[d.Split('=')[0]] = d.Split('=')[1];
+        setup.Has_gkcd["8"] = "23.8";
         table.t_setup = setup;
         main.Controls.Add(dgv);
         table.NewTable(dgv, 16);
@@ -109,7 +111,7 @@ public class PartsTests : System.IDisposable
             "point 0,-20000",
             "entity 4", "entity 5", "point 0,0", "point 6000,0", "point 12000,0", "cancel", "point 0,-30000");
         FoldedBeam.FoldedBeamForm f = new FoldedBeam.FoldedBeamForm(dgv);
-        f.onSetDataTable += dt => sent = dt;
+        f.onSetDataTable += ToDetail;
         f.g_setup = new GlobalSetup();
         f.t_setup = new TableSetup();
         f.Show();
@@ -119,7 +121,9 @@ public class PartsTests : System.IDisposable
         hf.Close();
         Get<Button>(f, "生成料表").PerformClick();
         // Two slopes of 6000 rising 2500 unfold to 13000; the stirrups are densified over 1.5 × 600 at each end.
-        Assert.Equal(new[] { "12950|C20|10000|2|上部筋", "12950|C20|10000|2|下部筋", "250*550|A8|4202|70|A8@100/200(2)", "260|A6|10000|90|A6@400" }, Rows());
+        Assert.Equal(new[] { "12950|C20|10000|2|上部筋", "12950|C20|10000|2|下部筋", "250;550|A8|4202|70|A8@100/200(2)", "260|A6|10000|90|A6@400" }, Rows());
+        // the hoop in the detail table: 2 × (250 + 550) and its hooks, 23.8d
+        Assert.Equal("1790|49.49", Cell("Number11", 2) + "|" + Cell("Number14", 2));
         Assert.Equal("XWL1", sent.Rows[0][0]);
         string[] drawn = CadDrawing.Entities();
         Assert.Contains(drawn, l => l.EndsWith("points=0,-18500 6000,-16000\tclosed=0\twidth=0.25\tthickness=0"));
@@ -131,9 +135,9 @@ public class PartsTests : System.IDisposable
     [InlineData("矩形承台", "textBox_sl=2 jx_xcc=3000 jx_ycc=2000 jx_xpj=C12@150 jx_ypj=C14@200",
         "2700|C12|10000|11*2|+2100+150 / 2900|C12|10000|2*2|+2100 / 1900|C14|10000|15*2|-2100-200")]
     [InlineData("矩形承台", "textBox_sl=1 jx_xcc=2000 jx_ycc=2000 jx_xpj=C12@150 jx_ypj=C14@200 jx_wg=10",
-        "120@1900@120|C12|10202|13|+2100+150 / 140@1900@140|C14|10202|10|-2100-200")]
+        "120;1900;120|C12|10202|13|+2100+150 / 140;1900;140|C14|10202|10|-2100-200")]
     [InlineData("单桩承台", "textBox_sl=1 dz_xcc=1000 dz_ycc=1000 dz_gcc=1200 dz_ztcc=100 dz_xpj=C12@150 dz_ypj=C12@150 dz_spj=C10@150",
-        "1050@900|C12|4201|7|+2100+150 / 1030@900|C12|4201|7|-2100-150 / 880@880|C10|4201|6|+2100+150")]
+        "1050;900|C12|4201|7|+2100+150 / 1030;900|C12|4201|7|-2100-150 / 880;880|C10|4201|6|+2100+150")]
     [InlineData("三桩承台", "textBox_sl=1 sz_xcc=2000 sz_ycc=1732 sz_acc=300 sz_y1cc=300 sz_pj1=9C12@200 sz_pj2=9C12@200 sz_pj3=5C10@200 sz_pj4=5C10@200",
         "2575|C12|10000|1|+2100+200 / 2340|C12|10000|2|+2100±1+200 / 2110|C12|10000|2|+2100±2+200 / 1880|C12|10000|2|+2100±3+200 / 1650|C12|10000|2|+2100±4+200 / " +
         "2575|C12|10000|2|-2100-200 / 2340|C12|10000|4|-2100±1-200 / 2110|C12|10000|4|-2100±2-200 / 1880|C12|10000|4|-2100±3-200 / 1650|C12|10000|4|-2100±4-200 / " +

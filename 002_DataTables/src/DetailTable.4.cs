@@ -502,7 +502,13 @@ namespace DataTables
             // Drops the leading space of the first " / ".
             arrString[4] = str14.Substring(1);
             arrString[5] = str13;
-            arrString[6] = Math.Max(num6 * 0x2c, mids.Length * 20) + "　" + Math.Max(num6 * 0x2c, 0x2c);
+            arrString[6] = Math.Max(num6 * 0x2c, mids.Length * 20) + ";" + Math.Max(num6 * 0x2c, 0x2c);
+            // The grid reads the line parts and the label points '+'-separated, the texts
+            // ';'-separated, and Number7 as the length: the end legs and the segments summed.
+            arrString[1] = arrString[1].Replace(" / ", "+").Trim('+');
+            arrString[2] = arrString[2].Replace(" / ", "+").Trim('+');
+            arrString[3] = arrString[3].Replace('　', ';');
+            arrString[4] = string.Join("+", Enumerable.Range(0, lefts.Length + mids.Length + rights.Length - 2).Select(i => (char)('A' + i)));
             return arrString;
         }
     }

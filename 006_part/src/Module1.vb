@@ -190,7 +190,7 @@ Public Module Module1
 
     Public Sub WriteArrayList(data As ArrayList)
         Try
-            Using pipeClient As New System.IO.Pipes.NamedPipeClientStream(".", "TestPipe", IO.Pipes.PipeDirection.Out)
+            Using pipeClient As New System.IO.Pipes.NamedPipeClientStream(".", "PipeTest", IO.Pipes.PipeDirection.Out)
                 pipeClient.Connect(5000)
                 Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 formatter.Serialize(pipeClient, data)

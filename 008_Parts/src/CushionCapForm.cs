@@ -39,7 +39,7 @@ namespace Parts
         private void 生成料表_Click(object sender, EventArgs e)
         {
             DataTable data = new DataTable();
-            // The columns are: 0 name (first row only), 1 length or "hook@length@hook", 2 grade
+            // The columns are: 0 name (first row only), 1 length or "hook;length;hook", 2 grade
             // plus diameter, 3 shape code, 4 count, 5 label.
             for (int i = 0; i < 7; i++)
             {
@@ -102,7 +102,7 @@ namespace Parts
             row[0] = mc;
             if (wg1 > 0)
             {
-                row[1] = wg1 + "@" + met.ceiling(xcc - bhc * 2, 10) + "@" + wg1;
+                row[1] = wg1 + ";" + met.ceiling(xcc - bhc * 2, 10) + ";" + wg1;
                 row[3] = bj1 == "Ⅱ级" ? 12424 : 10202;
             }
             else
@@ -133,7 +133,7 @@ namespace Parts
             row = dt.NewRow();
             if (wg2 > 0)
             {
-                row[1] = wg2 + "@" + met.ceiling(ycc - bhc * 2, 10) + "@" + wg2;
+                row[1] = wg2 + ";" + met.ceiling(ycc - bhc * 2, 10) + ";" + wg2;
                 row[3] = bj2 == "Ⅱ级" ? 12424 : 10202;
             }
             else
@@ -183,7 +183,7 @@ namespace Parts
             {
                 row = dt.NewRow();
                 row[0] = mc;
-                row[1] = met.ceiling((double)(gcc - ztcc - bhc), 10) + "@" + met.ceiling(xcc - bhc * 2, 10);
+                row[1] = met.ceiling((double)(gcc - ztcc - bhc), 10) + ";" + met.ceiling(xcc - bhc * 2, 10);
                 row[2] = bj1 + pj1;
                 row[3] = 4201;
                 if (sl > 1) row[4] = n1 + "*" + sl; else row[4] = n1;
@@ -191,7 +191,7 @@ namespace Parts
                 dt.Rows.Add(row);
                 row = dt.NewRow();
                 // This leg is two pj1 diameters shorter than the first set's leg.
-                row[1] = met.ceiling((double)(gcc - ztcc - bhc - pj1 * 2), 10) + "@" + met.ceiling((double)(ycc - bhc * 2), 10);
+                row[1] = met.ceiling((double)(gcc - ztcc - bhc - pj1 * 2), 10) + ";" + met.ceiling((double)(ycc - bhc * 2), 10);
                 row[2] = bj2 + pj2;
                 row[3] = 4201;
                 if (sl > 1) row[4] = n2 + "*" + sl; else row[4] = n2;
@@ -199,7 +199,7 @@ namespace Parts
                 dt.Rows.Add(row);
                 row = dt.NewRow();
                 // For example, ycc = 1000, bhc = 50 and pj1 = 20 give 1000 - 140 = 860.
-                row[1] = met.ceiling((double)(ycc - (bhc + pj1) * 2), 10) + "@" + met.ceiling((double)(xcc - (bhc + pj2) * 2), 10);
+                row[1] = met.ceiling((double)(ycc - (bhc + pj1) * 2), 10) + ";" + met.ceiling((double)(xcc - (bhc + pj2) * 2), 10);
                 row[2] = bj3 + pj3;
                 row[3] = 4201;
                 if (sl > 1) row[4] = n3 + "*" + sl; else row[4] = n3;
@@ -210,21 +210,21 @@ namespace Parts
             {
                 row = dt.NewRow();
                 row[0] = mc;
-                row[1] = met.ceiling((double)(gcc - ztcc - bhc), 10) + "@" + met.ceiling((double)(xcc - (bhc + pj3) * 2), 10);
+                row[1] = met.ceiling((double)(gcc - ztcc - bhc), 10) + ";" + met.ceiling((double)(xcc - (bhc + pj3) * 2), 10);
                 row[2] = bj1 + pj1;
                 row[3] = 4201;
                 if (sl > 1) row[4] = n1 + "*" + sl; else row[4] = n1;
                 row[5] = "+2100+" + pj1jj;
                 dt.Rows.Add(row);
                 row = dt.NewRow();
-                row[1] = met.ceiling((double)(gcc - ztcc - bhc - pj1 * 2), 10) + "@" + met.ceiling((double)(ycc - (bhc + pj3) * 2), 10);
+                row[1] = met.ceiling((double)(gcc - ztcc - bhc - pj1 * 2), 10) + ";" + met.ceiling((double)(ycc - (bhc + pj3) * 2), 10);
                 row[2] = bj2 + pj2;
                 row[3] = 4201;
                 if (sl > 1) row[4] = n2 + "*" + sl; else row[4] = n2;
                 row[5] = "-2100-" + pj2jj;
                 dt.Rows.Add(row);
                 row = dt.NewRow();
-                row[1] = met.ceiling((double)(ycc - bhc * 2), 10) + "@" + met.ceiling((double)(xcc - bhc * 2), 10);
+                row[1] = met.ceiling((double)(ycc - bhc * 2), 10) + ";" + met.ceiling((double)(xcc - bhc * 2), 10);
                 row[2] = bj3 + pj3;
                 row[3] = 4201;
                 if (sl > 1) row[4] = n3 + "*" + sl; else row[4] = n3;
@@ -277,7 +277,7 @@ namespace Parts
             row[0] = mc;
             if (wg1 > 0)
             {
-                row[1] = wg1 + "@" + wclcc1 + "@" + wg1;
+                row[1] = wg1 + ";" + wclcc1 + ";" + wg1;
                 row[3] = 10202;
             }
             else
@@ -297,7 +297,7 @@ namespace Parts
                 row = dt.NewRow();
                 if (wg1 > 0)
                 {
-                    row[1] = wg1 + "@" + met.ceiling((double)(wclcc1 - pj1jj * xl2 * i), 10) + "@" + wg1;
+                    row[1] = wg1 + ";" + met.ceiling((double)(wclcc1 - pj1jj * xl2 * i), 10) + ";" + wg1;
                     row[3] = 10202;
                 }
                 else
@@ -320,7 +320,7 @@ namespace Parts
             {
                 wg1 = (int)Conversion.Val(sz_wg.Text);
                 if (wg1 < 80) wg1 = met.ceiling(pj2 * wg1, 5);
-                row[1] = wg1 + "@" + wclcc2 + "@" + wg1;
+                row[1] = wg1 + ";" + wclcc2 + ";" + wg1;
                 row[3] = 10202;
             }
             else
@@ -339,7 +339,7 @@ namespace Parts
                 row = dt.NewRow();
                 if (wg1 > 0)
                 {
-                    row[1] = wg1 + "@" + met.ceiling(wclcc2 - pj2jj * xl2 * i, 10) + "@" + wg1;
+                    row[1] = wg1 + ";" + met.ceiling(wclcc2 - pj2jj * xl2 * i, 10) + ";" + wg1;
                     row[3] = 10202;
                 }
                 else

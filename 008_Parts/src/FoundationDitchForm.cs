@@ -925,19 +925,19 @@ namespace Parts
             {
                 // gjbh 1 uses xkcc[1] with slants 1 and 2, and gjbh 3 uses xkcc[2] with slants 3
                 // and 4. The last segment is the third one divided by the slant ratio.
-                newRow[1] = met.ceiling(xbcc[gjbh] - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc, 10) + "@" + met.ceiling(xbcc[gjbh + 1] - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling((xbcc[gjbh + 1] - jk_bhc + mg[gjbh]) / xgb[gjbh + 1], 10);
+                newRow[1] = met.ceiling(xbcc[gjbh] - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc, 10) + ";" + met.ceiling(xbcc[gjbh + 1] - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling((xbcc[gjbh + 1] - jk_bhc + mg[gjbh]) / xgb[gjbh + 1], 10);
                 newRow[3] = 3023; ;
             }
             else  //斜板垂直弯 
             {
                 // The turned leg is never under 100, after met.ceiling with step 50.
                 int qk_cc = Math.Max(met.ceiling((mg[gjbh] - (jk_bh - 100) * xgb[gjbh]), 50), 100);
-                newRow[1] = qk_cc + "@" + met.ceiling(xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc, 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc, 10) + "@" + met.ceiling(xbcc[gjbh + 1] - jk_bhc + mg[gjbh] - qk_cc, 10) + "@" + qk_cc + "@" + met.ceiling(jk_bh + jk_jks - jk_bhc - 100, 10);
+                newRow[1] = qk_cc + ";" + met.ceiling(xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc, 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc, 10) + ";" + met.ceiling(xbcc[gjbh + 1] - jk_bhc + mg[gjbh] - qk_cc, 10) + ";" + qk_cc + ";" + met.ceiling(jk_bh + jk_jks - jk_bhc - 100, 10);
                 newRow[3] = 5012; ;
             }
             newRow[2] = jb[gjbh] + zj[gjbh];
-            // Column 4 holds the count, or "count×sheets" as text when gjsl is above 1.
-            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "×" + gjsl) : gs[gjbh]; //钢筋根数 张数
+            // Column 4 holds the count, or "count*sheets" as text when gjsl is above 1.
+            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "*" + gjsl) : gs[gjbh]; //钢筋根数 张数
             newRow[5] = gjbh1 + "@" + jj[gjbh];
             dt.Rows.Add(newRow);
         }
@@ -957,10 +957,10 @@ namespace Parts
                 for (int i = 1; i < gs[gjbh] + 1; i++)
                 {
                     var newRow = dt.NewRow();
-                    newRow[1] = met.ceiling((int)xbcc[gjbh - 1] - jj[gjbh] * i - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[gjbh / 2] * i, 10) + "@" + met.ceiling((int)xbcc[gjbh] - jj[gjbh] * i - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(((int)xbcc[gjbh] - jj[gjbh] * i - jk_bhc + mg[gjbh]) / xgb[gjbh], 10);
+                    newRow[1] = met.ceiling((int)xbcc[gjbh - 1] - jj[gjbh] * i - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[gjbh / 2] * i, 10) + ";" + met.ceiling((int)xbcc[gjbh] - jj[gjbh] * i - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(((int)xbcc[gjbh] - jj[gjbh] * i - jk_bhc + mg[gjbh]) / xgb[gjbh], 10);
                     newRow[3] = 3023; ;
                     newRow[2] = jb[gjbh] + zj[gjbh];
-                    newRow[4] = gjsl > 1 ? (object)(gsl + "×" + gjsl) : gsl; //钢筋根数 张数
+                    newRow[4] = gjsl > 1 ? (object)(gsl + "*" + gjsl) : gsl; //钢筋根数 张数
                     newRow[5] = gjbh1 + "" + i + "@" + jj[gjbh];
                     dt.Rows.Add(newRow);
                 }
@@ -971,10 +971,10 @@ namespace Parts
                 for (int i = 1; i < gs[gjbh] + 1; i++)
                 {
                     var newRow = dt.NewRow();
-                    newRow[1] = qk_cc + "@" + met.ceiling((int)xbcc[gjbh - 1] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + "@" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[gjbh / 2] * i, 10) + "@" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + "@" + qk_cc + "@" + met.ceiling(jk_bh + jk_jks - jk_bhc - 100 - jj[gjbh] / xgb[gjbh - 1] * i, 10);
+                    newRow[1] = qk_cc + ";" + met.ceiling((int)xbcc[gjbh - 1] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + ";" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[gjbh / 2] * i, 10) + ";" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + ";" + qk_cc + ";" + met.ceiling(jk_bh + jk_jks - jk_bhc - 100 - jj[gjbh] / xgb[gjbh - 1] * i, 10);
                     newRow[3] = 5012; ;
                     newRow[2] = jb[gjbh] + zj[gjbh];
-                    newRow[4] = gjsl > 1 ? (object)(gsl + "×" + gjsl) : gsl; //钢筋根数 张数
+                    newRow[4] = gjsl > 1 ? (object)(gsl + "*" + gjsl) : gsl; //钢筋根数 张数
                     newRow[5] = gjbh1 + "" + i + "@" + jj[gjbh];
                     dt.Rows.Add(newRow);
                 }
@@ -989,17 +989,17 @@ namespace Parts
             DataRow newRow = dt.NewRow();
             if (mg[gjbh] < (jk_bh - jk_bhc) * xgb[gjbh])  //100mm  打30度直弯 
             {
-                newRow[1] = met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc, 10) + "@" + met.ceiling((int)xbcc[gjbh + 1] - jk_bhc, 10) + "@" + (jk_bh - 100) + "@" + zj[gjbh] * 10;
+                newRow[1] = met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc, 10) + ";" + met.ceiling((int)xbcc[gjbh + 1] - jk_bhc, 10) + ";" + (jk_bh - 100) + ";" + zj[gjbh] * 10;
                 newRow[3] = 5013; ;
             }
             else  //斜板垂直弯 
             {
                 int qk_cc = Math.Max(met.ceiling((mg[gjbh] - (jk_bh - 100) * xgb[gjbh]), 50), 100);
-                newRow[1] = qk_cc + "@" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc, 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc, 10) + "@" + met.ceiling((int)xbcc[gjbh + 1] - jk_bhc, 10) + "@" + (jk_bh - 100) + "@" + zj[gjbh] * 10;
+                newRow[1] = qk_cc + ";" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc, 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc, 10) + ";" + met.ceiling((int)xbcc[gjbh + 1] - jk_bhc, 10) + ";" + (jk_bh - 100) + ";" + zj[gjbh] * 10;
                 newRow[3] = 6003;
             }
             newRow[2] = jb[gjbh] + zj[gjbh];
-            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "×" + gjsl) : gs[gjbh]; //钢筋根数 张数
+            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "*" + gjsl) : gs[gjbh]; //钢筋根数 张数
             newRow[5] = gjbh1 + "@" + jj[gjbh];
             dt.Rows.Add(newRow);
         }
@@ -1013,10 +1013,10 @@ namespace Parts
                 for (int i = 1; i < gs[gjbh] + 1; i++)
                 {
                     var newRow = dt.NewRow();
-                    newRow[1] = met.ceiling((int)xbcc[gjbh - 1] - jj[gjbh] * i - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + "@" + met.ceiling((int)xbcc[gjbh] - jj[gjbh] * i - jk_bhc, 10) + "@" + (jk_bh - 100) + "@" + zj[gjbh] * 10;
+                    newRow[1] = met.ceiling((int)xbcc[gjbh - 1] - jj[gjbh] * i - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + ";" + met.ceiling((int)xbcc[gjbh] - jj[gjbh] * i - jk_bhc, 10) + ";" + (jk_bh - 100) + ";" + zj[gjbh] * 10;
                     newRow[3] = 5013; ;
                     newRow[2] = jb[gjbh] + zj[gjbh];
-                    newRow[4] = gjsl > 1 ? (object)(2 + "×" + gjsl) : 2; //钢筋根数 张数
+                    newRow[4] = gjsl > 1 ? (object)(2 + "*" + gjsl) : 2; //钢筋根数 张数
                     newRow[5] = gjbh1 + "" + i + "@" + jj[gjbh];
                     dt.Rows.Add(newRow);
                 }
@@ -1027,10 +1027,10 @@ namespace Parts
                 for (int i = 1; i < gs[gjbh] + 1; i++)
                 {
                     var newRow = dt.NewRow();
-                    newRow[1] = qk_cc + "@" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + "@" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + "@" + met.ceiling((int)xbcc[gjbh] - jk_bhc - jj[gjbh] * i, 10) + "@" + (jk_bh - 100) + "@" + zj[gjbh] * 10;
+                    newRow[1] = qk_cc + ";" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + ";" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + ";" + met.ceiling((int)xbcc[gjbh] - jk_bhc - jj[gjbh] * i, 10) + ";" + (jk_bh - 100) + ";" + zj[gjbh] * 10;
                     newRow[3] = 6003; ;
                     newRow[2] = jb[gjbh] + zj[gjbh];
-                    newRow[4] = gjsl > 1 ? (object)(2 + "×" + gjsl) : 2; //钢筋根数 张数
+                    newRow[4] = gjsl > 1 ? (object)(2 + "*" + gjsl) : 2; //钢筋根数 张数
                     newRow[5] = gjbh1 + "" + i + "@" + jj[gjbh];
                     dt.Rows.Add(newRow);
                 }
@@ -1044,17 +1044,17 @@ namespace Parts
             DataRow newRow = dt.NewRow();
             if (mg[gjbh] < (jk_bh - jk_bhc) * xgb[gjbh])  //100mm  打30度直弯 
             {
-                newRow[1] = met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc - jk_bhc, 10) + "@" + (jk_jks - jk_bhc + jk_bh - 100) + "@" + met.ceiling(mg[gjbh] - jk_bh + 100, 50);
+                newRow[1] = met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc - jk_bhc, 10) + ";" + (jk_jks - jk_bhc + jk_bh - 100) + ";" + met.ceiling(mg[gjbh] - jk_bh + 100, 50);
                 newRow[3] = 4010; ;
             }
             else  //斜板垂直弯 
             {
                 int qk_cc = Math.Max(met.ceiling((mg[gjbh] - (jk_bh - 100) * xgb[gjbh]), 50), 100);
-                newRow[1] = qk_cc + "@" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc, 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc - jk_bhc, 10) + "@" + (jk_jks - jk_bhc + jk_bh - 100) + "@" + met.ceiling(mg[gjbh] - jk_bh + 100, 50);
+                newRow[1] = qk_cc + ";" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc, 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - xz_bhc - jk_bhc, 10) + ";" + (jk_jks - jk_bhc + jk_bh - 100) + ";" + met.ceiling(mg[gjbh] - jk_bh + 100, 50);
                 newRow[3] = 5014;
             }
             newRow[2] = jb[gjbh] + zj[gjbh];
-            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "×" + gjsl) : gs[gjbh]; //钢筋根数 张数
+            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "*" + gjsl) : gs[gjbh]; //钢筋根数 张数
             newRow[5] = gjbh1 + "@" + jj[gjbh];
             dt.Rows.Add(newRow);
         }
@@ -1069,10 +1069,10 @@ namespace Parts
                 for (int i = 1; i < gs[gjbh] + 1; i++)
                 {
                     var newRow = dt.NewRow();
-                    newRow[1] = met.ceiling((int)xbcc[gjbh - 1] - jj[gjbh] * i - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - jk_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + "@" + met.ceiling(jk_jks - jk_bhc + jk_bh - jj[gjbh] / xgb[gjbh] * i - 100, 10) + "@" + met.ceiling(mg[gjbh] - jk_bh + 100, 50);
+                    newRow[1] = met.ceiling((int)xbcc[gjbh - 1] - jj[gjbh] * i - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - jk_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + ";" + met.ceiling(jk_jks - jk_bhc + jk_bh - jj[gjbh] / xgb[gjbh] * i - 100, 10) + ";" + met.ceiling(mg[gjbh] - jk_bh + 100, 50);
                     newRow[3] = 4010; ;
                     newRow[2] = jb[gjbh] + zj[gjbh];
-                    newRow[4] = gjsl > 1 ? (object)(gsl + "×" + gjsl) : gsl; //钢筋根数 张数
+                    newRow[4] = gjsl > 1 ? (object)(gsl + "*" + gjsl) : gsl; //钢筋根数 张数
                     newRow[5] = gjbh1 + "" + i + "@" + jj[gjbh];
                     dt.Rows.Add(newRow);
                 }
@@ -1083,10 +1083,10 @@ namespace Parts
                 for (int i = 1; i < gs[gjbh] + 1; i++)
                 {
                     var newRow = dt.NewRow();
-                    newRow[1] = qk_cc + "@" + met.ceiling((int)xbcc[gjbh - 1] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + "@" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - jk_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + "@" + met.ceiling(jk_jks - jk_bhc + jk_bh - jj[gjbh] / xgb[gjbh] * i - 100, 10) + "@" + met.ceiling(mg[gjbh] - jk_bh + 100, 50);
+                    newRow[1] = qk_cc + ";" + met.ceiling((int)xbcc[gjbh - 1] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + ";" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - jk_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + ";" + met.ceiling(jk_jks - jk_bhc + jk_bh - jj[gjbh] / xgb[gjbh] * i - 100, 10) + ";" + met.ceiling(mg[gjbh] - jk_bh + 100, 50);
                     newRow[3] = 5014; ;
                     newRow[2] = jb[gjbh] + zj[gjbh];
-                    newRow[4] = gjsl > 1 ? (object)(gsl + "×" + gjsl) : gsl; //钢筋根数 张数
+                    newRow[4] = gjsl > 1 ? (object)(gsl + "*" + gjsl) : gsl; //钢筋根数 张数
                     newRow[5] = gjbh1 + "" + i + "@" + jj[gjbh];
                     dt.Rows.Add(newRow);
                 }
@@ -1102,17 +1102,17 @@ namespace Parts
             // This compares mg directly with wall thickness less 100, with no slant ratio applied.
             if (mg[gjbh] < jk_bh - 100)  //100mm  打30度直弯 
             {
-                newRow[1] = met.ceiling(jk_jks - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - jk_bhc * 2, 10) + "@" + met.ceiling(jk_jks - jk_bhc + mg[gjbh], 10);
+                newRow[1] = met.ceiling(jk_jks - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - jk_bhc * 2, 10) + ";" + met.ceiling(jk_jks - jk_bhc + mg[gjbh], 10);
                 newRow[3] = 3024; ;
             }
             else  //直角垂直弯 
             {
                 int qk_cc = Math.Max(met.ceiling((double)(mg[gjbh] - (jk_bh - 100)), 50), 100);
-                newRow[1] = qk_cc + "@" + met.ceiling(jk_jks - jk_bhc + mg[gjbh] - qk_cc, 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - jk_bhc * 2, 10) + "@" + met.ceiling(jk_jks - jk_bhc + mg[gjbh] - qk_cc, 10) + "@" + qk_cc;
+                newRow[1] = qk_cc + ";" + met.ceiling(jk_jks - jk_bhc + mg[gjbh] - qk_cc, 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - jk_bhc * 2, 10) + ";" + met.ceiling(jk_jks - jk_bhc + mg[gjbh] - qk_cc, 10) + ";" + qk_cc;
                 newRow[3] = 5015;
             }
             newRow[2] = jb[gjbh] + zj[gjbh];
-            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "×" + gjsl) : gs[gjbh]; //钢筋根数 张数
+            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "*" + gjsl) : gs[gjbh]; //钢筋根数 张数
             newRow[5] = gjbh1 + "@" + jj[gjbh];
             dt.Rows.Add(newRow);
         }
@@ -1124,17 +1124,17 @@ namespace Parts
             DataRow newRow = dt.NewRow();
             if (mg[gjbh] < jk_bh - 100)  //100mm  打30度直弯 
             {
-                newRow[1] = met.ceiling(jk_jks - jk_bhc + mg[gjbh], 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - jk_bhc * 2, 10) + "@" + met.ceiling(jk_jks - jk_bhc + mg[gjbh], 10);
+                newRow[1] = met.ceiling(jk_jks - jk_bhc + mg[gjbh], 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - jk_bhc * 2, 10) + ";" + met.ceiling(jk_jks - jk_bhc + mg[gjbh], 10);
                 newRow[3] = 3024; ;
             }
             else  //斜板垂直弯 
             {
                 int qk_cc = Math.Max(met.ceiling((double)(mg[gjbh] - (jk_bh - 100)), 50), 100);
-                newRow[1] = qk_cc + "@" + met.ceiling(jk_jks - jk_bhc + mg[gjbh] - qk_cc, 10) + "@" + met.ceiling(xkcc[(gjbh + 1) / 2] - jk_bhc * 2, 10) + "@" + met.ceiling(jk_jks - jk_bhc + mg[gjbh] - qk_cc, 10) + "@" + qk_cc;
+                newRow[1] = qk_cc + ";" + met.ceiling(jk_jks - jk_bhc + mg[gjbh] - qk_cc, 10) + ";" + met.ceiling(xkcc[(gjbh + 1) / 2] - jk_bhc * 2, 10) + ";" + met.ceiling(jk_jks - jk_bhc + mg[gjbh] - qk_cc, 10) + ";" + qk_cc;
                 newRow[3] = 5016;
             }
             newRow[2] = jb[gjbh] + zj[gjbh];
-            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "×" + gjsl) : gs[gjbh]; //钢筋根数 张数
+            newRow[4] = gjsl > 1 ? (object)(gs[gjbh] + "*" + gjsl) : gs[gjbh]; //钢筋根数 张数
             newRow[5] = gjbh1 + "@" + jj[gjbh];
             dt.Rows.Add(newRow);
         }
@@ -1142,12 +1142,12 @@ namespace Parts
         void 直角_壁水平筋(DataTable dt)
         {
             DataRow newRow = dt.NewRow();
-            newRow[1] = met.ceiling(xkcc[2] - jk_bhc * 2 - kj2d, 10) + "@" + met.ceiling(xkcc[1] - jk_bhc * 2 - kj2d, 10);
+            newRow[1] = met.ceiling(xkcc[2] - jk_bhc * 2 - kj2d, 10) + ";" + met.ceiling(xkcc[1] - jk_bhc * 2 - kj2d, 10);
             newRow[3] = 4201;
             newRow[2] = jb[2] + zj[2];
             // Both operands are int, so the row count truncates before met.ceiling.
             int gsl = met.ceiling((jk_jks - jk_bhc) / jj[2], 1);
-            newRow[4] = gjsl > 1 ? (object)(gsl + "×" + gjsl) : gsl; //钢筋根数 张数
+            newRow[4] = gjsl > 1 ? (object)(gsl + "*" + gjsl) : gsl; //钢筋根数 张数
             newRow[5] = "壁@" + jj[2];
             dt.Rows.Add(newRow);
         }
@@ -1163,10 +1163,10 @@ namespace Parts
             {
                 newRow = dt.NewRow();
                 xxll = met.ceiling(xkcc[gjbh / 2] - xz_bhc + (skcc[gjbh / 2] - xkcc[gjbh / 2]) / jk_jks * jj[gjbh] * i, 10);
-                newRow[1] = zj[gjbh] * 15 + "@" + xxll + "@" + zj[gjbh] * 15;
+                newRow[1] = zj[gjbh] * 15 + ";" + xxll + ";" + zj[gjbh] * 15;
                 newRow[3] = 10101; ;
                 newRow[2] = jb[gjbh] + zj[gjbh];
-                newRow[4] = gjsl > 1 ? (object)(1 + "×" + gjsl) : 1; //钢筋根数 张数
+                newRow[4] = gjsl > 1 ? (object)(1 + "*" + gjsl) : 1; //钢筋根数 张数
                 newRow[5] = gjbh1 + "@" + jj[gjbh];
                 dt.Rows.Add(newRow);
             }
@@ -1208,10 +1208,10 @@ namespace Parts
             DataRow newRow = dt.NewRow();
             // Zero-length legs are left out of the segment string. met.bjxh gets both leg lengths
             // to pick the shape code.
-            newRow[1] = (CADparameter[1] > 0 ? CADparameter[1] + "@" : "") + CADparameter[3] + (CADparameter[5] > 0 ? "@" + CADparameter[5] : "");
+            newRow[1] = (CADparameter[1] > 0 ? CADparameter[1] + ";" : "") + CADparameter[3] + (CADparameter[5] > 0 ? ";" + CADparameter[5] : "");
             newRow[2] = jb[gjbh] + zj[gjbh];
             newRow[3] = met.bjxh("出图", jb[gjbh], CADparameter[1], CADparameter[5]);
-            newRow[4] = gjsl > 1 ? (object)(CADparameter[6] + "×" + gjsl) : CADparameter[6]; //钢筋根数 张数
+            newRow[4] = gjsl > 1 ? (object)(CADparameter[6] + "*" + gjsl) : CADparameter[6]; //钢筋根数 张数
             newRow[5] = gjbh1 + "@" + jj[gjbh];
             dt.Rows.Add(newRow);
         }
@@ -1224,7 +1224,7 @@ namespace Parts
             GetValue();
             DataTable dt = new DataTable();
             // There are seven text columns, and rows fill 0 to 5: name, segment lengths joined by
-            // "@", grade with zj, shape code, count, and label with spacing.
+            // ";", grade with zj, shape code, count, and label with spacing.
             for (int i = 0; i < 7; i++)
             {
                 dt.Columns.Add("Column" + i);

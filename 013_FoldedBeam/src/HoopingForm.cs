@@ -468,7 +468,7 @@ namespace FoldedBeam
             PP01[0] = PP01[0] + FW + 50;
             string wzs = (FZji + met.TextToInt(textBox_fjguj.Text)) + " " + Fgjcc + "A" + gjxx;
             cad.DimensionText("", wzs, PP01, g_setup.bzzg, 0);
-            if (data != null) data.Rows.Add("", Fgjcc, sa + dlsc, 4202, FZji + met.TextToInt(textBox_fjguj.Text), pj);
+            if (data != null) data.Rows.Add("", Fgjcc.Replace('*', ';'), sa + dlsc, 4202, FZji + met.TextToInt(textBox_fjguj.Text), pj);
 
             // && binds tighter than ||. Either "自动" with a usable height of at least 450, or an
             // explicit count above zero, draws the tie note.

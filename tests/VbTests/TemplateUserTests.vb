@@ -104,7 +104,7 @@ Public Class TemplateUserTests
     Public Sub The_material_list_of_the_placed_templates_reaches_the_main_window_pipe()
         Dim received As ArrayList = Nothing
         Dim server As New Threading.Thread(Sub()
-                                               Using pipe As New NamedPipeServerStream("TestPipe", PipeDirection.In)
+                                               Using pipe As New NamedPipeServerStream("PipeTest", PipeDirection.In)
                                                    pipe.WaitForConnection()
                                                    received = New BinaryFormatter().Deserialize(pipe)
                                                End Using
