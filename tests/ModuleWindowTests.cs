@@ -1,6 +1,9 @@
+using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
+using Publics;
 using Xunit;
 
 /// <summary>Each module window opened from the main window's menu or tool bar, its rows arriving in the detail grid.</summary>
@@ -63,6 +66,39 @@ public class ModuleWindowTests : MainWindowTests
     }
 
     [Fact]
+    public void Column_and_tie_beam_picked_with_CAD_bar_symbols_send_their_stirrups()
+    {
+        // The shipped 0.dat holds CAD's symbols of the four bar grades, %%130 to %%133, which the picks read as grade letters.
+        CadDrawing.Open("AcDbText|at=0,0|height=250|text=KZ101\nAcDbText|at=0,-400|height=250|text=600-650\nAcDbText|at=0,-800|height=250|text=4%%13225\n"
+            + "AcDbText|at=0,-1200|height=250|text=%%13210@100/200\nAcDbText|at=0,-1600|height=250|text=3%%13220\nAcDbText|at=0,-2000|height=250|text=2%%13220",
+            "select 2", "point 0,0", "point 300,0", "select 1,2,3,4,5,6");
+        Form f = Open<Pillar.PillarForm>("数据表ToolStripMenuItem1");
+        Modal.Reply(box => { Modal.FileDialog(Path.Combine(Path.GetTempPath(), System.Guid.NewGuid() + ".PILLM")); box.Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick(); });
+        C<Button>(f, "tButton_new").PerformClick(); // a new column table, named
+        Modal.Reply(box => { foreach (string b in new[] { "大样比例", "拾取数据", "加入柱表" }) C<Button>(box, b).PerformClick(); box.Close(); });
+        C<Button>(f, "tBoxButton_拾取数据").PerformClick();
+        DataGridView g = C<DataGridView>(f, "dataGridView1");
+        foreach (string c in "构件分类=框架柱 名称=1层 标高差=3000 收头=500 保护层=35,35,35,35 jtlx=4C25+10C20 中间层上伸缩距=600 底部节点设置=500 顶部节点设置=1200".Split(' ')) g[c.Split('=')[0], 0].Value = c.Split('=')[1];
+        Assert.Equal("C10@100/200", g["箍筋", 0].Value);
+        g[g.ColumnCount - 1, 0].Value = true;
+        C<Button>(f, "tBoxButton_生成料表").PerformClick();
+        f.Dispose();
+        Assert.Contains("|610;560|C10|24", Rows());
+        CadDrawing.Open("AcDbText|at=0,0|height=100|text=LL1\nAcDbText|at=0,-200|height=100|text=200-500\nAcDbText|at=0,-400|height=100|text=%%13010@100/200(2)\n"
+            + "AcDbText|at=0,-600|height=100|text=2%%13220\nAcDbText|at=0,-800|height=100|text=2%%13220\nAcDbText|at=0,-1000|height=100|text=2跨",
+            "select all", "point 0,0", "point 300,0", "point 1800,0", "point 2100,0", "cancel");
+        f = Open<Wall.TieBeamForm>("连梁ToolStripMenuItem");
+        g = C<DataGridView>(f, "dataGridView1");
+        g.Rows.Clear();
+        Modal.Reply(box => { C<Button>(box, "拾取数据").PerformClick(); C<Button>(box, "加入连梁表").PerformClick(); box.Close(); });
+        f.Controls.OfType<ToolStrip>().Single().Items["tButton_拾取数据"].PerformClick();
+        Assert.Equal("E10@100/200(2)", g[7, 0].Value); // the first grade's symbol reads as E (Acad.thgjfh)
+        f.Controls.OfType<ToolStrip>().Single().Items["tButton_生成料表"].PerformClick();
+        f.Dispose();
+        Assert.Contains("|150;450|E10|30", Rows());
+    }
+
+    [Fact]
     public void Wall_table_sends_a_ticked_wall()
     {
         Form f = Open<Wall.WallForm>("墙ToolStripMenuItem");
@@ -75,6 +111,33 @@ public class ModuleWindowTests : MainWindowTests
         f.Controls.OfType<ToolStrip>().Single().Items["tButton_生成料表"].PerformClick();
         f.Dispose();
         Assert.Equal(new[] { "1|150;3375|C10|15", "骨架|2900;|C12|30", "|160|C6|41" }, Rows());
+    }
+
+    [Fact]
+    public void Slab_settings_and_staged_long_bars_open_and_close_on_a_fresh_settings_folder_without_a_box()
+    {
+        // A first use: the settings folder as shipped beside the program, copied.
+        string shipped = EssInfo.dqszPath, fresh = Path.Combine(Path.GetTempPath(), "rebar-tests", System.Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+        Directory.CreateDirectory(fresh);
+        foreach (string file in Directory.GetFiles(shipped)) File.Copy(file, fresh + Path.GetFileName(file));
+        // Every modal window is closed as it opens: the settings dialog, and any message box.
+        List<Form> closed = new List<Form>();
+        Timer modal = new Timer { Interval = 200 };
+        modal.Tick += (s, e) => { foreach (Form b in Application.OpenForms.Cast<Form>().Where(b => b.Modal && !closed.Contains(b)).ToArray()) { closed.Add(b); b.BeginInvoke((System.Action)b.Close); } };
+        try
+        {
+            EssInfo.dqszPath = fresh;
+            modal.Start();
+            Form f = Open<Floor.FloorForm>("楼层板ToolStripMenuItem");
+            C<Button>(f, "tButton_setup").PerformClick();
+            f.Dispose();
+            // 分段通长筋 as the main window opens it behind its dongle check.
+            f = new Floor.HuaFenDuanXian(dgv) { g_setup = F<GlobalSetup>("g_setup") };
+            f.Show();
+            f.Close();
+        }
+        finally { modal.Dispose(); EssInfo.dqszPath = shipped; }
+        Assert.Equal(new[] { "FloorSetupForm" }, closed.Select(b => b.GetType().Name));
     }
 
     [Fact]

@@ -143,7 +143,7 @@ Public Class 设置
             ' "Nmg" is replaced before "/N" so that a "/Nmg" in the formula keeps its anchorage
             ' token instead of losing the N to the diameter.
             sr = sr.Replace("Nmg", abeL)
-            sr = sr.Replace("/N", Gjing.ZJ)
+            sr = sr.Replace("/N", Gjing.ZJ).Replace("De", "*" & Gjing.ZJ)
             sr = Eval(sr)
             abeL = Val(sr)
             ' When the formula yields 0 the length is 1.4 times Lae, so 600 becomes 840.
@@ -153,7 +153,7 @@ Public Class 设置
     End Property
     Function GetLong(ByVal txt$, ByVal Gjing As BiaoZhuSB.Gjing) As Integer
         Dim s$ = txt.Replace("Nmg", Lae(Gjing))
-        s = s.Replace("/N", Gjing.ZJ)
+        s = s.Replace("/N", Gjing.ZJ).Replace("De", "*" & Gjing.ZJ)
         s = Eval(s)
         Return Val(s)
     End Function
@@ -266,7 +266,7 @@ Public Class 设置
     Function Gouc(ByVal txt$, ByVal Gjing As BiaoZhuSB.Gjing, ByVal H%) As Integer
         Dim s$ = txt.Replace("Nmg", Lae(Gjing))
         s = s.Replace("H", H)
-        s = s.Replace("/N", Gjing.ZJ)
+        s = s.Replace("/N", Gjing.ZJ).Replace("De", "*" & Gjing.ZJ)
         s = Eval(s)
         Return Val(s)
     End Function

@@ -2,10 +2,10 @@ Imports Jaltenix
 
 ''' <summary>015's beam (梁): the analysis of a beam's spans and supports, and the beam window as 010 drives it.</summary>
 Public Class BeamTests
-    ''' <summary>A new folder for the beam settings (设置路径); lap joints for 25 mm bars, 9 m stock, lap 40d.</summary>
+    ''' <summary>A new folder for the beam settings (设置路径); lap joints for 25 mm bars, 9 m stock, the default lap 40De (40d).</summary>
     Private Sub NewSettings()
         梁分析.设置路径 = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
-        梁分析.设置 = New 设置 With {.GYcai = "25,9000", .Zdj = "40*/N"}
+        梁分析.设置 = New 设置 With {.GYcai = "25,9000"}
         梁分析.设置.Set接头({"25"})
     End Sub
 
@@ -44,6 +44,14 @@ Public Class BeamTests
         Assert.Equal({40, 40, 15}, 梁分析.箍筋分析().Select(Function(r) CInt(r(4))))
     End Sub
 
+    <Fact>
+    Public Sub The_default_waist_bar_lap_anchorage_and_hook_are_45_diameters()
+        梁分析.集注 = New 集中标注("KL1(2) 300x600" & vbCrLf & "2C25;4C25")
+        Dim s As New 设置, g As New BiaoZhuSB.Gjing("G2C25", True)
+        'Gdj、Gmg、NGxgou 都是 45De
+        Assert.Equal({1125, 1125, 1125}, {s.Lle(g), s.GetLae(g), s.GetWanGou(g, 600, New 柱(500))})
+    End Sub
+
     ''' <summary>The beam of the test above in CAD: beam lines, column boxes, the collective and the in-place labels.</summary>
     Private Sub OpenDrawing()
         Dim e As New List(Of String) From {"AcDbLine|from=0,0|to=13500,0", "AcDbLine|from=0,-300|to=13500,-300"}
@@ -65,7 +73,7 @@ Public Class BeamTests
         Dim f As New Lang_Form()
         AddHandler f.onSetDataTable, Sub(d) rows.Add(d)
         f.Show()
-        梁分析.设置 = New 设置 With {.GYcai = "25,9000", .Zdj = "40*/N"}
+        梁分析.设置 = New 设置 With {.GYcai = "25,9000"}
         梁分析.设置.Set接头({"25"})
         Return f
     End Function
@@ -218,6 +226,8 @@ Public Class BeamTests
                             Assert.Contains(Enumerable.Range(0, 40 * 20).Select(Function(i) bmp.GetPixel(i Mod 40, i \ 40).R), Function(r) r < 128)
                         End Using
                         C(Of MaskedTextBox)(d, "MaskedTextBox9").Text = "60"
+                        '搭接长度写成式子：/N 是直径
+                        C(Of TextBox)(d, "TextBox2").Text = "40*/N"
                         C(Of Button)(d, "OK_Button").PerformClick()
                     End Sub)
         梁分析.设置 = Nothing
@@ -228,6 +238,8 @@ Public Class BeamTests
         '确定后这道梁按新设置重算：箍筋框宽 300 - 60
         Ui.ClickItem(f, "料表ToolStripButton")
         Assert.Equal("|22|240;550|C8|40|第1跨箍筋|", String.Join("|", CType(rows(0)(4), String())))
+        Assert.Equal("40*/N", 梁分析.设置.Zdj)
+        Assert.Equal("KL1(2)|20000|600+14300+600|C25|2|上部1排 接头1|", String.Join("|", CType(rows(0)(0), String())))
         f.Close()
     End Sub
 End Class
