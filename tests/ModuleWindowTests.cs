@@ -73,7 +73,8 @@ public class ModuleWindowTests : MainWindowTests
             + "AcDbText|at=0,-1200|height=250|text=%%13210@100/200\nAcDbText|at=0,-1600|height=250|text=3%%13220\nAcDbText|at=0,-2000|height=250|text=2%%13220",
             "select 2", "point 0,0", "point 300,0", "select 1,2,3,4,5,6");
         Form f = Open<Pillar.PillarForm>("数据表ToolStripMenuItem1");
-        Modal.Reply(box => { Modal.FileDialog(Path.Combine(Path.GetTempPath(), System.Guid.NewGuid() + ".PILLM")); box.Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick(); });
+        string columns = Path.Combine(Path.GetTempPath(), System.Guid.NewGuid() + ".PILLM");
+        Modal.Reply(box => { Modal.FileDialog(columns); box.Controls.OfType<Button>().First(b => b.Text == "OK").PerformClick(); });
         C<Button>(f, "tButton_new").PerformClick(); // a new column table, named
         Modal.Reply(box => { foreach (string b in new[] { "大样比例", "拾取数据", "加入柱表" }) C<Button>(box, b).PerformClick(); box.Close(); });
         C<Button>(f, "tBoxButton_拾取数据").PerformClick();
@@ -83,6 +84,7 @@ public class ModuleWindowTests : MainWindowTests
         g[g.ColumnCount - 1, 0].Value = true;
         C<Button>(f, "tBoxButton_生成料表").PerformClick();
         f.Dispose();
+        File.Delete(columns); // the next column window starts empty
         Assert.Contains("|610;560|C10|24", Rows());
         CadDrawing.Open("AcDbText|at=0,0|height=100|text=LL1\nAcDbText|at=0,-200|height=100|text=200-500\nAcDbText|at=0,-400|height=100|text=%%13010@100/200(2)\n"
             + "AcDbText|at=0,-600|height=100|text=2%%13220\nAcDbText|at=0,-800|height=100|text=2%%13220\nAcDbText|at=0,-1000|height=100|text=2跨",
