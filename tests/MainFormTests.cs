@@ -125,6 +125,27 @@ public class MainFormTests : MainWindowTests
     }
 
     [Fact]
+    public void A_right_click_on_a_row_header_opens_the_row_menu_whose_items_edit_that_row()
+    {
+        NewComponent();
+        Bar(0, "10000", "325", "2");
+        Bar(1, "10000", "320", "3");
+        ContextMenuStrip menu = F<ContextMenuStrip>("contextMenuStrip1");
+        System.Action<int, string> rowMenu = (row, item) =>
+        {
+            // on a row header Mono's grid raises MouseDown but no CellMouseDown
+            Modal.Raise(dgv, "OnMouseDown", new MouseEventArgs(MouseButtons.Right, 1, 5, dgv.GetRowDisplayRectangle(row, false).Y + 5, 0));
+            Assert.Equal("复制 剪切 插入行 隐藏行 修改行高 删行", string.Join(" ", menu.Items.Cast<ToolStripItem>().Select(i => i.Text)));
+            Modal.Raise(menu, "OnItemClicked", new ToolStripItemClickedEventArgs(menu.Items.Cast<ToolStripItem>().First(i => i.Text == item)));
+        };
+        Modal.Press("确定", "90");
+        rowMenu(1, "修改行高");
+        Assert.Equal("90|90;毫米", dgv.Rows[1].Height + "|" + dgv["Number8", 1].Value);
+        rowMenu(0, "删行");
+        Assert.Equal("C20", dgv["Number10", 0].Value);
+    }
+
+    [Fact]
     public void The_cover_and_the_statistics_weigh_each_spec_of_the_component_and_of_the_project()
     {
         TreeNode xm = NewComponent();
@@ -140,6 +161,7 @@ public class MainFormTests : MainWindowTests
         TreeMenu(xm, "项目统计");
         DataGridView stat = F<DataGridView>("dataGridView4");
         Assert.Same(F<TabPage>("统计表"), tabs.SelectedTab);
+        Assert.Equal("名称|序号|规格|总根数|重量(kg)", string.Join("|", stat.Columns.Cast<DataGridViewColumn>().Select(c => c.HeaderText)));
         Assert.Equal("层1|C25|5", stat["mc", 0].Value + "|" + stat["gg", 0].Value + "|" + stat["ztgzxh", 0].Value);
         Assert.Equal(cover["zl", 0].Value, stat["zl", 0].Value);
         TreeMenu(xm.Nodes[0], "项目统计");

@@ -471,10 +471,11 @@ namespace UI
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void ToStatisticalTable(DataTable dt)
         {
+            // Shown before binding: Mono makes no columns for a grid on a tab not yet shown, and the headings would stay the names.
+            tabControl1.SelectedTab = 统计表;
             doc.t_setup = t_setup;
             doc.ToStatisticalTable(dt, dataGridView4);
             SumData();
-            tabControl1.SelectedTab = 统计表;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

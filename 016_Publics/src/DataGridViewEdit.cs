@@ -486,6 +486,9 @@ namespace Publics
             for (int i = 0; i < dgv.SelectedRows.Count; i++)
             {
                 int rowIndex = dgv.SelectedRows[i].Index;
+                dgv.Rows[rowIndex].Height = rowH;
+                // The detail table has no Remark3: its RowHeightChanged keeps the height in Number8.
+                if (!dgv.Columns.Contains("Remark3")) continue;
                 int bevelLength = 44;
                 if (dgv["Remark3", rowIndex].Value != null && dgv["Remark3", rowIndex].Value.ToString() != "")
                 {
@@ -493,7 +496,6 @@ namespace Publics
                     if (parts.Length > 1) bevelLength = japi.TextToInt(parts[1]);
                 }
                 dgv["Remark3", rowIndex].Value = rowH + ";" + bevelLength;
-                dgv.Rows[rowIndex].Height = rowH;
             }
         }
 
