@@ -28,10 +28,8 @@ public class MainFormTests : MainWindowTests
         Assert.Equal("层1/构件1", xm.Nodes[0].Text + "/" + xm.Nodes[0].Nodes[0].Text);
 
         TreeNode lc = xm.Nodes[0], gj = lc.Nodes[0];
-        Modal.Raise(tree, "OnBeforeLabelEdit", new NodeLabelEditEventArgs(gj));
-        Modal.Raise(tree, "OnAfterLabelEdit", new NodeLabelEditEventArgs(gj, "梁"));
+        Rename(gj, "梁");
         Assert.True(File.Exists(Path.Combine(dir, "梁.lb")));
-        gj.Text = "梁";
         TreeMenu(gj, "复制");
         TreeMenu(lc, "粘贴");
         Assert.Equal("梁 梁-复制", string.Join(" ", lc.Nodes.Cast<TreeNode>().Select(n => n.Text)));
@@ -54,6 +52,42 @@ public class MainFormTests : MainWindowTests
         TreeMenu(lc.Nodes[0], "删除");
         Assert.False(File.Exists(Path.Combine(dir, "梁-复制.lb")));
         Assert.Equal(1, lc.Nodes.Count);
+    }
+
+    /// <summary>重命名 from the node's menu, the name typed into the tree's edit box, which then loses the focus.</summary>
+    void Rename(TreeNode node, string name)
+    {
+        TreeMenu(node, "重命名");
+        tree.Controls.OfType<TextBox>().Single().Text = name;
+        node.EndEdit(false);
+    }
+
+    [Fact]
+    public void A_rename_takes_the_open_table_along_only_when_the_open_node_is_renamed()
+    {
+        TreeNode other = NewComponent();
+        Bar(0, "10000", "320", "3");
+        Click("button_Save");
+        TreeNode xm = NewComponent();
+        Bar(0, "10000", "325", "2");
+        string label = F<Label>("label1").Text;
+        // the other project's floor and component have the open ones' names
+        other.ExpandAll();
+        Rename(other.Nodes[0].Nodes[0], "LB3");
+        Rename(other.Nodes[0], "层B");
+        Rename(other, other.Text + "B");
+        Assert.Equal(label, F<Label>("label1").Text);
+        Click("button_Save");
+        System.Func<string, string> saved = lb => (string)((LiaoBiao)new Methods().BinaryDeserialize(Path.Combine(lib, lb))).dataTable.Rows[0]["Number10"];
+        Assert.Equal("C20 C25", saved(Path.Combine(other.Text, "层B", "LB3.lb")) + " " + saved(Path.Combine(xm.Text, "层1", "构件1.lb")));
+
+        Rename(xm.Nodes[0].Nodes[0], "梁");
+        Rename(xm.Nodes[0], "二层");
+        Rename(xm, xm.Text + "A");
+        Assert.Equal(xm.Text + "》二层》梁", F<Label>("label1").Text);
+        Type(0, "Number10", "318");
+        Click("button_Save");
+        Assert.Equal("C18", saved(Path.Combine(xm.Text, "二层", "梁.lb")));
     }
 
     [Fact]

@@ -37,6 +37,7 @@ namespace UI
 
                                 if (sel_xm == open_xm)
                                 {
+                                    open_xm = e.Label;
                                     label1.Text = e.Label + "》" + open_lc + "》" + open_gj;
                                 }
                             }
@@ -54,8 +55,9 @@ namespace UI
                             {
                                 Directory.Move(gjbPath + e.Node.Parent.Text + @"\" + oldName, path);
 
-                                if (sel_lc == open_lc)
+                                if (sel_xm == open_xm && sel_lc == open_lc)
                                 {
+                                    open_lc = e.Label;
                                     label1.Text = open_xm + "》" + e.Label + "》" + open_gj;
                                 }
                             }
@@ -69,13 +71,13 @@ namespace UI
                         {
                             oldLiaoBiaoFile = gjbPath + e.Node.Parent.Parent.Text + @"\" + e.Node.Parent.Text + @"\" + oldName + ".lb";
                             newLiaoBiaoFile = gjbPath + e.Node.Parent.Parent.Text + @"\" + e.Node.Parent.Text + @"\" + e.Label + ".lb";
-                            open_gj = e.Label;
                             if (!File.Exists(newLiaoBiaoFile))
                             {
                                 File.Move(oldLiaoBiaoFile, newLiaoBiaoFile);
 
-                                if (sel_gj == open_gj)
+                                if (sel_xm == open_xm && sel_lc == open_lc && sel_gj == open_gj)
                                 {
+                                    open_gj = e.Label;
                                     label1.Text = open_xm + "》" + open_lc + "》" + e.Label;
                                 }
                             }
