@@ -279,30 +279,6 @@ namespace DataTables
             dgv.FirstDisplayedScrollingRowIndex = startRow;
         }
 
-        /// <summary>
-        /// 获得孔数编码
-        /// </summary>
-        private String kjysl(int num)
-        {
-
-            string str = "";
-            // Numbers outside 1 to 12 return an empty string.
-            if (num == 1 || num == 2)
-                str = "K2";
-            else if (num == 3 || num == 4)
-                str = "K3";
-            else if (num == 5 || num == 6)
-                str = "K4";
-            else if (num == 7 || num == 8 || num == 11 || num == 12)
-                str = "K5";
-            else if (num == 9)
-                str = "K6";
-            else if (num == 10)
-                str = "K7";
-
-            return str;
-        }
-
         public string[] Cal_Dayang_Str(string mids)
         {
             // The last field starts as the default BM layout text, whose first value is the row

@@ -14,7 +14,7 @@ namespace DataTables
         {
             // Seven outputs, in order: the end code pair, line points followed by joint tick
             // points, segment label points followed by joint label points, label texts followed by
-            // joint texts, letter captions, counts per joint type, and the drawing size.
+            // joint texts, the length formula, counts per joint type, and the drawing size.
             string[] arrString = new string[] { "", "", "", "", "", "", "" };
             string str = "";
             string str4 = "";
@@ -470,45 +470,14 @@ namespace DataTables
             arrString[3] = arrString[3] + str3;
             // This drops the trailing full-width separator.
             arrString[3] = arrString[3].Substring(0, arrString[3].Length - 1);
-            string str14 = "";
-            if (mids.Length < 2)
-            {
-                // 0x41 is 'A'. With one segment, this gives one letter for each item beyond two.
-                for (int i = 0; i < ((mids.Length + lefts.Length) + rights.Length) - 2; i++)
-                {
-                    str14 = str14 + " / " + ((char)(i + 0x41));
-                }
-                str14 = str14 + ((kjysl(lefts[0]) != "") ? (" / " + kjysl(lefts[0])) : "");
-                str14 = str14 + ((kjysl(rights[0]) != "") ? (" / " + kjysl(rights[0])) : "");
-            }
-            else
-            {
-                for (int i = 0; i < lefts.Length; i++)
-                {
-                    str14 = str14 + " / " + ((char)(i + 0x41));
-                }
-                str14 = str14 + ((kjysl(lefts[0]) != "") ? (" / " + kjysl(lefts[0])) : "") + ",";
-                for (int i = 0; i < (mids.Length - 2); i++)
-                {
-                    // The middle letters are joined by commas and carry no leading " / ".
-                    str14 = str14 + ((char)((lefts.Length + i) + 0x41)) + ",";
-                }
-                for (int i = 0; i < rights.Length; i++)
-                {
-                    str14 = str14 + " / " + ((char)((((lefts.Length + mids.Length) - 2) + i) + 0x41));
-                }
-                str14 = str14 + ((kjysl(rights[0]) != "") ? (" / " + kjysl(rights[0])) : "");
-            }
-            // Drops the leading space of the first " / ".
-            arrString[4] = str14.Substring(1);
+            // Number7 is the length: the end legs and the segments summed.
+            arrString[4] = string.Join("+", Enumerable.Range(0, lefts.Length + mids.Length + rights.Length - 2).Select(i => (char)('A' + i)));
             arrString[5] = str13;
             arrString[6] = Math.Max(num6 * 0x2c, mids.Length * 20) + ";" + Math.Max(num6 * 0x2c, 0x2c);
-            // The grid reads the line parts and the label points '+'-separated, the texts
-            // ';'-separated, and Number7 as the length: the end legs and the segments summed.
+            // The grid reads the line parts and the label points '+'-separated and the texts ';'-separated.
             arrString[1] = arrString[1].Replace(" / ", "+").Trim('+');
             arrString[2] = arrString[2].Replace(" / ", "+").Trim('+');
             arrString[3] = arrString[3].Replace('　', ';');
-            arrString[4] = string.Join("+", Enumerable.Range(0, lefts.Length + mids.Length + rights.Length - 2).Select(i => (char)('A' + i)));
             return arrString;
         }
     }
