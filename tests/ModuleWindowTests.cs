@@ -272,6 +272,33 @@ public class ModuleWindowTests : MainWindowTests
     }
 
     [Fact]
+    public void Raft_pits_send_their_bars_with_count_and_weight()
+    {
+        // two 1000 x 1000 pits, 2870 deep, in a 20000 x 10000 raft; the slopes and floor each way
+        CadDrawing.Open("AcDbPolyline|points=0,0 20000,0 20000,10000 0,10000|closed=1", "select all");
+        Jaltenix.FabanForm f = Open<Jaltenix.FabanForm>("筏板ToolStripMenuItem");
+        M<ToolStripItem>(f, "拾取ToolStripMenuItem").PerformClick();
+        M<ToolStripItem>(f, "生成边线ToolStripMenuItem").PerformClick();
+        f.AddPit(new System.Drawing.RectangleF(4000, 4000, 1000, 1000));
+        f.AddPit(new System.Drawing.RectangleF(14000, 4000, 1000, 1000));
+        DataGridView specs = M<DataGridView>(f, "DataGridView1");
+        string[] spec = { "C14@200", "C12@250", "C16@150", "C12@300" };
+        for (int i = 0; i < 4; i++) specs[1, 3 + i].Value = spec[i];
+        M<ToolStripItem>(f, "计算ToolStripMenuItem").PerformClick();
+        System.Collections.ArrayList pits = new System.Collections.ArrayList(Jaltenix.JiChu.GetData().OfType<System.Collections.ArrayList>().ToArray());
+        f.Dispose();
+        Form window = new Form();
+        DataGridView detail = new DataGridView();
+        MainWindow.Show(window, detail, "12=0.888 14=1.21").ArrayListToDetailTable(detail, pits, null);
+        string[] rows = Enumerable.Range(0, detail.RowCount - 1).Select(r => string.Join("|", new[] { "Number1", "Number6", "Number10", "Number11", "Number13", "Number14" }.Select(c => "" + detail[c, r].Value))).ToArray();
+        window.Dispose();
+        // each pit's X and Y bars under its name, one bar a row; the floor's equal bars merged into one row, C14 and C12 at 1.21 and 0.888 kg/m
+        Assert.Equal(new[] { "ZK1_X", "ZK1_Y", "ZK2_X", "ZK2_Y" }, rows.Select(r => r.Split('|')[0]).Where(n => n != ""));
+        Assert.Equal("ZK1_X|85;6499;85|C14|6670|1|8.07", rows[0]);
+        Assert.Equal(new[] { "|4023;900;4023|C14|8950|5|54.15", "|4023;900;4023|C12|8950|4|31.79" }, rows.Take(74).Where(r => r.Split('|')[4] != "1"));
+    }
+
+    [Fact]
     public void Full_edition_modules_are_refused_in_the_trial()
     {
         foreach (string item in new[] { "斜屋面梁ToolStripMenuItem", "斜屋面梁", "分段通长筋ToolStripMenuItem", "分段通长筋ToolStripMenuItem1", "人防页面" })

@@ -582,8 +582,7 @@ Imports ZGDI
                 Dim LastRow As ArrayList = Rows.Last
                 Dim S1 As String = 连接数组(LastRow)
                 Dim S2 As String = 连接数组(Row)
-                ' Only consecutive equal rows merge, by adding one to the count cell (0)(4), where
-                ' Val of an empty cell is 0. The order of the Wang lists therefore decides what
+                ' Only consecutive equal rows merge, by adding one to the count cell (0)(4). The order of the Wang lists therefore decides what
                 ' merges.
                 If S1 = S2 Then
                     Rows(Rows.Count - 1)(0)(4) = CStr(Val(Rows(Rows.Count - 1)(0)(4)) + 1)

@@ -143,8 +143,9 @@ Public Class KenCyvatix
             Dim Length As Integer
 
             ' Row order is header, left end, right end, span, then a blank. An end without an
-            ' extension is {0}.
-            ar.Add(New String() {"", "", "", Gjing.JB & Gjing.ZJ, "并筋", "", ""})
+            ' extension is {0}. The header's count is this one bar; FaKenFil adds the bars merged
+            ' into the row.
+            ar.Add(New String() {"", "", "", Gjing.JB & Gjing.ZJ, "1", "并筋", ""})
             Dim tp = 0
             Dim Lgs As Integer = 0
             Dim Lengths As New List(Of String)

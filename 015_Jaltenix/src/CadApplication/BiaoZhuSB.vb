@@ -17,7 +17,7 @@ Namespace Global
             End Sub
         End Class
 
-        ''' <summary>一组钢筋：根数 + 级别 + 直径，如 4C25</summary>
+        ''' <summary>一组钢筋：根数 + 级别 + 直径，如 4C25；名称在前时（筏板集水坑的 JBC14）级别是直径前的那个字母</summary>
         <Serializable()>
         Public Class Gjing
             Public Text As String = "", SL As Integer, JB As String = "", ZJ As Integer
@@ -25,7 +25,7 @@ Namespace Global
             Public Pai As Integer = 1, GetValue As String = ""
             Public Sub New(ByVal t As String)
                 Text = If(t, "").Trim()
-                Dim m = Regex.Match(Text, "(?<SL>\d*)(?<JB>[A-Za-z]+)(?<ZJ>\d+)")
+                Dim m = Regex.Match(Text, "(?<SL>\d*)(?<JB>[A-Za-z])(?<ZJ>\d+)")
                 SL = Val(m.Groups("SL").Value)
                 JB = m.Groups("JB").Value.ToUpper
                 ZJ = Val(m.Groups("ZJ").Value)
