@@ -165,18 +165,32 @@ public class MainFormTests : MainWindowTests
         Bar(0, "10000", "325", "2");
         Bar(1, "10000", "320", "3");
         ContextMenuStrip menu = F<ContextMenuStrip>("contextMenuStrip1");
-        System.Action<int, string> rowMenu = (row, item) =>
+        System.Action<DataGridView, int, string> rowMenu = (grid, row, item) =>
         {
             // on a row header Mono's grid raises MouseDown but no CellMouseDown
-            Modal.Raise(dgv, "OnMouseDown", new MouseEventArgs(MouseButtons.Right, 1, 5, dgv.GetRowDisplayRectangle(row, false).Y + 5, 0));
+            menu.Items.Clear();
+            Modal.Raise(grid, "OnMouseDown", new MouseEventArgs(MouseButtons.Right, 1, 5, grid.GetRowDisplayRectangle(row, false).Y + 5, 0));
             Assert.Equal("复制 剪切 插入行 隐藏行 修改行高 删行", string.Join(" ", menu.Items.Cast<ToolStripItem>().Select(i => i.Text)));
             Modal.Raise(menu, "OnItemClicked", new ToolStripItemClickedEventArgs(menu.Items.Cast<ToolStripItem>().First(i => i.Text == item)));
         };
         Modal.Press("确定", "90");
-        rowMenu(1, "修改行高");
+        rowMenu(dgv, 1, "修改行高");
         Assert.Equal("90|90;毫米", dgv.Rows[1].Height + "|" + dgv["Number8", 1].Value);
-        rowMenu(0, "删行");
+        rowMenu(dgv, 0, "删行");
         Assert.Equal("C20", dgv["Number10", 0].Value);
+
+        // the summary table's row headers open the same menu
+        Bar(1, "10000", "325", "4");
+        Bar(2, "10000", "322", "5");
+        Application.DoEvents();
+        Modal.Press("汇总");
+        Click("汇总料表");
+        DataGridView sheet = F<DataGridView>("dataGridView2");
+        Modal.Press("确定", "60");
+        rowMenu(sheet, 1, "修改行高");
+        Assert.Equal("60|60;毫米", sheet.Rows[1].Height + "|" + sheet["Number8", 1].Value);
+        rowMenu(sheet, 0, "删行");
+        Assert.Equal("C25", sheet["Number10", 0].Value);
     }
 
     [Fact]

@@ -565,9 +565,9 @@ namespace UI
 		}
 
 		// Mono raises no CellMouseDown on a row header: its mouse down there goes to the handler above.
-		void dataGridView1_MouseDown(object sender, MouseEventArgs e)
+		void dataGridView_MouseDown(object sender, MouseEventArgs e)
 		{
-			DataGridView.HitTestInfo hit = dataGridView1.HitTest(e.X, e.Y);
+			DataGridView.HitTestInfo hit = ((DataGridView)sender).HitTest(e.X, e.Y);
 			if (hit.Type == DataGridViewHitTestType.RowHeader && Type.GetType("Mono.Runtime") != null)
 				dataGridView_CellMouseDown(sender, new DataGridViewCellMouseEventArgs(-1, hit.RowIndex, e.X, e.Y, e));
 		}

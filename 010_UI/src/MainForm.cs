@@ -584,7 +584,8 @@ namespace UI
 			contextMenuStrip1.ItemClicked += contextMenuStrip1_ItemClicked;
 			dataGridView1.CellMouseDown += dataGridView_CellMouseDown;
 			dataGridView2.CellMouseDown += dataGridView_CellMouseDown;
-			dataGridView1.MouseDown += dataGridView1_MouseDown;
+			dataGridView1.MouseDown += dataGridView_MouseDown;
+			dataGridView2.MouseDown += dataGridView_MouseDown;
 			dataGridView1.CellDoubleClick += dataGridView_CellDoubleClick;
 			dataGridView2.CellDoubleClick += dataGridView_CellDoubleClick;
 			dataGridView1.RowHeightChanged += dataGridView_RowHeightChanged;
