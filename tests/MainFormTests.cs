@@ -183,9 +183,7 @@ public class MainFormTests : MainWindowTests
         Bar(1, "10000", "325", "4");
         Bar(2, "10000", "322", "5");
         Application.DoEvents();
-        Modal.Press("汇总");
-        Click("汇总料表");
-        DataGridView sheet = F<DataGridView>("dataGridView2");
+        DataGridView sheet = Summary();
         Modal.Press("确定", "60");
         rowMenu(sheet, 1, "修改行高");
         Assert.Equal("60|60;毫米", sheet.Rows[1].Height + "|" + sheet["Number8", 1].Value);
@@ -224,9 +222,7 @@ public class MainFormTests : MainWindowTests
         Bar(1, "10000", "325", "3");
         Bar(2, "10000", "320", "3");
         Application.DoEvents();
-        Modal.Press("汇总");
-        Click("汇总料表");
-        DataGridView sheet = F<DataGridView>("dataGridView2");
+        DataGridView sheet = Summary();
         Assert.Same(F<TabPage>("汇总表"), F<TabControl>("tabControl1").SelectedTab);
         string dir = Path.Combine(Application.StartupPath, "Worksheet");
         F<TextBox>("textBox_ldbh1").Text = "表一";

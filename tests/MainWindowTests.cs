@@ -133,4 +133,12 @@ public abstract class MainWindowTests : IDisposable
         TreeMenu(xm.Nodes[0], "新建构件");
         return xm;
     }
+
+    // 汇总料表 → 汇总: the detail rows merged into the summary table
+    protected DataGridView Summary()
+    {
+        Modal.Press("汇总");
+        Click("汇总料表");
+        return F<DataGridView>("dataGridView2");
+    }
 }

@@ -213,9 +213,7 @@ public class ToolMenuTests : MainWindowTests
         Two();
         Bar(2, "10000", "325", "2");
         Type(2, "Number1", "");
-        Modal.Press("汇总");
-        Click("汇总料表");
-        DataGridView sum = F<DataGridView>("dataGridView2");
+        DataGridView sum = Summary();
         Assert.Equal("tabPage_CL", F<TabControl>("tabControl1").SelectedTab.Name);
         Assert.Equal("2 KL1|12", sum.RowCount + " " + sum["Number1", 0].Value + "|" + sum["Number13", 0].Value);
     }
