@@ -428,7 +428,7 @@ namespace DataTables
                 {
                     num12 = int.Parse(mids[j].Split(new char[] { '*' })[1]);
                     flag3 = true;
-                    b = destinationArray[j - 1];
+                    b = (j > 0) ? destinationArray[j - 1] : "";
                 }
             }
             if (flag3)
