@@ -264,7 +264,8 @@ namespace DataTables
                 arr.Add(a);
             }
             //修改文字类型
-            ((string[])arr[1])[5] = String.Join("+", texts);
+            if (arr.Count > 1)
+                ((string[])arr[1])[5] = String.Join("+", texts);
             return arr;
         }
 
@@ -426,6 +427,7 @@ namespace DataTables
                     else if (dgv.Columns[curCol].Name == "Number12" && ItemText == "替换")
                     {
                         string s = InputBox1.ShowInputBox("替换", "需要将选中格子替换为？", "x");
+                        if (string.IsNullOrEmpty(s)) return;
                         for (int k = 0; k < dgv.SelectedCells.Count; k++)
                         {
                             if (dgv.SelectedCells[k].Value == null)
