@@ -359,7 +359,7 @@ namespace DataTables
                     // Any text containing digits/digits (for example "3/12") is written as a date
                     // rather than as plain text.
                     if (Regex.IsMatch(dgvstr, @"\d+\/\d+"))
-                        setValue("Date", dgvstr, style12, dateStyle, cell);
+                        setValue("System.DateTime", dgvstr, style12, dateStyle, cell);
                     else
                     {
                         cell.SetCellValue(dgvstr);
@@ -1123,7 +1123,7 @@ namespace DataTables
                             ICell cell = rowI.CreateCell(idx);
                             string dgvstr = dgv[j, i].Value + "";
                             if (Regex.IsMatch(dgvstr, @"\d+\/\d+"))
-                                setValue("Date", dgvstr, style10, dateStyle, cell);
+                                setValue("System.DateTime", dgvstr, style10, dateStyle, cell);
                             else
                             {
                                 cell.SetCellValue(dgvstr);
