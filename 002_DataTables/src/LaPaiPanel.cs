@@ -49,10 +49,10 @@ namespace DataTables
                 MoveFun = null;
                 if (SelectObj != null) SelectObj.Sele = false;
                 SelectObj = null;
-                // Redrawn before the new member is stored, so the old placement is cleared away
-                // first.
-                Draw(); showMember = value;
+                // Redrawn after the new member is stored, so the old placement is cleared away.
+                showMember = value;
                 BoxPoint2 = BoxPoint = (showMember != null ? showMember.Spoint : new PointF());
+                Draw();
             }
         }
         public void Draw()
@@ -70,7 +70,8 @@ namespace DataTables
             GraphicsContainer gContainer = myBuffer.Graphics.BeginContainer();
             // The card is scaled by ZoomNum by hand while the matrix only translates, and members
             // get ZoomNum in the same way.
-            myBuffer.Graphics.FillRectangle(new SolidBrush(Color.White), 0, 0, CRegBox.width * ZoomNum, CRegBox.height * ZoomNum);
+            using (SolidBrush whiteBrush = new SolidBrush(Color.White))
+                myBuffer.Graphics.FillRectangle(whiteBrush, 0, 0, CRegBox.width * ZoomNum, CRegBox.height * ZoomNum);
             foreach (LaPaiMember member in MemberS)
             {
                 member.Draw(myBuffer.Graphics, ZoomNum);
@@ -87,11 +88,14 @@ namespace DataTables
                 // differ.
                 if (w0 > 0 || h0 > 0)
                 {
-                    myBuffer.Graphics.DrawRectangle(new Pen(Color.FromArgb(105, 105, 105), 2.0f), x0 * ZoomNum, y0 * ZoomNum, w0 * ZoomNum, h0 * ZoomNum);
+                    using (Pen boxPen = new Pen(Color.FromArgb(105, 105, 105), 2.0f))
+                        myBuffer.Graphics.DrawRectangle(boxPen, x0 * ZoomNum, y0 * ZoomNum, w0 * ZoomNum, h0 * ZoomNum);
                 }
             }
             myBuffer.Graphics.EndContainer(gContainer);
             myBuffer.Render();
+            myBuffer.Dispose();
+            newg.Dispose();
         }
 
 
@@ -428,6 +432,7 @@ namespace DataTables
             if (SelectObj != null)
             {
                 MemberS.Remove(SelectObj);
+                SelectObj = null;
                 Draw();
             }
         }
