@@ -169,9 +169,9 @@ namespace DataTables
                 string[] jgs = (bjjg).Split(',');
                 for (int k = 0; k < jgs.Length; k++)                                                                                       // 根据折弯重算尺寸
                 {
-                    // Only items containing "-" are treated as ranges, yet the split below is on
-                    // "~"; an item with "-" and no "~" leaves hk with one element.
-                    if (jgs[k].Contains("-"))                                                                                              // 有尺寸范围
+                    // Only items containing "~" are treated as ranges, matching the split below on
+                    // "~".
+                    if (jgs[k].Contains("~"))                                                                                              // 有尺寸范围
                     {
                         string[] stg = jgs[k].Split(' ');
                         string[] hk = stg[0].Split('~');
@@ -251,11 +251,11 @@ namespace DataTables
 
             if (bhs.Contains("jgwid"))                                                                                                      // 替换 内径尺寸
             {
-                // Half of the looked-up value is written into the text as "zj-2*half", leaving the
-                // arithmetic to sizeyunsuan.
+                // Twice the half of the looked-up value is written into the text as "zj-width",
+                // leaving the subtraction to sizeyunsuan.
                 float wd = TextToNum(t_setup.Has_jsdkj[zj] + "") / 2;
                 // The inner size uses the main size minus twice the half value.
-                bhs = bhs.Replace("jgwid", "" + zj + "-2*" + wd);
+                bhs = bhs.Replace("jgwid", "" + zj + "-" + (2 * wd));
             }
             if (bhs.Contains("circumference"))                                                                                              // 替换 圆周率
             {
