@@ -128,9 +128,8 @@ namespace DataTables
                         dt.Rows[i]["状态描述"] = gjh;
                     }
                     if (zaihuizong == "") dt.Rows[i]["构件名称"] = "";
-                    // The code is cleared here; HuiZongJiSuang then deletes every row whose 构件号
-                    // was not filled in again by the merge loop.
-                    dt.Rows[i]["构件号"] = "";
+                    // The code is kept here; HuiZongJiSuang clears it on rows folded into a later
+                    // row and then deletes every row whose 构件号 is empty.
 
                 }
                 catch (Exception ex)
@@ -183,6 +182,7 @@ namespace DataTables
                     imv = IsNumeric(s3) + IsNumeric(dt1.Rows[i + 1]["s3g"] + "");
                     s3 = "" + imv;
                     s3b = s3b + "," + dt1.Rows[i + 1][bianhao];
+                    dt1.Rows[i]["构件号"] = "";
                 }
                 else
                 {
@@ -237,7 +237,7 @@ namespace DataTables
             for (int m = 1; m < dt2.Rows.Count; m++)
             {
                 string gujttu = dt2.Rows[m]["状态描述"] + "";
-                if (dt2.Rows[m]["图号"].ToString() == dt2.Rows[m - 1]["构件号"].ToString() && gujttu == dt2.Rows[m - 1]["构件名称"].ToString() && gujttu.Length > 4 && TextToInt(gujttu.Substring(0, 1)) < 7)
+                if (dt2.Rows[m]["图号"].ToString() == dt2.Rows[m - 1]["图号"].ToString() && gujttu == dt2.Rows[m - 1]["状态描述"].ToString() && gujttu.Length > 4 && TextToInt(gujttu.Substring(0, 1)) < 7)
                 {
                     dt2.Rows[m]["钢筋简图"] = List_diagram.Quzheng_Jiantu(dt2.Rows[m]["钢筋简图"].ToString(), cdmtdx);
                 }
