@@ -300,9 +300,9 @@ namespace DataTables
             i = table.Rows.Count;
             // Rows are sorted so equal "mm2" values sit next to each other. The walk runs from the
             // last row upward, so removing row num2+1 never shifts a row that is still to be
-            // visited. Throws if the table is empty.
-            value = string.Concat(table.Rows[i - 1]["mm2"]);
-            num4 = TextToInt(string.Concat(table.Rows[i - 1]["cm"]));
+            // visited. An empty table skips the walk.
+            value = (i > 0) ? string.Concat(table.Rows[i - 1]["mm2"]) : "";
+            num4 = (i > 0) ? TextToInt(string.Concat(table.Rows[i - 1]["cm"])) : 0;
             num2 = i - 2;
             for (; !(num2 < 0); num2--)
             {
@@ -483,7 +483,7 @@ namespace DataTables
                 return;
             }
             // A blank row is inserted at the top so the first group has a row above it to receive
-            // its subtotal. The loop never reaches row 0.
+            // its subtotal. The loop runs down to row 0.
             if (string.Concat(dgv2["ncs_r", 0].Value) != "")
             {
                 dgv2.Rows.Insert(0, 1);
@@ -491,7 +491,7 @@ namespace DataTables
             float num = 0f;
             // The walk runs bottom-up, adding "pz" over the data rows. The first row above a run
             // that lacks ncs_r, est_bz_fgx or pz receives the subtotal, and then the sum resets.
-            for (int num2 = dgv2.RowCount - 2; num2 > 0; num2--)
+            for (int num2 = dgv2.RowCount - 2; num2 >= 0; num2--)
             {
                 if (string.Concat(dgv2["ncs_r", num2].Value) != "" && string.Concat(dgv2["est_bz_fgx", num2].Value) != "" && string.Concat(dgv2["pz", num2].Value) != "")
                 {
