@@ -140,9 +140,9 @@ namespace DataTables
         public override void ComputeTotalPage()
         {
             // Ten cards per page, rounded up; RowCount - 1 leaves out the grid's trailing new row.
-            // Example: 23 rows gives 22 / 10 + 0.5 = 2.7, rounded to 3 pages; 21 rows gives 2.5,
-            // which banker's rounding makes 2.
-            totalPage = (int)Math.Round((dgvPrint.RowCount - 1) / 10D + 0.5, 0);
+            // Example: 23 rows gives 22 / 10 = 2.2, rounded up to 3 pages; 21 rows gives 2.0,
+            // which stays 2.
+            totalPage = (int)Math.Ceiling((dgvPrint.RowCount - 1) / 10D);
         }
         
         //自定义打印页面
@@ -190,7 +190,7 @@ namespace DataTables
 
                     //花型名称
                     int px = met.PointMove((string)dgvPrint["col_mch", currentRow].Value, dgvPrint.Rows[currentRow].Height, t_setup.Lb_hg);
-                    met.DrawLines(e.Graphics, new Pen(Color.Black, 2), x + 65, y + 50 + px, dgvPrint["col_ps", currentRow].Value.ToString(), 1.2F);
+                    met.DrawLines(e.Graphics, new Pen(Color.Black, 2), x + 65, y + 50 + px, Convert.ToString(dgvPrint["col_ps", currentRow].Value), 1.2F);
                     met.DiagramText(e.Graphics, x + 68, y + 50 + px,
                          (string)dgvPrint["col_jcl", currentRow].Value, (string)dgvPrint["col_zsl", currentRow].Value,
                          (string)dgvPrint["col_gy", currentRow].Value, t_setup.Lb_jtcdqz, t_setup.Lb_cddwxs,
@@ -200,16 +200,16 @@ namespace DataTables
                     e.Graphics.DrawString("米 /", new Font("宋体", 9, FontStyle.Regular), DrawBrush, x + 280, y + 50);
 
                     //米数
-                    e.Graphics.DrawString(dgvPrint["col_ms", currentRow].Value.ToString(), new Font("Arial", 14, FontStyle.Regular), DrawBrush, x + 285, y + 65);
+                    e.Graphics.DrawString(Convert.ToString(dgvPrint["col_ms", currentRow].Value), new Font("Arial", 14, FontStyle.Regular), DrawBrush, x + 285, y + 65);
                     
                     //内部条码
-                    str_bh = dgvPrint["col_nbtm", currentRow].Value.ToString();
+                    str_bh = Convert.ToString(dgvPrint["col_nbtm", currentRow].Value);
                     sizeF = e.Graphics.MeasureString(str_bh, font_gj);
                     fontWidth = (int)sizeF.Width / 2;
                     e.Graphics.DrawString(str_bh, new Font("Arial", 14, FontStyle.Regular), DrawBrush, x + 35 - fontWidth, y + 65);
 
                     //客户条码
-                    str_bh = dgvPrint["col_ktm", currentRow].Value.ToString() + "码";
+                    str_bh = Convert.ToString(dgvPrint["col_ktm", currentRow].Value) + "码";
                     sizeF = e.Graphics.MeasureString(str_bh, font_gj);
                     fontWidth = (int)sizeF.Width / 2;
                     e.Graphics.DrawString(str_bh, new Font("Arial", 14, FontStyle.Regular), DrawBrush, x + 40 - fontWidth, y + 90);
