@@ -159,8 +159,8 @@ namespace DataTables
         public void ymfw(int n)
         {
             if (staPage == 0) staPage = 1;
-            if (staPage > endPage) staPage = endPage;
             if (endPage > totalPage) endPage = totalPage;
+            if (staPage > endPage) staPage = endPage;
             dgvPrint = CopyRows((staPage - 1) * n, Math.Min(endPage * n - 1, dgvPrint.RowCount - 2));
             currentPage = staPage;
         }

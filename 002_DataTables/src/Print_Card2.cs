@@ -45,10 +45,8 @@ namespace DataTables
         {
             //页面号
             if (staPage == 0) staPage = 1;
-            // The start page is clamped to the end page before the end page is clamped to
-            // totalPage, so a start page beyond totalPage can still stay out of range.
-            if (staPage > endPage) staPage = endPage;
             if (endPage > totalPage) endPage = totalPage;
+            if (staPage > endPage) staPage = endPage;
 
             // Example: pages 2 to 3 copy rows 10 to 29, or fewer when the data runs out first.
             int num_start = (staPage - 1)*10;//页面起始行

@@ -171,11 +171,13 @@ namespace DataTables
                 // The fit test uses the raw row height, but the position advances by the scaled
                 // height. Both must stay as they are, or this count will not match the pages
                 // actually printed.
+                int startRow = i;
                 while (row_top + dgvPrint.Rows[i].Height <= PHeigh - PBottom && i < dgvPrint.RowCount - 1)
                 {
                     row_top = row_top + met.ceiling(dgvPrint.Rows[i].Height / EssInfo.xtxsbl, 1);
                     i++;
                 }
+                if (i == startRow) i++;
                 intCounter += 1;
             }
             totalPage = intCounter;
@@ -211,10 +213,10 @@ namespace DataTables
             // the last page becomes the last page.
             if (staPage == 0) 
                 staPage = 1;
-            if (staPage > endPage)
-                staPage = endPage;
             if (endPage > ht.Count)
                 endPage = ht.Count;
+            if (staPage > endPage)
+                staPage = endPage;
             int mrs_front = 0;
             int mrs_after = 0;
             // The first copied row is the row after the last row of the page before the start
