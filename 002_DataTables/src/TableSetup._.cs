@@ -82,8 +82,8 @@ namespace DataTables
         [XmlElement("mgcs")]
         public string Mgcs = "29,28,34,41";
         /// <summary>
-        /// Saved with the current culture's number format and parsed with Single.Parse. If a file
-        /// moves between cultures that use a different decimal mark, parsing fails.
+        /// Saved by the serializer in the invariant number format and parsed with the invariant
+        /// culture, so a file reads the same whatever decimal mark the current culture uses.
         /// </summary>
         [XmlElement("djxs")]
         public float Djxs = 1.4f;
@@ -443,6 +443,8 @@ namespace DataTables
                             ts.Hsx_ztdx = Int32.Parse(xn.InnerText);
                         else if (xn.Name == "hsx_wzdq")
                             ts.Hsx_wzdq = xn.InnerText;
+                        else if (xn.Name == "lb_xlcdqztz")
+                            ts.Lb_xlcdqztz = Int32.Parse(xn.InnerText);
 
                         else if (xn.Name == "lb_bt")
                             ts.Lb_bt = xn.InnerText;
@@ -463,7 +465,7 @@ namespace DataTables
                         else if (xn.Name == "mgcs")
                             ts.Mgcs = xn.InnerText;
                         else if (xn.Name == "djxs")
-                            ts.Djxs =Single.Parse( xn.InnerText);
+                            ts.Djxs =Single.Parse( xn.InnerText, System.Globalization.CultureInfo.InvariantCulture);
                         else if (xn.Name == "gujin")
                             ts.Gujin = xn.InnerText;
                         else if (xn.Name == "yanshenlv")
