@@ -114,7 +114,10 @@ namespace DataTables
             using (MemoryStream ms = new MemoryStream(bytes))
             {
                 ms.Write(bytes, 0, bytes.Length);
-                img = Image.FromStream(ms, true);
+                using (Image tmp = Image.FromStream(ms, true))
+                {
+                    img = new Bitmap(tmp);
+                }
             }
 
             return img;
