@@ -48,9 +48,9 @@ namespace Diagram
             {
                 if (hasTemp)
                 {
-                    // hasTemp stays true after removal, so the next move overwrites the point of
-                    // the new last shape.
+                    // The preview is removed and hasTemp cleared, so the next move creates a new preview.
                     form.formShapes.RemoveAt(form.formShapes.Count - 1);
+                    hasTemp = false;
                 }
             }
         }
