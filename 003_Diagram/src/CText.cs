@@ -55,9 +55,10 @@ namespace Diagram
                 if (hasTemp)
                 {
                     form.formShapes.RemoveAt(form.formShapes.Count - 1);
-                    // Right click removes the preview but leaves hasTemp true, so later moves and
-                    // clicks treat whatever shape is now last as the preview.
+                    // Right click removes the preview and clears hasTemp, so the next move
+                    // creates a new preview.
                     textNum--;
+                    hasTemp = false;
                 }
             }
         }
