@@ -111,9 +111,11 @@ namespace Diagram
         /// <param name="y">Y坐标移动的距离</param>
         public override void PointMove(int x, int y)
         {
-            // PointMove assumes pointList[0] is the left-top and pointList[1] the right-bottom
-            // corner; if the corners were placed in another order, the handles no longer line up
-            // with these cases.
+            // PointMove first puts the corners in order, so pointList[0] is the left-top and
+            // pointList[1] the right-bottom corner, lining up with the handles drawn in Draw.
+            pointList = new List<Point> {
+                new Point(Math.Min(pointList[0].X, pointList[1].X), Math.Min(pointList[0].Y, pointList[1].Y)),
+                new Point(Math.Max(pointList[0].X, pointList[1].X), Math.Max(pointList[0].Y, pointList[1].Y)) };
             List<Point> pl = new List<Point>();
 
             //移动第一个点的情况
