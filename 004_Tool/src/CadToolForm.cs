@@ -106,9 +106,14 @@ namespace Tool
             List<string> list = ac.PickTool(g_setup.hxxk, g_setup.bzzg);
             ac.SetWindow(1);
             this.BackColor = Form.DefaultBackColor;
-            // The grid is written only when something was picked. dgv.CurrentRow and CurrentCell
-            // must be set, which is why the hint asks the user to click a cell first.
-            if (list.Count > 0)
+            // The grid is written only when something was picked and a cell is current (the hint
+            // asks the user to click one first); with no current cell the picks are shown in a text box.
+            if (list.Count > 0 && dgv.CurrentCell == null)
+            {
+                wenbenkuangForm ob = new wenbenkuangForm(String.Join("\r\n", list));
+                ob.Show();
+            }
+            else if (list.Count > 0)
             {
                 MessageBox.Show("写入第" + (dgv.CurrentRow.Index + 1) + "行混凝土柱的属性信息!", "提示信息", MessageBoxButtons.OK, MessageBoxIcon.Information);
 
@@ -309,6 +314,7 @@ namespace Tool
             {
                 if (File.Exists(Application.StartupPath + @"\原理文件\ExtractAttText.lsp"))
                 {
+                    Directory.CreateDirectory(@"c:\ObroVan\原理文件");
                     File.Copy(Application.StartupPath + @"\原理文件\ExtractAttText.lsp", @"c:\ObroVan\原理文件\ExtractAttText.lsp", true);
                 }
                 else
