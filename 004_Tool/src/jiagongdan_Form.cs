@@ -169,7 +169,7 @@ namespace Tool
             curRow = e.RowIndex; curCol = e.ColumnIndex;
             // Only a double-click in column 1 on a row with a non-empty g_ph opens the shape
             // preview.
-            if (e.ColumnIndex == 1 && dgv["g_ph", curRow].Value != null && dgv["g_ph", curRow].Value.ToString() != "")
+            if (e.RowIndex >= 0 && e.ColumnIndex == 1 && dgv["g_ph", curRow].Value != null && dgv["g_ph", curRow].Value.ToString() != "")
             {
                 string[] arrs = new string[7];
                 arrs[0] = dgv["g_ph", curRow].Value.ToString();
@@ -353,7 +353,7 @@ namespace Tool
                 comboBox_lc.Text = ""; comboBox_gj.Text = ""; comboBox_zt.Text = "";
                 // A table name cannot be passed as a parameter, so anything but word characters is
                 // stripped from the chosen name before it is joined into the SQL below.
-                tableName = "jk2009" + Regex.Replace(comboBox_xm.Text, @"[^\w]", "");
+                tableName = "jk20" + Regex.Replace(comboBox_xm.Text, @"[^\w]", "");
 
                 sql = " select distinct lc from " + tableName + " where lc is not null ";
                 dt = myCon.GetTable(sql);
