@@ -65,8 +65,7 @@ namespace Tool
             OpenTable(t_setup.Open_path);
             KeyPreview = true;
             contextMenuStrip1.ItemClicked += new ToolStripItemClickedEventHandler(contextMenuStrip1_ItemClicked);
-            Thread thread = new Thread(SaveTemp);
-            thread.Start();
+            SaveTemp();
             button_Undo.Enabled = false;
             button_Rework.Enabled = false;
             料表保存.Enabled = false;
@@ -199,16 +198,16 @@ namespace Tool
         {
             curRow = e.RowIndex;
             curCol = e.ColumnIndex;
-            if (e.ColumnIndex == 1 && dgv["leixing", curRow].Value != null && dgv["leixing", curRow].Value.ToString() != "")
+            if (e.ColumnIndex == 1 && e.RowIndex >= 0 && dgv["leixing", curRow].Value != null && dgv["leixing", curRow].Value.ToString() != "")
             {
                 string[] str_cankaoLiao = new string[7];
                 str_cankaoLiao[0] = dgv["leixing", curRow].Value.ToString();
-                str_cankaoLiao[1] = dgv["diagram", curRow].Value.ToString();  
-                str_cankaoLiao[2] = dgv["sizeA", curRow].Value.ToString();
-                str_cankaoLiao[3] = dgv["sizeB", curRow].Value.ToString();
+                str_cankaoLiao[1] = Convert.ToString(dgv["diagram", curRow].Value);  
+                str_cankaoLiao[2] = Convert.ToString(dgv["sizeA", curRow].Value);
+                str_cankaoLiao[3] = Convert.ToString(dgv["sizeB", curRow].Value);
                 str_cankaoLiao[4] = "45";
                 str_cankaoLiao[5] = curRow + "";
-                str_cankaoLiao[6] = dgv["color", curRow].Value.ToString();
+                str_cankaoLiao[6] = Convert.ToString(dgv["color", curRow].Value);
                 if (dgv["attr", curRow].Value != null && dgv["attr", curRow].Value.ToString() != "")
                 {
                     string attr = dgv["attr", curRow].Value.ToString();
@@ -255,11 +254,12 @@ namespace Tool
             {
                 if (dgv.Columns[SelectedCol].HeaderText == "直径")
                 {
+                    float fa, fb;
                     for (int i = 0; i <= dataGridView1.RowCount - 2; i++)
                     {
                         if (dgv[SelectedCol, i].Value == null ||
                             dgv[SelectedCol, i].Value.ToString() == "" || 
-                            float.Parse(dgv[SelectedCol, i].Value.ToString()) != float.Parse(comboBox1.SelectedItem.ToString()))
+                            !(float.TryParse(dgv[SelectedCol, i].Value.ToString(), out fa) && float.TryParse(comboBox1.SelectedItem.ToString(), out fb) ? fa == fb : dgv[SelectedCol, i].Value.ToString() == comboBox1.SelectedItem.ToString()))
                         {
                             dgv.Rows[i].Visible = false;
                         }

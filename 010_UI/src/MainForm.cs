@@ -647,10 +647,7 @@ namespace UI
 					}
 				}
 			}
-			// Foreground thread: unlike the pipe server, SaveTemp keeps the process running until
-			// it returns.
-			Thread thread = new Thread(SaveTemp);
-			thread.Start();
+			SaveTemp();
 			// Undo, redo and save start disabled because nothing has been edited yet;
 			// button_Save.Enabled is later used as the unsaved-changes flag.
 			button_Undo.Enabled = false;

@@ -129,9 +129,7 @@ namespace Floor
                     f_setup.xm_bw = Application.StartupPath + String.Format(@"\{0}.ztzbbw", "未命名");
                 }
                 this.Text = f_setup.xm_bw;
-                //LoadTemp
-                Thread myThread = new Thread(SaveTemp);
-                myThread.Start();
+                SaveTemp();
             }
             catch (Exception err)
             {

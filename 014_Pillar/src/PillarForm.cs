@@ -117,9 +117,7 @@ namespace Pillar
 
             this.Text = p_setup.xm_bw;
 
-            //启动自动备份线程
-            Thread t_save = new Thread(new ThreadStart(SaveTemp));
-            t_save.Start();
+            SaveTemp();
             tButton_undo.Enabled = false;
             tButton_rework.Enabled = false;
             tButton_save.Enabled = false;
