@@ -245,6 +245,9 @@ namespace Parts
             if (sz_pj3.Text != "")
             {
                 met.gs_jb_zj_jj(sz_pj3.Text, ref n3, ref bj3, ref pj3, ref pj3jj);
+            }
+            if (sz_pj4.Text != "")
+            {
                 met.gs_jb_zj_jj(sz_pj4.Text, ref n4, ref bj4, ref pj4, ref pj4jj);
             }
             // Example: xcc = 2000 and ycc = 1732 give sqrt(1000² + 1732²) / 1732 ≈ 2000 / 1732 ≈
