@@ -143,15 +143,14 @@ namespace UI
 	            // Replacement is offered only when editing an existing beam (boo_New false) and
 	            // the row under the cursor has the same number as the first incoming record.
 	            // Math.Min keeps the index inside the grid when curRow is past the end.
-	            if (!boo_New && String.Equals((string)dgv[0, Math.Min(curRow, dgv.RowCount-1)].Value , nbh))
+	            if (!boo_New && curRow >= 0 && String.Equals((string)dgv[0, Math.Min(curRow, dgv.RowCount-1)].Value , nbh))
             	{            	
 		            DialogResult dr= MessageBox.Show("将替换行号为【"+nbh+"】的行 请选择【是】【否】【取消】","提示",MessageBoxButtons.YesNoCancel,MessageBoxIcon.Asterisk);
 		            if (dr == DialogResult.Yes)
 		            {
 		            	// Deletes the old beam's rows from curRow onward. It stops at the trailing
-		            	// placeholder row, or once at least two rows are removed and the next row
-		            	// starts a new beam, meaning its first cell is not empty. A single-row
-		            	// beam still loses the row below it unless that row is the placeholder.
+		            	// placeholder row, or once at least one row is removed and the next row
+		            	// starts a new beam, meaning its first cell is not empty.
 		            	int kk=0;
 		            	while(true)
 		            	{
@@ -159,7 +158,7 @@ namespace UI
 		            		dgv.Rows.RemoveAt(curRow);
 		            		kk++;
 		            		if (dgv[0, curRow].Value != null && (string)dgv[0, curRow].Value != "")
-		            			if(kk>=2) break;
+		            			if(kk>=1) break;
 		            	}
 		            	// Blank rows, one per incoming record, are made at curRow, and the records
 		            	// are then written into them in place.
@@ -488,6 +487,7 @@ namespace UI
 		    dgv=(DataGridView)sender;
 			curRow=e.RowIndex;
 		    curCol=e.ColumnIndex;
+			if (curRow < 0) return;
 
 			// Column 0 with a tagged row opens the beam form on a deep copy of the tag, so edits
 			// there do not change the stored row until it is imported again. boo_New false lets
@@ -513,12 +513,12 @@ namespace UI
 		    	// and can only be raised by the first ';' field of TuFile, never lowered below 45.
 		    	String[] ssDD=new String[7];
 		    	ssDD[0]=dgv["截面尺寸", curRow].Value.ToString();
-		    	ssDD[1]=dgv["上部通长", curRow].Value.ToString();
-		    	ssDD[2]=dgv["下部通长", curRow].Value.ToString();
-		    	ssDD[3]=dgv["梁顶标高", curRow].Value.ToString();
+		    	ssDD[1]=Convert.ToString(dgv["上部通长", curRow].Value);
+		    	ssDD[2]=Convert.ToString(dgv["下部通长", curRow].Value);
+		    	ssDD[3]=Convert.ToString(dgv["梁顶标高", curRow].Value);
 		    	ssDD[4]="45";
 		    	ssDD[5]=curRow+"";
-		    	ssDD[6]=dgv["梁编号", curRow].Value.ToString();
+		    	ssDD[6]=Convert.ToString(dgv["梁编号", curRow].Value);
 		    	if(dgv["Number8", curRow].Value != null  && dgv["Number8", curRow].Value.ToString() !="" )
 		    	{
 		    		String st=dgv["Number8", curRow].Value.ToString();
