@@ -190,9 +190,10 @@ namespace UI
                 }
 
             }
-            catch
+            catch (Exception ex)
             {
-
+                // The minute's backup (timer1_Tick) stays silent, as its own catch is.
+                if (bc_bf != E_Json.Bak_file) MessageBox.Show(ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
         }
         /// <summary>
@@ -411,6 +412,22 @@ namespace UI
         {
             if (lis_xml.Count == 0 && lis_dir.Count == 0) return;
             level++;
+            if (level == 0)
+            {
+                for (int j = 0; j < lis_dir.Count; j++)
+                {
+                    if (lis_dir[j].LastIndexOf("\\") == 0)
+                    {
+                        XmlNode newXmlNode = xmlDoc.CreateNode(XmlNodeType.Element, "TreeNodes", "");
+                        XmlAttribute xmllt = xmlDoc.CreateAttribute("key");
+                        xmllt.Value = lis_dir[j].Substring(1);
+                        newXmlNode.Attributes.Append(xmllt);
+                        documentElement.AppendChild(newXmlNode);
+                        lis_dir.RemoveAt(j);
+                        j--;
+                    }
+                }
+            }
             string str = "";
             for (int i = 0; i < documentElement.ChildNodes.Count; i++)
             {
