@@ -96,7 +96,8 @@ namespace UI
                 {
                     for (int i = 0; i <= dataGridView1.RowCount - 2; i++)
                     {
-                        if (dgv[SelectedCol, i].Value == null || dgv[SelectedCol, i].Value.ToString() == "" || float.Parse(dgv[SelectedCol, i].Value.ToString()) != float.Parse(comboBox1.SelectedItem.ToString()))
+                        float cv, sv;
+                        if (dgv[SelectedCol, i].Value == null || dgv[SelectedCol, i].Value.ToString() == "" || (float.TryParse(dgv[SelectedCol, i].Value.ToString(), out cv) && float.TryParse(comboBox1.SelectedItem.ToString(), out sv) ? cv != sv : dgv[SelectedCol, i].Value.ToString() != comboBox1.SelectedItem.ToString()))
                         {
                             dgv.Rows[i].Visible = false;
                         }
@@ -220,7 +221,8 @@ namespace UI
             {
                 for (int i = dgv.RowCount - 1; i >= 0; i--)
                 {
-                    if (dgv[q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x134A), i].Value != null && int.Parse(dgv[q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x134A), i].Value.ToString()) == 0)
+                    int n;
+                    if (dgv[q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x134A), i].Value != null && int.TryParse(dgv[q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(0x134A), i].Value.ToString(), out n) && n == 0)
                     {
                         dgv.Rows.Remove(dgv.Rows[i]);
                     }
