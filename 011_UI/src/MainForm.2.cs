@@ -250,7 +250,7 @@ namespace UI
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         void dataGridView_CellDoubleClick(object sender, DataGridViewCellEventArgs e)
         {
-            if (curRow > -1 && currentGrid.Columns[e.ColumnIndex].Name == DataGridColumnName.Diagram_Column_Name && "" + currentGrid[DataGridColumnName.Diagram_Column, curRow].Value != "")
+            if (curRow > -1 && e.ColumnIndex > -1 && currentGrid.Columns[e.ColumnIndex].Name == DataGridColumnName.Diagram_Column_Name && "" + currentGrid[DataGridColumnName.Diagram_Column, curRow].Value != "")
             {
                 List_diagram ld;
                 if (formDiagram == null || formDiagram.IsDisposed)
