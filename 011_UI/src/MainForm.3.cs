@@ -22,7 +22,7 @@ namespace UI
             // The loop stops before the last row, matching the guard above.
             for (int h = 0; h < DetailGrid.RowCount - 1; h++)
             {
-                if (DetailGrid["构件数量", h].Value != null)
+                if (DetailGrid["构件数量", h].Value != null && DetailGrid["构件重量", h].Value != null)
                 {
                     // Only weights containing "*" are cleared; other weights stay.
                     if (DetailGrid["构件重量", h].Value.ToString().Contains("*"))
@@ -435,10 +435,11 @@ namespace UI
                 if (DetailGrid == null) return;
                 string ldbh_1 = "";
                 string ldmc_1 = "";
-                string[] list = null;
+                string[] list = new string[3];
                 if (label_lbmc.Text != "当前明细表")
                 {
                     list = label_lbmc.Text.Split('》');
+                    if (list.Length < 3) Array.Resize(ref list, 3);
                     ldmc_1 = "项目名称：" + list[0] + "  施工部位：" + list[1] + "  编制人：" + list[2];
                 }
                 if (tabControl1.SelectedTab.Name != "汇总表")
