@@ -187,8 +187,14 @@ namespace UI
 				// Ratio of new length to old, e.g. 6000 edited to 9000 gives 1.5, so a cell of
 				// 12.4 becomes 18.6. pendingIndex then takes the new length, so the next edit
 				// scales from it.
-				float rate = float.Parse( generalGrid[ci,ri].Value.ToString())/pendingIndex;
-				pendingIndex = int.Parse( generalGrid[ci,ri].Value.ToString());
+				int newLength;
+				if (!int.TryParse(generalGrid[ci,ri].Value.ToString(), out newLength))
+				{
+					upCell=true;
+					return;
+				}
+				float rate = (float)newLength/pendingIndex;
+				pendingIndex = newLength;
 				for(int i=4;i<generalGrid.ColumnCount;i++)
 				{
 					if(generalGrid[i,ri].Value!=null&&generalGrid[i,ri].Value.ToString()!="")
