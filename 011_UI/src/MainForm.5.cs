@@ -119,8 +119,8 @@ namespace UI
 				global::System.Drawing.SolidBrush brush = new global::System.Drawing.SolidBrush(this.diagramGrid.GridColor);
 				global::System.Drawing.Pen pen = new global::System.Drawing.Pen(brush, 1f);
 				global::System.Drawing.BufferedGraphicsContext current = global::System.Drawing.BufferedGraphicsManager.Current;
-				// The off-screen buffer covers only this cell, so the diagram is drawn at 0,0 in
-				// cell coordinates and then rendered onto the grid's graphics in one step.
+				// The off-screen buffer covers only this cell but keeps grid coordinates, so the
+				// diagram is drawn at the cell's origin and then rendered onto the grid's graphics in one step.
 				global::System.Drawing.BufferedGraphics bufferedGraphics = current.Allocate(e.Graphics, e.CellBounds);
 				// The frame is shifted one pixel up and left so it lies on the grid lines rather
 				// than inside the cell.
@@ -138,7 +138,7 @@ namespace UI
 				// The template is scaled to 0.8 before drawing so that it fits inside the row
 				// height.
 				list_diagram.ChangeBili(0.8);
-				list_diagram.DiagramPaint(bufferedGraphics.Graphics, 0, 0, false);
+				list_diagram.DiagramPaint(bufferedGraphics.Graphics, e.CellBounds.X, e.CellBounds.Y, false);
 				bufferedGraphics.Render(e.Graphics);
 				bufferedGraphics.Dispose();
 				// Setting Handled stops the grid from painting the cell text over the diagram just
