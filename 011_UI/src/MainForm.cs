@@ -381,6 +381,7 @@ namespace UI
         /// </summary>
         void GetValue()
         {
+            setPath = Application.StartupPath + "\\Ejin\\GlobalSetup\\";
             obj = essInfo.XmlDeserialize(Application.StartupPath + "\\Ejin\\GlobalSetup\\EssInfo.set"); //读取保存在EssInfo.set中的数据
             if (obj != null)
             {
