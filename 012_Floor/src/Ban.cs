@@ -421,7 +421,7 @@ namespace Floor
                                     // The second part's length is rounded to a multiple of bjcdqz:
                                     // add 0.1 to the quotient, round, then multiply. Example: 2450
                                     // with bjcdqz 100 gives 24.6, rounded to 25, so 2500.
-                                    row[1] = ((int)Math.Round((((anchorage[0] + anchorage[1]) + double.Parse(dgv[columns[6 + j], i].Value.ToString())) / ((double)f_setup.bjcdqz) + 0.1)) * f_setup.bjcdqz);
+                                    row[1] = ((int)Math.Round((((anchorage[2 * j] + anchorage[1 + (2 * j)]) + double.Parse(dgv[columns[6 + j], i].Value.ToString())) / ((double)f_setup.bjcdqz) + 0.1)) * f_setup.bjcdqz);
                                     row[2] = gg1;
                                     row[3] = dybh;
                                     if (gjsl > 1)
@@ -572,7 +572,10 @@ namespace Floor
                             // Length = span + twice fbjdj + one fbjcdqz, rounded by met.ceiling to
                             // a multiple of fbjcdqz.
                             xcd = met.ceiling((double)((int.Parse(dgv[columns[1 + (3 * j)], i].Value.ToString()) + (f_setup.fbjdj * 2)) + f_setup.fbjcdqz), f_setup.fbjcdqz);
-                            gs1 = (int)Math.Round((double)(((double.Parse(dgv[columns[3 - (3 * j)], i].Value.ToString()) - bjqd) / ((double)jj) + 1.0)+g_setup.gssrsz));
+                            if (dgv[columns[3 - (3 * j)], i].Value.ToString() != "F")
+                            {
+                                gs1 = (int)Math.Round((double)(((double.Parse(dgv[columns[3 - (3 * j)], i].Value.ToString()) - bjqd) / ((double)jj) + 1.0)+g_setup.gssrsz));
+                            }
                             if ((dgv[columns[5 - (3 * j)], i].Value != null) && (dgv[columns[5 - (3 * j)], i].Value.ToString() != "F"))
                             {
                                 gs2 =(int)Math.Round((double)(((double.Parse(dgv[columns[5 - (3 * j)], i].Value.ToString()) - bjqd) / ((double)jj) + 1.0)+g_setup.gssrsz));
@@ -744,7 +747,7 @@ namespace Floor
                         // spacing.
                         if (dgv["d", i].Value.ToString().Contains("E"))
                         {
-                            row[5] = "@" + spacing + "||0-0-" + dgv["jtxs", i].Value.ToString() + "-0||";
+                            row[5] = "@" + spacing + "||0-0-" + Convert.ToString(dgv["jtxs", i].Value) + "-0||";
                         }
                         else if ((dgv["jtxs", i].Value != null) && (dgv["jtxs", i].Value.ToString() != ""))
                         {
