@@ -35,6 +35,7 @@ namespace Floor
                         xy[0 + 2 * i] = xyz[i];
                         xyz = cad.ClickSelectPoint(xyz, axis[i] + "轴分布筋终止范围(Esc结束)");
                         xy[1 + 2 * i] = xyz[i];
+                        if (xy[1 + 2 * i] < xy[2 * i]) { double t = xy[2 * i]; xy[2 * i] = xy[1 + 2 * i]; xy[1 + 2 * i] = t; }
                     }
                 }
                 catch (Exception) { break; }
@@ -243,7 +244,7 @@ namespace Floor
                             if (dgv["xpj", i].Value == null || dgv["xpj", i].Value.ToString() == "") continue;
                             if (dgv["bz", i].Value.ToString() == "板分布筋" && (string)dgv["xpj", i].Value == pj)
                             {
-                                if (int.Parse(dgv["xb", i].Value.ToString()) == met.ceiling(xy[2] - xy[1], 5) && int.Parse(dgv["yb", i].Value.ToString()) == met.ceiling(xy[6] - xy[5], 5))
+                                if (int.Parse(dgv["xb", i].Value.ToString()) == met.ceiling(Math.Abs(xy[2] - xy[1]), 5) && int.Parse(dgv["yb", i].Value.ToString()) == met.ceiling(Math.Abs(xy[6] - xy[5]), 5))
                                 {
                                     bianhao = dgv["bjlxh", i].Value.ToString();
                                     dgv["gs", i].Value = int.Parse(dgv["gs", i].Value.ToString()) + 1;
