@@ -206,7 +206,7 @@ namespace Floor
         {
             // Each read rebuilds has_zdybh and rewrites the entries of _zdybh in place. The first
             // space or colon found in an entry becomes the target of Replace, so every occurrence
-            // of that character in the entry is changed to ":".
+            // of that character in the entry is changed to a space.
             get
             {
                 try
@@ -225,7 +225,7 @@ namespace Floor
                             {
                                 // Replace acts on every occurrence of the found character, not
                                 // only the one at index kg1.
-                                _zdybh[i] = _zdybh[i].Replace(_zdybh[i].Substring(kg1, 1), ":");
+                                _zdybh[i] = _zdybh[i].Replace(_zdybh[i].Substring(kg1, 1), " ");
                             }
                             // Entries are split on spaces after the replacement. The first part
                             // becomes the key, and an optional third part is appended to the value
