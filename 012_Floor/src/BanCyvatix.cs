@@ -96,16 +96,16 @@ namespace Floor
                             else
                             {
                                 xcoordinate = (List<double>)allData[0];
-                                // Coordinates come in edge pairs, so each list must be non-empty
-                                // and of even length. The segment maths below reads the first two
+                                // Coordinates come in edge pairs, so each list must hold at least
+                                // two pairs and be of even length. The segment maths below reads the first two
                                 // and last two entries.
-                                if (xcoordinate.Count == 0 || xcoordinate.Count % 2 > 0)
+                                if (xcoordinate.Count < 4 || xcoordinate.Count % 2 > 0)
                                 {
                                     biaozhu = "提取数据出错_02！";
                                     break;
                                 }
                                 ycoordinate = (List<double>)allData[1];
-                                if (ycoordinate.Count == 0 || ycoordinate.Count % 2 > 0)
+                                if (ycoordinate.Count < 4 || ycoordinate.Count % 2 > 0)
                                 {
                                     biaozhu = "提取数据出错_03！";
                                     break;
@@ -129,7 +129,14 @@ namespace Floor
                             int enzheng = f_setup.lqcc_4d == true ? 4 : 20;
                             for (int u = 0; u < 2; u++)
                             {
-                                pt = cad.ClickSelectPoint(rebarlayername[u] + "等级号");
+                                try
+                                {
+                                    pt = cad.ClickSelectPoint(rebarlayername[u] + "等级号");
+                                }
+                                catch
+                                {
+                                    break;
+                                }
                                 list.Add(pt[u]);
                                 for (int y = 1; y < enzheng; y++)
                                 {
@@ -156,7 +163,7 @@ namespace Floor
                                 MessageBox.Show("取得【是】？亲，本命令是在“配筋图”图层里总共取得2个坐标。" + "\r\n\r\n" + "   请重新取得边界线坐标！");
                                 break;
                             }
-                            else if ((count - 1) % 2 > 0 || list[0] % 2 > 0)
+                            else if ((count - 1) % 2 > 0 || list[0] % 2 > 0 || list[0] < 4 || count - 1 - list[0] < 4)
                             {
                                 MessageBox.Show("本次求得坐标返回数据有误，均为奇数个。" + "\r\n" + "把点错啦。重新来过吧。" + "\r\n" + "点对了才是两两配套一对一对的哦。请您重新取得边界线坐标！");
                                 break;

@@ -417,13 +417,13 @@ namespace Floor
 						break;
 					}
 					xCoords = (List<double>)floorData[0];
-					if (xCoords.Count == 0 || xCoords.Count % 2 > 0)
+					if (xCoords.Count < 4 || xCoords.Count % 2 > 0)
 					{
 						message = q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(6018);
 						break;
 					}
 					yCoords = (List<double>)floorData[1];
-					if (yCoords.Count == 0 || yCoords.Count % 2 > 0)
+					if (yCoords.Count < 4 || yCoords.Count % 2 > 0)
 					{
 						message = q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(6046);
 						break;
@@ -446,7 +446,14 @@ namespace Floor
 					}
 					for (int j = 0; j < 2; j++)
 					{
-						point = this.cad.ClickSelectPoint(axisPrompts[j] + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(6074));
+						try
+						{
+							point = this.cad.ClickSelectPoint(axisPrompts[j] + q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(6074));
+						}
+						catch
+						{
+							break;
+						}
 						// Only the coordinate for the current axis is kept: X for the first pass,
 						// Y for the second.
 						picked.Add(point[j]);
@@ -485,6 +492,11 @@ namespace Floor
 					for (int j = xCoords.Count + 1; j < picked.Count; j++)
 					{
 						yCoords.Add(picked[j]);
+					}
+					if (xCoords.Count < 4 || yCoords.Count < 4)
+					{
+						MessageBox.Show(q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(6122));
+						break;
 					}
 				}
 				int xCount = xCoords.Count;
@@ -683,21 +695,27 @@ namespace Floor
 			double[] pts = new double[8];
             // Bars in the position matching this code get their hooks turned the other way.
             int side = 1; if (bw == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(266)) { side = -1; }
-			// Angles past half a turn are mirrored into 0 to pi so a single threshold can tell
+			// Angles are folded into 0 to a quarter turn so a single threshold can tell
 			// horizontal from vertical.
 			if (hd > 3.141592653589793)
 			{
 				hd = Math.Abs(hd - 6.283185307179586);
 			}
+			if (hd > 1.5707963267948966)
+			{
+				hd = 3.141592653589793 - hd;
+			}
 			// Below about 45 degrees the bar is treated as horizontal. The ends are set in by the
 			// deductions and the hooks drop perpendicular.
 			if (hd < 0.79)
 			{
-				pts[0] = p0[0] + (double)zkj;
+				// A bar picked right to left is set in towards its left end.
+				int dir = (p1[0] < p0[0]) ? -1 : 1;
+				pts[0] = p0[0] + (double)zkj * dir;
 				pts[1] = p0[1] - (double)zw * (double)side;
 				pts[2] = pts[0];
 				pts[3] = p0[1];
-				pts[4] = p1[0] - (double)ykj;
+				pts[4] = p1[0] - (double)ykj * dir;
 				// In orthogonal mode the far end keeps the start's Y so the bar is drawn straight.
 				pts[5] = (fzjb ? p1[1] : pts[3]);
 				pts[6] = pts[4];
