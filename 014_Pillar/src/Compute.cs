@@ -140,7 +140,7 @@ namespace Pillar
                             {
                                 if (zhu.gjfl == "转换柱" || zhu.gjfl == "芯柱" || zhu.gjfl == "梁上柱" || zhu.gjfl == "剪力墙上柱")
                                 {
-                                    if (zhu.zdcj != "")
+                                    if (zhu.zdcj != "" && zhu.jiaojin != "")
                                         zhujin.louceng_chajin(ref dt2, "角筋根数");
 
                                     if (zhu.jiaojin != "")
