@@ -62,7 +62,7 @@ namespace Pillar
         #region
         public void NewTable()
         {
-            string[] Title = { "角筋", "全截\n面数量", "B边\n数量", "H边\n数量", "B边支承\n钢筋数量", "H边支承\n钢筋数量", "侧筋", "截筋方式", "截筋\nB边开H边", "截筋长度" };
+            string[] Title = { "角筋", "全截\n面数量", "H边\n数量", "B边支承\n钢筋数量", "H边支承\n钢筋数量", "指定\n名称", "侧筋", "截筋方式", "截筋\nB边开H边", "截筋长度" };
             int[] titleWidth = { 50, 50, 50, 50, 50, 50, 50, 70, 70, 40 };
             // These names are both the grid column names and the main table column names used when
             // reading and writing back.
@@ -327,7 +327,9 @@ namespace Pillar
             int[] cdzdcjlb = new int[zhjgs];
             if (zdcj != "")
             {
-                List<string> zdcj_list = IntTextSignSplit(zdcj);
+                // Side bars are stored as "n#" or "a-b#", with nothing after the "#".
+                List<string> zdcj_list = new List<string>();
+                for (Match m = Regex.Match(zdcj, @"[0-9]+-[0-9]+#|[0-9]+#"); m.Success; m = m.NextMatch()) zdcj_list.Add(m.Value);
                 int pythouge = 0, zhuangjinhao = 0, zjcj_index1 = 0, zjcj_index2 = 0;
                 for (int i = 0; i < zdcj_list.Count; i++)
                 {
@@ -399,6 +401,7 @@ namespace Pillar
         public void kz_huoquzhujinshuju()
         {
             zhjgg.Clear();
+            tzhgg = new List<string>();
             //1、角筋
             string jj = met.gjgg(jiaojin);
             //3、生成B边、H边排序列表
@@ -422,7 +425,7 @@ namespace Pillar
             zhjgg.Add(jj);
             zhongbuzhujinpailie(Hce, 2);//H边
             // Only a stored string longer than 18 characters is parsed, and the adjusted list is
-            // taken only when its count equals zhjgs; otherwise tzhgg keeps its earlier value.
+            // taken only when its count equals zhjgs; otherwise tzhgg stays empty.
             if (tzhzj.Length > 18)
             {
                 List<string> lb_tzhzj = TextIntSplit(tzhzj);
@@ -488,9 +491,8 @@ namespace Pillar
         private List<string> IntTextSignSplit(string txt)
         {
             List<string> zijiao6 = new List<string>();
-            // Accepts either "a-b#n" anywhere or "a#n" only at the very start of the text, so
-            // single entries after the first are matched only as part of a range pattern.
-            Regex aRegex = new Regex(@"[0-9]+[-]+[0-9]+[#]+[0-9]+|^[0-9]+[#]+[0-9]+");//B1C1A1 
+            // Accepts either "a-b#n" or "a#n" anywhere in the text.
+            Regex aRegex = new Regex(@"[0-9]+[-]+[0-9]+[#]+[0-9]+|[0-9]+[#]+[0-9]+");//B1C1A1 
             for (Match m = aRegex.Match(txt); m.Success; m = m.NextMatch())
             {
                 zijiao6.Add(m.Value);
@@ -517,6 +519,7 @@ namespace Pillar
             bool sfbc = true;
             bool sfjt = false;
             bool sfjt2 = false;
+            bool bmr = true, hmr = true;
             // RowCount - 1 skips the grid's trailing new-row line.
             for (int i = 0; i < dataGridView1.RowCount - 1; i++)
             {
@@ -532,15 +535,17 @@ namespace Pillar
                 {
                     bguanhgui.Add(dataGridView1["bczc", i].Value.ToString());
                     Bgs.Add(dataGridView1["bczc", i].Value.ToString());
+                    if (dataGridView1["bczc", i].Value.ToString() != ("" + dgv[i % 2 == 0 ? "底部节点设置" : "顶部节点设置", dqhs].Value)) bmr = false;
                 }
                 if (dataGridView1["sczc", i].Value != null)
                 {
                     hguanhgui.Add(dataGridView1["sczc", i].Value.ToString());
                     Hgs.Add(dataGridView1["sczc", i].Value.ToString());
+                    if (dataGridView1["sczc", i].Value.ToString() != ("" + dgv[i % 2 == 0 ? "底部节点设置" : "顶部节点设置", dqhs].Value)) hmr = false;
                 }
-                // Named bars need a value of at least two characters to be kept; each becomes
+                // Named bars need a non-empty value to be kept; each becomes
                 // "row#value" with a 1-based row.
-                if (dataGridView1["ZJZDMC", i].Value != null && dataGridView1["ZJZDMC", i].Value.ToString().Length > 1)
+                if (dataGridView1["ZJZDMC", i].Value != null && dataGridView1["ZJZDMC", i].Value.ToString().Length > 0)
                 {
                     zdm.Add((i + 1) + "#" + dataGridView1["ZJZDMC", i].Value.ToString());
 
@@ -564,12 +569,15 @@ namespace Pillar
             }
             //输出 桩截面角筋所有界面一样则独立输出,输出Bbz,Hbz若等于Bhg/Hgs则不输出
             if (!sfbc && zjj.Count == zhjgs) dgv["ZJGZC", dqhs].Value = string.Join("+", zjj);
-            // Support lists are written back only when they hold more than two distinct values and
-            // one entry per bar, so the default two-value alternation is not stored.
-            if (bguanhgui.Count > 2 && Bgs.Count == zhjgs) dgv["bczc", dqhs].Value = string.Join("+", Bgs);
-            if (hguanhgui.Count > 2 && Hgs.Count == zhjgs) dgv["sczc", dqhs].Value = string.Join("+", Hgs);
+            // Support lists are written back only when they differ from the default two-value
+            // alternation and hold one entry per bar, so the default is not stored.
+            if ((bguanhgui.Count > 2 || !bmr) && Bgs.Count == zhjgs) dgv["bczc", dqhs].Value = string.Join("+", Bgs);
+            if ((hguanhgui.Count > 2 || !hmr) && Hgs.Count == zhjgs) dgv["sczc", dqhs].Value = string.Join("+", Hgs);
+            // A list this window wrote ("n#...") is cleared when its marks are all removed.
             if (zdm.Count > 0) dgv["ZJZDMC", dqhs].Value = string.Join("+", zdm);
+            else if (zdmw.Contains("#")) dgv["ZJZDMC", dqhs].Value = "";
             if (ceijin.Count > 0) dgv["ZJCJCJ", dqhs].Value = string.Join("+", ceijin);
+            else if (zdcj.Contains("#")) dgv["ZJCJCJ", dqhs].Value = "";
             if (sfjt && jtff.Count == zhjgs) dgv["GYD_ZJJTBL", dqhs].Value = string.Join("+", jtff);
             if (sfjt2 && jtzj.Count == zhjgs) dgv["GYD_ZJJTBH", dqhs].Value = string.Join("+", jtzj);
             // Clearing the grid after writing means the form must be reloaded with 查看数据 before
