@@ -301,9 +301,9 @@ namespace Pillar
                 m = Regex.Match(gjsj, s);
                 // Both dimensions are reduced by cover on each side, and the third number is the
                 // multiplier for the count.
-                ss[1] = "" + (int.Parse(m.Groups[0].Value) - p_setup.azbhc * 2);
-                ss[2] = "" + (int.Parse(m.Groups[1].Value) - p_setup.azbhc * 2);
-                ss[3] = m.Groups[2].Value;
+                ss[1] = "" + (int.Parse(m.Groups[1].Value) - p_setup.azbhc * 2);
+                ss[2] = "" + (int.Parse(m.Groups[2].Value) - p_setup.azbhc * 2);
+                ss[3] = m.Groups[3].Value;
                 if (gjsj.Contains("矩")) ss[4] = ("拉筋");
                 else if (gjsj.Contains("抗扭")) ss[4] = ("梁侧抗扭");
                 else if (gjsj.Contains("腰筋"))
@@ -316,8 +316,8 @@ namespace Pillar
             {
                 s = @"B8@\s*(\d+)\s*,\s*(\d+)";
                 m = Regex.Match(gjsj, s);
-                ss[1] = "" + (int.Parse(m.Groups[0].Value) - p_setup.lgbhc * 2);
-                ss[3] = m.Groups[1].Value;
+                ss[1] = "" + (int.Parse(m.Groups[1].Value) - p_setup.lgbhc * 2);
+                ss[3] = m.Groups[2].Value;
                 ss[4] = ("短边拉筋");
             }
             return ss;
