@@ -102,7 +102,7 @@ namespace Floor
                 dgv.MouseDown += new System.Windows.Forms.MouseEventHandler(this.dataGridView_MouseDown);
                 dgv.ColumnHeaderMouseClick += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.dataGridView2_ColumnHeaderMouseClick);
                 if (met.TextToInt(g_setup.dszdbc) > 0)
-                    timer1.Interval = (met.TextToInt(g_setup.dszdbc) - 1) * 60000;
+                    timer1.Interval = Math.Max(1, met.TextToInt(g_setup.dszdbc) - 1) * 60000;
                 else
                     timer1.Enabled = false;
                 object Temp = met.BinaryDeserialize(EssInfo.dqszPath + "\\Floor_data.ini");
@@ -250,6 +250,7 @@ namespace Floor
             }
             f_setup.xm_bw = fileName;
             this.Text = f_setup.xm_bw;
+            temp.Clear();
             this.SaveTemp();
             this.tButton_undo.Enabled = false;
             this.tButton_rework.Enabled = false;

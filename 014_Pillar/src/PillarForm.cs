@@ -71,7 +71,7 @@ namespace Pillar
             dgv.CellMouseDown += new DataGridViewCellMouseEventHandler(dataGridView_CellMouseDown);
             dgv.MouseDown += new MouseEventHandler(dataGridView_MouseDown);
 
-            if (met.TextToInt(g_setup.dszdbc) > 0) { timer1.Interval = (met.TextToInt(g_setup.dszdbc) - 1) * 60000; }
+            if (met.TextToInt(g_setup.dszdbc) > 0) { timer1.Interval = Math.Max(1, met.TextToInt(g_setup.dszdbc) - 1) * 60000; }
             else timer1.Enabled = false;
 
             //读取配置
@@ -403,6 +403,11 @@ namespace Pillar
                 met.DataTableToDataGridView((DataTable)met.BinaryDeserialize(path), dgv);
                 p_setup.xm_bw = path;
                 this.Text = p_setup.xm_bw;
+                temp.Clear();
+                undo = 0;
+                SaveTemp();
+                tButton_undo.Enabled = false;
+                tButton_rework.Enabled = false;
                 dataGridView1.CellValueChanged += new DataGridViewCellEventHandler(dataGridView1_CellValueChanged);
             }
 
