@@ -510,12 +510,11 @@ namespace Pillar
             bool flag = false;
             for (int i = 0; i < array.Length; i++)
             {
-                string text2 = array[i].Substring(0, array[i].Length - 1);
-                text2 = text2.Replace("(", "");
-                if (a.Equals(text2))
+                string text2 = array[i].Replace("(", "");
+                int num2;
+                if (text2.StartsWith(a, StringComparison.Ordinal) && (!char.IsDigit(a[a.Length - 1]) || text2.Length == a.Length + 1) && int.TryParse(text2.Substring(a.Length), out num2))
                 {
                     int num = int.Parse(shuju.Substring(shuju.Length - 1));
-                    int num2 = int.Parse(array[i].Substring(array[i].Length - 1));
                     array[i] = "(" + a + (num + num2).ToString();
                     flag = true;
                     break;
