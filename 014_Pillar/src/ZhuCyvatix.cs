@@ -682,9 +682,9 @@ namespace Pillar
                 if (dt1.Rows[i]["jthz"].ToString().Contains("V"))
                 {
                     dr[6] = "#F4FA58";
-                    // This takes the joint text from its third character on, so jthz must hold at
-                    // least two characters.
-                    string sjt = dt1.Rows[i]["jthz"].ToString().Substring(2);
+                    // This takes the joint text from its third character on. A text of two
+                    // characters or fewer gives an empty string.
+                    string sjt = dt1.Rows[i]["jthz"].ToString().Length > 2 ? dt1.Rows[i]["jthz"].ToString().Substring(2) : "";
                     // A tail longer than p_setup.wmccyfs switches the row text to the "wmsht" form
                     // and turns the colour white.
                     if ((int)dt1.Rows[i]["dw"] > p_setup.wmccyfs)
