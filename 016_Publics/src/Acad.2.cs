@@ -41,8 +41,8 @@ namespace Publics
                 double HUDU = c_Line.Angle;//定义文字的角度
 
                 DataTable dt = new DataTable();
-                dt.Columns.Add("X值");
-                dt.Columns.Add("Y值");
+                dt.Columns.Add("X值", typeof(double));
+                dt.Columns.Add("Y值", typeof(double));
                 dt.Columns.Add("X2");
                 dt.Columns.Add("Y2");
                 dt.Columns.Add("管长");
@@ -63,8 +63,8 @@ namespace Publics
                     c_Line.Color = color;
                 }
 
-                // These columns were added without a type, so they hold strings and the sort
-                // compares text. For example, "100" sorts before "20".
+                // The X and Y columns are typed as double, so the sort compares numbers. For
+                // example, 20 sorts before 100.
                 dt.DefaultView.Sort = orderField + " ASC";
                 DataTable newDt = dt.DefaultView.ToTable();
 
@@ -105,17 +105,17 @@ namespace Publics
                 double hdabs = HUDU;
                 // These two steps fold the chord angle into the range 0 to 90 degrees.
                 if (hdabs > Math.PI) hdabs = hdabs - Math.PI;
-                if (hdabs > Math.PI / 2) hdabs = hdabs - Math.PI / 2;//20181007更新  将弦的角度绝对值控制在0-90度之间
+                if (hdabs > Math.PI / 2) hdabs = Math.PI - hdabs;//20181007更新  将弦的角度绝对值控制在0-90度之间
                 string orderField = "X值";
-                if (hdabs > Math.PI / 2) orderField = "Y值";
+                if (hdabs < Math.PI / 4) orderField = "Y值";
 
                 // A chord pointing left, between 90 and 270 degrees, is turned by 180 degrees so
                 // the label text reads left to right.
                 if (HUDU > Math.PI / 2 && HUDU < 3 * Math.PI / 2) HUDU = HUDU - Math.PI;//20181007更新  将弦长方向控制在水平向右
 
                 DataTable dt = new DataTable();
-                dt.Columns.Add("X值");
-                dt.Columns.Add("Y值");
+                dt.Columns.Add("X值", typeof(double));
+                dt.Columns.Add("Y值", typeof(double));
                 dt.Columns.Add("X2");
                 dt.Columns.Add("Y2");
                 dt.Columns.Add("管长");
@@ -266,6 +266,7 @@ namespace Publics
                 row["ID"] = i;
                 dt.Rows.Add(row);
             }
+            if (NumEnt == 0) return count;
             //文字半径
             int r = (int)c_Text.Height / 2;
             #region 将数据表按编号排序
@@ -392,7 +393,7 @@ namespace Publics
                                 polypoint[0] = pt1[0] - 500;
                                 // The first marker sits a + width/2 from the start point. Each
                                 // marker is 1000 long and centred on the start line.
-                                polypoint[1] = pt1[1] + a + width / 2 + daxiao * k;
+                                polypoint[1] = pt1[1] + (pt2[1] >= pt1[1] ? 1 : -1) * (a + width / 2 + daxiao * k);
                                 polypoint[2] = pt1[0];
                                 polypoint[3] = polypoint[1];
                                 polypoint[4] = pt1[0] + 500;
@@ -401,7 +402,7 @@ namespace Publics
                             else
                             {
                                 //加入竖着的步进符号
-                                polypoint[0] = pt1[0] + a + width / 2 + daxiao * k;
+                                polypoint[0] = pt1[0] + (pt2[0] >= pt1[0] ? 1 : -1) * (a + width / 2 + daxiao * k);
                                 polypoint[1] = pt1[1] - 500;
                                 polypoint[2] = polypoint[0];
                                 polypoint[3] = pt1[1];
