@@ -251,7 +251,7 @@ namespace Publics
 					}
 					else
 					{
-						bool flag3 = selectionSets[j].ObjectName == "AcDbPoint";
+						bool flag3 = selectionSets[j].ObjectName != "AcDbPoint";
 						if (flag3)
 						{
 							ToCAD.Entity entity = selectionSets[j];
