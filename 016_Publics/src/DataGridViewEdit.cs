@@ -84,7 +84,7 @@ namespace Publics
             DataRow dr0 = dtCpyCell.NewRow();
             for (int j = 0; j < columns.Length; j++)
             {
-                dr0[columns[j]] = "0";
+                dr0[columns[j]] = "1";
             }
             dtCpyCell.Rows.Add(dr0);
 
@@ -167,11 +167,11 @@ namespace Publics
                             dgv[i, pasteRowIndex + j - 1].Value = copyTable.Rows[j][i].ToString();
                             dgv[i, (pasteRowIndex + j - 1)].Selected = true;
 
-                            // Row height is corrected once per row, after its last column is
+                            // Row height is corrected once per row, after its Remark3 is
                             // written. Remark3 is read as "height;...", and the height is the
                             // first field but never below 44. For example, "60;44" gives 60 and
                             // "30;44" gives 44.
-                            if (i == copyTable.Columns.Count - 1)
+                            if (i == copyTable.Columns.IndexOf("Remark3"))
                             {
                                 string sectionShapeCode = (string)dgv["Remark3", pasteRowIndex + j - 1].Value;
                                 //行高修正
