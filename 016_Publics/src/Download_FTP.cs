@@ -82,6 +82,11 @@ namespace Publics
                if (errorTimes == 0)
                {
                    errorTimes += 1;
+                   if (outputStream != null)
+                   {
+                       outputStream.Close();
+                       outputStream = null;
+                   }
                    Thread.Sleep(2000);
                    Download();
                }
