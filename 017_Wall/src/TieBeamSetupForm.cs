@@ -339,8 +339,8 @@ namespace Wall
         {
             // Every numeric field goes through Parse with no check, so an empty or non-numeric
             // entry throws here and stops the dialog from closing. The grade box's items are text
-            // labels, so picking one makes this parse fail.
-            this.tb_setup.kzdj = Int32.Parse(this.comboBox_kzdj.Text);
+            // labels, so a picked grade is stored by its position in the list.
+            this.tb_setup.kzdj = (this.comboBox_kzdj.SelectedIndex >= 0) ? (this.comboBox_kzdj.SelectedIndex + 1) : Int32.Parse(this.comboBox_kzdj.Text);
             this.tb_setup.tqd = this.comboBox_tqd.Text;
             this.tb_setup.mgcs = this.textBox_mgcs.Text;
             this.tb_setup.djxs = float.Parse(this.comboBox_djxs.Text);
