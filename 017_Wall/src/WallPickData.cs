@@ -688,7 +688,7 @@ namespace Wall
             string[] pp = { p[0], p.Length > 1 ? p[1] : p[0] };
             for (int i = 0; i < 2; i++)
             {
-                if (vs[i].Contains("d"))
+                if (vs[i].Contains("d") && !vs[i].Contains("mgcd"))
                 {
                     // A "d" suffix scales the number in front of it by met.gjzj of that end's bar
                     // and truncates the result to int.
@@ -696,7 +696,7 @@ namespace Wall
                 }
                 else if (vs[i].Contains("mgcd"))
                 {
-                    xx[i] = (int)(met.mgcd(pp[i], w_setup.mgcs, 200) * float.Parse(vs[i].Substring(0, vs[i].Length - 3)));
+                    xx[i] = (int)(met.mgcd(pp[i], w_setup.mgcs, 200) * float.Parse(vs[i].Substring(0, vs[i].Length - 4)));
                 }
                 else
                 {
@@ -931,7 +931,9 @@ namespace Wall
                         c1[4] = met.ceiling(c1[1] - zj[1], 5);
                         c1[5] = cx[1];
                         c1[1] = met.ceiling(c1[1] - zj[0], 5);
-                        double[] pp = cad.ClickSelectPoint("拾取拉筋标注点");
+                        double[] pp;
+                        try { pp = cad.ClickSelectPoint("拾取拉筋标注点"); } catch { pp = null; }
+                        if (pp == null) { break; }
                         // Integer division: zj[0] of 25 gives a shift of 12, not 12.5.
                         double q = zj[0] / 2;
                         // This is the gap between the two drawn ties. A bar diameter of 10 and a
