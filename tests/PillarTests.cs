@@ -201,6 +201,23 @@ public class PillarTests : System.IDisposable
     }
 
     [Fact]
+    public void Side_bar_marks_and_an_edited_support_list_survive_the_data_window()
+    {
+        Row(Kz1 + " ZJCJCJ=3#+5#");
+        g.CurrentCell = g[0, 0];
+        Click("tBoxButton_查看数据");
+        Form cksj = Application.OpenForms.OfType<Form_cksj>().Last();
+        DataGridView bars = cksj.Controls.OfType<DataGridView>().Single();
+        Assert.Equal(new[] { "1", "1" }, new[] { "" + bars["ZJCJCJ", 2].Value, "" + bars["ZJCJCJ", 4].Value });
+        // The defaults alternate 500/1200 (底部/顶部节点设置); two swapped keep two values but are an edit.
+        bars["bczc", 0].Value = "1200";
+        bars["bczc", 1].Value = "500";
+        ((ToolStripButton)cksj.Controls.OfType<ToolStrip>().Single().Items.Cast<ToolStripItem>().First(i => i.Text == "写入柱表")).PerformClick();
+        cksj.Close();
+        Assert.Equal("1200+500+500+1200+500+1200+500+1200+500+1200+500+1200|3#+5#", Cells("bczc", "ZJCJCJ").Single());
+    }
+
+    [Fact]
     public void Column_picked_from_its_detail_in_CAD_joins_the_table()
     {
         f.g_setup.yjgfh = "%%130"; f.g_setup.ejgfh = "%%131"; f.g_setup.sjgfh = "%%132"; f.g_setup.sijgfh = "%%133";
