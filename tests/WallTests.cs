@@ -100,6 +100,27 @@ public class WallTests : System.IDisposable
         Assert.Equal(new[] { "3530", "2900", "220" }, Enumerable.Range(1, 3).Select(r => "" + detail["Number11", r].Value));
     }
 
+    [Fact]
+    public void Tie_end_given_in_anchorage_lengths_is_drawn_and_recorded()
+    {
+        Open(new WallForm());
+        WallInCad();
+        // No shape picked: the tie is drawn with its end legs, 0.5 of C10's anchorage (34d) on the left.
+        Dialog(WallDialog.Replace("comboBox_zwz=10d,10d", "comboBox_zwz=0.5mgcd,10d").Replace(" radioButton_gj", ""), "拾取数据");
+        Click("tButton_拾取数据");
+        Assert.Equal("170/3375/100(100/3375/100", g["xs15", 0].Value);
+    }
+
+    [Fact]
+    public void Cancelling_the_tie_label_point_ends_the_pick()
+    {
+        Open(new WallForm());
+        WallInCad(false);
+        Dialog(WallDialog, "拾取数据");
+        Click("tButton_拾取数据");
+        Assert.Equal(1, g.RowCount);
+    }
+
     /// <summary>A tie beam's texts, selected together, then its support and span points.</summary>
     static void TieBeamInCad()
     {
@@ -176,5 +197,9 @@ public class WallTests : System.IDisposable
         Modal.Reply(box => { kept = new[] { box.Controls.Find("textBox_gjsxbhc", true)[0].Text }; box.Close(); });
         Click("tButton_setup");
         Assert.Equal(new[] { "30" }, kept);
+        // A seismic grade picked from its labels is kept by its place in the list.
+        Modal.Reply(box => { ((ComboBox)box.Controls.Find("comboBox_kzdj", true)[0]).SelectedIndex = 1; box.Close(); });
+        Click("tButton_setup");
+        Assert.Equal(2, ((TieBeamSetup)new Methods().BinaryDeserialize(dir + "/连梁设置.set")).kzdj);
     }
 }
