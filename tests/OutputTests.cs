@@ -223,6 +223,19 @@ public class OutputTests : IDisposable
     }
 
     [Fact]
+    public void Rows_taller_than_a_page_take_one_page_each_and_a_start_past_the_end_prints_the_last()
+    {
+        for (int i = 0; i < 3; i++) dgv.Rows[i].Height = 800;
+        Print_Table pt = new Print_Table { t_setup = setup, dgvPrint = dgv, HeadText = "a》b》c", PWidth = 627, PHeigh = 969 };
+        pt.HeadTextSplit();
+        Assert.True(System.Threading.Tasks.Task.Run(() => pt.ComputeTotalPage()).Wait(5000), "page count hangs");
+        Assert.Equal(3, pt.totalPage);
+        pt.staPage = pt.endPage = 5;
+        pt.YeMaFanWei();
+        Assert.Equal(new[] { 3, 1 }, new[] { pt.currentPage, pt.dgvPrint.RowCount - 1 });
+    }
+
+    [Fact]
     public void Repeating_header_rows_are_set_on_each_sheet_written()
     {
         DataGridView g = new DataGridView();
