@@ -48,6 +48,33 @@ public class DataTablesTests
     }
 
     [Fact]
+    public void An_inner_size_subtracts_the_looked_up_width_and_a_range_spreads_over_the_layers()
+    {
+        setup.Has_jsdkj["200"] = "63";
+        System.Data.DataRow r = Publics.GlobalSetup.jiantu0.Rows.Add("T1", "(jgwid)");
+        try { Assert.Equal("(137)", new MingXiBiao { t_setup = setup }.bianjiaojiegou("T1", "200", Sketch)); }
+        finally { Publics.GlobalSetup.jiantu0.Rows.Remove(r); }
+        Assert.Equal("100 0 0 0 100 3", new MingXiBiao { t_setup = setup }.jisuansuochi("100~400 0 0 0 0 0", 3));
+    }
+
+    [Fact]
+    public void Settings_saved_under_a_comma_decimal_culture_load_back()
+    {
+        System.Globalization.CultureInfo culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+        string path = System.IO.Path.GetTempFileName();
+        try
+        {
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            setup.Djxs = 1.5f;
+            setup.Lb_xlcdqztz = 3;
+            setup.XmlSerialize(path, setup);
+            TableSetup read = setup.XmlDeserialize(path);
+            Assert.Equal(new[] { 1.5f, 3 }, new[] { read.Djxs, read.Lb_xlcdqztz });
+        }
+        finally { System.Threading.Thread.CurrentThread.CurrentCulture = culture; System.IO.File.Delete(path); }
+    }
+
+    [Fact]
     public void The_table_printer_counts_pages_and_prints_a_page_range()
     {
         Print_Table printer = new Print_Table { t_setup = setup, dgvPrint = Grid(50, 45), HeadText = "a;b;c", PWidth = 827, PHeigh = 1169 };
@@ -69,5 +96,8 @@ public class DataTablesTests
         setup.Lb_lpbj = "标准0_2_3";
         printer.ComputeTotalPage();
         Assert.Equal(new[] { 6, 9 }, new[] { printer.geshu, printer.totalPage });
+        Print_Card2 cards = new Print_Card2 { t_setup = setup, dgvPrint = Grid(10, 45) };
+        cards.ComputeTotalPage();
+        Assert.Equal(1, cards.totalPage);
     }
 }
