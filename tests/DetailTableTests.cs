@@ -168,6 +168,19 @@ public class DetailTableTests : System.IDisposable
     }
 
     [Fact]
+    public void A_long_bar_of_one_piece_is_split_on_yes()
+    {
+        Add(new[] { "KL1", "13000", "1L40X4", "20000", "2", "", "" });
+        dgv["Number11", 0].Value = "13000；";
+        dgv.CurrentCell = dgv["Number1", 0];
+        table.onSetDataTable += () => { };
+        Modal.Press("Yes");
+        table.LongSteelDecomposition(dgv);
+        Assert.Equal("0", Cell("Number13", 0));
+        Assert.Equal("KL1|00|13000|13000|2", string.Join("|", new[] { "Number1", "Number3", "Number6", "Number11", "Number13" }.Select(c => Cell(c, 1))));
+    }
+
+    [Fact]
     public void The_check_before_printing_asks_about_counts_over_the_limit()
     {
         Add(new[] { "", "3000", "1L40X4", "10000", "50", "", "" });
@@ -200,6 +213,9 @@ public class DetailTableTests : System.IDisposable
         table.LiaoBiaoBianJi("替换", 1, 11, null);
         Assert.Equal("4*2", Cell("Number12", 1));
         Assert.Equal("8", Cell("Number13", 1));
+        Modal.Press("取消");
+        table.LiaoBiaoBianJi("替换", 1, 11, null);
+        Assert.Equal("4*2", Cell("Number12", 1));
     }
 
     [Fact]
