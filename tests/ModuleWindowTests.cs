@@ -248,6 +248,32 @@ public class ModuleWindowTests : MainWindowTests
     }
 
     [Fact]
+    public void Beam_sent_after_a_header_click_is_added_and_a_one_row_beam_replaced_alone()
+    {
+        CadDrawing.Open("AcDbLine|from=0,0|to=13500,0\nAcDbLine|from=0,-300|to=13500,-300\n" +
+            string.Join("", new[] { 0, 6500, 13000 }.Select(x => "AcDbPolyline|points=" + x + ",200 " + (x + 500) + ",200 " + (x + 500) + ",-500 " + x + ",-500|closed=1\n")) +
+            "AcDbText|at=-2000,2000|height=250|text=KL1(2) 300x600\nAcDbText|at=-2000,1700|height=250|text=C8@100/200(2)\nAcDbText|at=-2000,1400|height=250|text=2C25;4C25\nAcDbText|at=6500,100|height=250|text=4C25", "select all");
+        Form f = Open<Jaltenix.Lang_Form>("梁页面");
+        M<ToolStripItem>(f, "拾取ToolStripButton").PerformClick();
+        M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
+        // Reopened from its row, then a click on a column header: sent again, it is added below.
+        Modal.Raise(dgv, "OnCellDoubleClick", new DataGridViewCellEventArgs(0, 0));
+        // As Windows' grid raises CellMouseDown for a column header (Mono's raises none there).
+        object down = typeof(DataGridView).GetField("CellMouseDownEvent", BindingFlags.Static | BindingFlags.NonPublic).GetValue(null);
+        ((System.ComponentModel.EventHandlerList)typeof(System.ComponentModel.Component).GetProperty("Events", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(dgv))[down]
+            .DynamicInvoke(dgv, new DataGridViewCellMouseEventArgs(0, -1, 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)));
+        M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
+        Assert.Equal(12, Rows().Length);
+        // The first beam cut to its named row, then replaced: the beam below keeps its rows.
+        for (int r = 5; r >= 1; r--) dgv.Rows.RemoveAt(r);
+        Modal.Raise(dgv, "OnCellDoubleClick", new DataGridViewCellEventArgs(0, 0));
+        Modal.Press("Yes");
+        M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
+        f.Dispose();
+        Assert.Equal(12, Rows().Length);
+    }
+
+    [Fact]
     public void Column_plan_opens()
     {
         Form f = Open<Jaltenix.Qiang>("平面图ToolStripMenuItem");
