@@ -113,6 +113,7 @@ public class FloorTests : System.IDisposable
         Click("tBoxButton_分布筋");
         Click("tBoxButton_温度筋");
         Assert.Equal(new[] { "1A|板分布筋|1|1000|3000|1000|1000|2000|1000|C6@200|||", "1FI|板温度筋|1|120|3000|120|120|4000|120|C8@200|||" }, Rows(1));
+        Grid(1)["h1", 0].Value = "F"; // a side marked off
         Click("tBoxButton_生成料表");
         Assert.Equal(4, sent.Rows.Count);
     }
