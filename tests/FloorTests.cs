@@ -119,6 +119,24 @@ public class FloorTests : System.IDisposable
     }
 
     [Fact]
+    public void Custom_number_set_in_the_settings_names_the_bars_of_a_picked_slab()
+    {
+        CadDrawing.Open(Slab.Replace("text=C10(150)", "text=B1").Replace("\nAcDbText|at=1000,1500|height=200|text=C8(200)", ""), "select all", "point 1700,2200");
+        Open();
+        Modal.Reply(box =>
+        {
+            PropertyGrid grid = (PropertyGrid)box.Controls.Find("propertyGrid1", true)[0];
+            ((FloorSetup)grid.SelectedObject).zdybh = new[] { "B1 C10@150,C8@200" };
+            grid.Refresh();
+            Modal.Press("OK"); // no settings saved before
+            box.Close();
+        });
+        Click("tButton_setup");
+        Click("tBoxButton_方形板");
+        Assert.Equal(new[] { "1X|板底筋|1|200|3000|200|200|4000|200|C10@150|C8@200||" }, Rows(1));
+    }
+
+    [Fact]
     public void L_slab_counts_the_bars_of_each_bay()
     {
         CadDrawing.Open(Slab.Replace("from=3200,0|to=3200,4400", "from=1500,0|to=1500,4400\nAcDbLine|from=1700,0|to=1700,4400\nAcDbLine|from=3200,0|to=3200,4400"), "select all", "point 1700,2200");
