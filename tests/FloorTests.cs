@@ -137,6 +137,15 @@ public class FloorTests : System.IDisposable
     }
 
     [Fact]
+    public void Picked_lines_are_numbered_from_left_to_right()
+    {
+        CadDrawing.Open("AcDbLine|from=1000,0|to=1000,3500\nAcDbLine|from=200,0|to=200,3000\nAcDbText|at=0,0|text=C10(150)", "entity 3", "string 1", "select 1,2");
+        Open();
+        Click("tButton_拾取多线段数据");
+        Assert.Equal(new[] { "1号|面筋|1|200|2900|1C10@150|150|150|", "2号|面筋|1|200|3400|1C10@150|150|150|" }, Rows(2));
+    }
+
+    [Fact]
     public void L_slab_counts_the_bars_of_each_bay()
     {
         CadDrawing.Open(Slab.Replace("from=3200,0|to=3200,4400", "from=1500,0|to=1500,4400\nAcDbLine|from=1700,0|to=1700,4400\nAcDbLine|from=3200,0|to=3200,4400"), "select all", "point 1700,2200");
