@@ -98,7 +98,9 @@ public class ToolMenuTests : MainWindowTests
     [Fact]
     public void Column_bar_counts_are_checked_and_support_markers_drawn()
     {
-        CadDrawing.Open("AcDbText|at=0,0|height=100|text=4C20\nAcDbText|at=0,500|height=100|text=C20\n", "select 1", "integer", "cancel", "integer 50", "point 0,0", "point 3000,0", "entity 2");
+        // Four bar dots (circles) picked with the 4C20 label match it: no second question.
+        CadDrawing.Open("AcDbText|at=0,0|height=100|text=4C20\nAcDbText|at=0,500|height=100|text=C20\n" + string.Concat(new[] { "0,300", "300,300", "0,600", "300,600" }.Select(c => "AcDbCircle|center=" + c + "|radius=20\n")),
+            "select 1", "integer", "select 1,3,4,5,6", "cancel", "integer 50", "point 0,0", "point 3000,0", "entity 2");
         Click("柱筋根数核对ToolStripMenuItem");
         Assert.Equal(new[] { "选定筋号个数(4)与所选定点个数(0)不一致，是否继续？" }, ToCAD.Drawing.Prompts);
         Click("梁支座布筋ToolStripMenuItem1");
