@@ -106,6 +106,11 @@ public class ToolMenuTests : MainWindowTests
         Click("梁支座布筋ToolStripMenuItem1");
         Assert.Equal(new[] { "60,-500 60,0 60,500", "2940,-500 2940,0 2940,500" },
             CadDrawing.Entities().Where(l => l.StartsWith("AcDbPolyline")).Select(l => ToolTests.Field(l, "points")));
+        // Picked from right to left, the markers stay within the span.
+        CadDrawing.Open("AcDbText|at=0,0|height=100|text=C20", "integer 50", "point 3000,0", "point 0,0", "entity 1");
+        Click("梁支座布筋ToolStripMenuItem1");
+        Assert.Equal(new[] { "2940,-500 2940,0 2940,500", "60,-500 60,0 60,500" },
+            CadDrawing.Entities().Where(l => l.StartsWith("AcDbPolyline")).Select(l => ToolTests.Field(l, "points")));
     }
 
     [Fact]
