@@ -93,6 +93,16 @@ public class DiagramTests : IDisposable
     }
 
     [Fact]
+    public void A_rectangle_drawn_up_and_left_is_resized_by_its_bottom_right_handle()
+    {
+        Tool("t_Rect"); Click(180, 90); Click(90, 30);
+        Down(93, 60);
+        diagram.FormPaint();
+        Drag(180, 90, 210, 117);
+        Assert.Equal("Rect30,10,70,39", diagram.GetShapes()[0]);
+    }
+
+    [Fact]
     public void The_nine_pixel_step_snaps_new_points_to_it()
     {
         Tool("t_fix9");
