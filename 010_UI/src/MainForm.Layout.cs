@@ -23,65 +23,65 @@ namespace UI
             ComponentResourceManager resources = new ComponentResourceManager(typeof(MainForm));
             Font fs = new Font("仿宋", 10.5F);
             Font fc = new Font("仿宋", 14.25F);
-            ToolStripMenuItem Mi(string t, EventHandler h) => new ToolStripMenuItem(t, null, h);
+            ToolStripMenuItem MenuItem(string t, EventHandler h) => new ToolStripMenuItem(t, null, h);
             // 菜单项与工具栏下拉里的同名项（twin）共用一个处理方法
-            void Mi2(out ToolStripMenuItem a, out ToolStripMenuItem b, string t, EventHandler h)
+            void MenuItemAndTwin(out ToolStripMenuItem a, out ToolStripMenuItem b, string t, EventHandler h)
             {
-                a = Mi(t, h);
-                b = Mi(t, h);
+                a = MenuItem(t, h);
+                b = MenuItem(t, h);
             }
 
             // 文件、设置
-            打印ToolStripMenuItem = Mi("打印", 打印ToolStripMenuItem_Click);
+            打印ToolStripMenuItem = MenuItem("打印", 打印ToolStripMenuItem_Click);
             文件FToolStripMenuItem = new ToolStripMenuItem("文件(&F)", null, 打印ToolStripMenuItem);
-            系统设置ToolStripMenuItem = Mi("系统设置", 系统设置ToolStripMenuItem_Click);
+            系统设置ToolStripMenuItem = MenuItem("系统设置", 系统设置ToolStripMenuItem_Click);
             设置SToolStripMenuItem = new ToolStripMenuItem("设置(&S)", null, 系统设置ToolStripMenuItem);
             // 构件
-            梁ToolStripMenuItem = Mi("梁", 梁ToolStripMenuItem_Click);
-            Mi2(out 数据表ToolStripMenuItem, out 数据表ToolStripMenuItem1, "数据表", 数据表ToolStripMenuItem1_Click);
-            Mi2(out 平面图ToolStripMenuItem, out 平面图ToolStripMenuItem1, "平面图", 平面图ToolStripMenuItem_Click);
+            梁ToolStripMenuItem = MenuItem("梁", 梁ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 数据表ToolStripMenuItem, out 数据表ToolStripMenuItem1, "数据表", 数据表ToolStripMenuItem1_Click);
+            MenuItemAndTwin(out 平面图ToolStripMenuItem, out 平面图ToolStripMenuItem1, "平面图", 平面图ToolStripMenuItem_Click);
             柱ToolStripMenuItem = new ToolStripMenuItem("柱", null, 数据表ToolStripMenuItem, 平面图ToolStripMenuItem);
-            墙ToolStripMenuItem = Mi("墙", 墙ToolStripMenuItem_Click);
-            连梁ToolStripMenuItem = Mi("连梁", 连梁ToolStripMenuItem_Click);
-            楼梯ToolStripMenuItem = Mi("楼梯", 楼梯ToolStripMenuItem_Click);
-            Mi2(out 楼层板ToolStripMenuItem, out 楼层板ToolStripMenuItem1, "楼层板", 楼层板ToolStripMenuItem_Click);
-            Mi2(out 分段通长筋ToolStripMenuItem, out 分段通长筋ToolStripMenuItem1, "分段通长筋", 分段通长筋ToolStripMenuItem_Click);
+            墙ToolStripMenuItem = MenuItem("墙", 墙ToolStripMenuItem_Click);
+            连梁ToolStripMenuItem = MenuItem("连梁", 连梁ToolStripMenuItem_Click);
+            楼梯ToolStripMenuItem = MenuItem("楼梯", 楼梯ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 楼层板ToolStripMenuItem, out 楼层板ToolStripMenuItem1, "楼层板", 楼层板ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 分段通长筋ToolStripMenuItem, out 分段通长筋ToolStripMenuItem1, "分段通长筋", 分段通长筋ToolStripMenuItem_Click);
             板ToolStripMenuItem = new ToolStripMenuItem("板", null, 楼层板ToolStripMenuItem, 分段通长筋ToolStripMenuItem);
-            Mi2(out 筏板ToolStripMenuItem, out 筏板ToolStripMenuItem1, "筏板", 筏板ToolStripMenuItem1_Click);
-            Mi2(out 承台ToolStripMenuItem, out 承台ToolStripMenuItem1, "承台", 承台ToolStripMenuItem1_Click);
-            Mi2(out 基坑ToolStripMenuItem, out 基坑ToolStripMenuItem1, "基坑", 基坑ToolStripMenuItem1_Click);
+            MenuItemAndTwin(out 筏板ToolStripMenuItem, out 筏板ToolStripMenuItem1, "筏板", 筏板ToolStripMenuItem1_Click);
+            MenuItemAndTwin(out 承台ToolStripMenuItem, out 承台ToolStripMenuItem1, "承台", 承台ToolStripMenuItem1_Click);
+            MenuItemAndTwin(out 基坑ToolStripMenuItem, out 基坑ToolStripMenuItem1, "基坑", 基坑ToolStripMenuItem1_Click);
             基础ToolStripMenuItem = new ToolStripMenuItem("基础", null, 筏板ToolStripMenuItem, 承台ToolStripMenuItem, 基坑ToolStripMenuItem);
-            斜屋面梁ToolStripMenuItem = Mi("斜屋面梁", 斜屋面梁ToolStripMenuItem_Click);
-            土木计算ToolStripMenuItem = Mi("土木计算", 土木计算ToolStripMenuItem_Click);
+            斜屋面梁ToolStripMenuItem = MenuItem("斜屋面梁", 斜屋面梁ToolStripMenuItem_Click);
+            土木计算ToolStripMenuItem = MenuItem("土木计算", 土木计算ToolStripMenuItem_Click);
             构件GToolStripMenuItem = new ToolStripMenuItem("构件(&G)", null, 梁ToolStripMenuItem, 柱ToolStripMenuItem, 墙ToolStripMenuItem, 连梁ToolStripMenuItem, 楼梯ToolStripMenuItem, 板ToolStripMenuItem, 基础ToolStripMenuItem, 斜屋面梁ToolStripMenuItem, 土木计算ToolStripMenuItem);
             // 小工具
-            通长筋接头分解ToolStripMenuItem = Mi("通长筋接头分解", 通长筋接头分解ToolStripMenuItem_Click);
-            删除0根数行ToolStripMenuItem = Mi("删除0根数行", 删除0根数行ToolStripMenuItem_Click);
-            计算构件重量ToolStripMenuItem = Mi("计算构件重量", 计算构件重量ToolStripMenuItem_Click);
-            清除构件重量ToolStripMenuItem = Mi("清除构件重量", 清除构件重量ToolStripMenuItem_Click);
-            调整料表行高ToolStripMenuItem = Mi("调整料表行高", 调整料表行高ToolStripMenuItem_Click);
-            计算器ToolStripMenuItem = Mi("计算器", 计算器ToolStripMenuItem_Click);
+            通长筋接头分解ToolStripMenuItem = MenuItem("通长筋接头分解", 通长筋接头分解ToolStripMenuItem_Click);
+            删除0根数行ToolStripMenuItem = MenuItem("删除0根数行", 删除0根数行ToolStripMenuItem_Click);
+            计算构件重量ToolStripMenuItem = MenuItem("计算构件重量", 计算构件重量ToolStripMenuItem_Click);
+            清除构件重量ToolStripMenuItem = MenuItem("清除构件重量", 清除构件重量ToolStripMenuItem_Click);
+            调整料表行高ToolStripMenuItem = MenuItem("调整料表行高", 调整料表行高ToolStripMenuItem_Click);
+            计算器ToolStripMenuItem = MenuItem("计算器", 计算器ToolStripMenuItem_Click);
             小工具ToolStripMenuItem = new ToolStripMenuItem("小工具", null, 通长筋接头分解ToolStripMenuItem, 删除0根数行ToolStripMenuItem, 计算构件重量ToolStripMenuItem, 清除构件重量ToolStripMenuItem, 调整料表行高ToolStripMenuItem, 计算器ToolStripMenuItem);
             // CAD 工具：菜单一份，工具栏“小工具”下拉一份（前七对按 011 的分法）
-            Mi2(out 图层管理ToolStripMenuItem1, out 图层管理ToolStripMenuItem, "图层管理", 图层管理ToolStripMenuItem_Click);
-            Mi2(out 递增编号ToolStripMenuItem1, out 递增编号ToolStripMenuItem, "递增编号", 递增编号ToolStripMenuItem_Click);
-            Mi2(out 柱编号ToolStripMenuItem1, out 柱编号ToolStripMenuItem, "柱编号", 柱编号ToolStripMenuItem_Click);
-            Mi2(out 梁编号ToolStripMenuItem1, out 梁编号ToolStripMenuItem, "梁编号", 梁编号ToolStripMenuItem_Click);
-            Mi2(out 梁标注分层ToolStripMenuItem1, out 梁标注分层ToolStripMenuItem, "梁标注分层", 梁标注分层ToolStripMenuItem_Click);
-            Mi2(out 删除重叠文字ToolStripMenuItem, out 删除重叠文字ToolStripMenuItem1, "删除重叠文字", 删除重叠文字ToolStripMenuItem_Click);
-            Mi2(out 替换钢筋符号ToolStripMenuItem, out 替换钢筋符号ToolStripMenuItem1, "替换钢筋符号", 替换钢筋符号ToolStripMenuItem_Click);
-            Mi2(out 柱筋根数核对ToolStripMenuItem, out 柱筋根数核对ToolStripMenuItem1, "柱筋根数核对", 柱筋根数核对ToolStripMenuItem_Click);
-            Mi2(out 梁支座布筋ToolStripMenuItem, out 梁支座布筋ToolStripMenuItem1, "梁支座布筋", 梁支座布筋ToolStripMenuItem_Click);
-            Mi2(out 拾取表数据ToolStripMenuItem, out 拾取表数据ToolStripMenuItem1, "拾取表数据", 拾取表数据ToolStripMenuItem_Click);
-            Mi2(out 拾取数据ToolStripMenuItem, out 拾取数据ToolStripMenuItem1, "拾取数据", 拾取数据ToolStripMenuItem_Click);
-            Mi2(out 配筋标注合并ToolStripMenuItem, out 配筋标注合并ToolStripMenuItem1, "配筋标注合并", 配筋标注合并ToolStripMenuItem_Click);
-            条码标识牌ToolStripMenuItem = Mi("条码标识牌", 条码标识牌ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 图层管理ToolStripMenuItem1, out 图层管理ToolStripMenuItem, "图层管理", 图层管理ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 递增编号ToolStripMenuItem1, out 递增编号ToolStripMenuItem, "递增编号", 递增编号ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 柱编号ToolStripMenuItem1, out 柱编号ToolStripMenuItem, "柱编号", 柱编号ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 梁编号ToolStripMenuItem1, out 梁编号ToolStripMenuItem, "梁编号", 梁编号ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 梁标注分层ToolStripMenuItem1, out 梁标注分层ToolStripMenuItem, "梁标注分层", 梁标注分层ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 删除重叠文字ToolStripMenuItem, out 删除重叠文字ToolStripMenuItem1, "删除重叠文字", 删除重叠文字ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 替换钢筋符号ToolStripMenuItem, out 替换钢筋符号ToolStripMenuItem1, "替换钢筋符号", 替换钢筋符号ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 柱筋根数核对ToolStripMenuItem, out 柱筋根数核对ToolStripMenuItem1, "柱筋根数核对", 柱筋根数核对ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 梁支座布筋ToolStripMenuItem, out 梁支座布筋ToolStripMenuItem1, "梁支座布筋", 梁支座布筋ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 拾取表数据ToolStripMenuItem, out 拾取表数据ToolStripMenuItem1, "拾取表数据", 拾取表数据ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 拾取数据ToolStripMenuItem, out 拾取数据ToolStripMenuItem1, "拾取数据", 拾取数据ToolStripMenuItem_Click);
+            MenuItemAndTwin(out 配筋标注合并ToolStripMenuItem, out 配筋标注合并ToolStripMenuItem1, "配筋标注合并", 配筋标注合并ToolStripMenuItem_Click);
+            条码标识牌ToolStripMenuItem = MenuItem("条码标识牌", 条码标识牌ToolStripMenuItem_Click);
             CAD工具TToolStripMenuItem = new ToolStripMenuItem("CAD工具(&T)", null, 图层管理ToolStripMenuItem1, 递增编号ToolStripMenuItem1, 柱编号ToolStripMenuItem1, 梁编号ToolStripMenuItem1, 梁标注分层ToolStripMenuItem1, 删除重叠文字ToolStripMenuItem, 替换钢筋符号ToolStripMenuItem, 柱筋根数核对ToolStripMenuItem, 梁支座布筋ToolStripMenuItem, 拾取表数据ToolStripMenuItem, 拾取数据ToolStripMenuItem, 配筋标注合并ToolStripMenuItem, 条码标识牌ToolStripMenuItem);
             // 帮助
-            使用帮助ToolStripMenuItem = Mi("使用帮助", 使用帮助ToolStripMenuItem_Click);
-            e筋论坛ToolStripMenuItem = Mi("论坛", e筋论坛ToolStripMenuItem_Click);
-            关于EJINToolStripMenuItem = Mi("关于", 关于EJINToolStripMenuItem_Click);
-            备忘记录ToolStripMenuItem = Mi("备忘记录", 备忘记录ToolStripMenuItem_Click);
+            使用帮助ToolStripMenuItem = MenuItem("使用帮助", 使用帮助ToolStripMenuItem_Click);
+            e筋论坛ToolStripMenuItem = MenuItem("论坛", e筋论坛ToolStripMenuItem_Click);
+            关于EJINToolStripMenuItem = MenuItem("关于", 关于EJINToolStripMenuItem_Click);
+            备忘记录ToolStripMenuItem = MenuItem("备忘记录", 备忘记录ToolStripMenuItem_Click);
             帮助HToolStripMenuItem = new ToolStripMenuItem("帮助(&H)", null, 使用帮助ToolStripMenuItem, e筋论坛ToolStripMenuItem, 关于EJINToolStripMenuItem, 备忘记录ToolStripMenuItem);
             menuStrip1 = new MenuStrip();
             menuStrip1.Items.AddRange(new ToolStripItem[] { 文件FToolStripMenuItem, 设置SToolStripMenuItem, 构件GToolStripMenuItem, 小工具ToolStripMenuItem, CAD工具TToolStripMenuItem, 帮助HToolStripMenuItem });
