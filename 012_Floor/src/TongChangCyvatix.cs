@@ -293,11 +293,11 @@ namespace Floor
 				// Angles between about 90 and 270 degrees are turned by half a turn so the label
 				// offset stays on one side and the text does not read upside down. The 0.01 margin
 				// keeps an exact vertical bar out of the flip.
-				if (angle - 0.01 > 1.5707963267948966 && angle <= 4.71238898038469)
+				if (angle - 0.01 > Math.PI / 2 && angle <= 3 * Math.PI / 2)
 				{
-					offsetAngle -= 3.141592653589793;
+					offsetAngle -= Math.PI;
 				}
-				offsetAngle += 1.5707963267948966;
+				offsetAngle += Math.PI / 2;
 				double baseX = textPt[0];
 				double baseY = textPt[1];
 				textPt = new double[3];
@@ -697,13 +697,13 @@ namespace Floor
             int side = 1; if (bw == q3uifC6dT931xg0UY6.KYJngMCOCJNSf8T7gH.Ushn1vyok(266)) { side = -1; }
 			// Angles are folded into 0 to a quarter turn so a single threshold can tell
 			// horizontal from vertical.
-			if (hd > 3.141592653589793)
+			if (hd > Math.PI)
 			{
-				hd = Math.Abs(hd - 6.283185307179586);
+				hd = Math.Abs(hd - 2 * Math.PI);
 			}
-			if (hd > 1.5707963267948966)
+			if (hd > Math.PI / 2)
 			{
-				hd = 3.141592653589793 - hd;
+				hd = Math.PI - hd;
 			}
 			// Below about 45 degrees the bar is treated as horizontal. The ends are set in by the
 			// deductions and the hooks drop perpendicular.

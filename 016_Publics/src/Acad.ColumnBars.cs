@@ -613,7 +613,7 @@ namespace Publics
 					bool flag = num5 > 2.9 && num5 < 3.4;
 					if (flag)
 					{
-						num5 -= 3.141592653589793;
+						num5 -= Math.PI;
 					}
 					this.c_Text.Rotate(array, num5);
 				}

@@ -421,11 +421,11 @@ namespace Publics
                 // A rotation between about 90° and 270° is turned back by 180°, so the label
                 // offset always points to the reading side of the text; the added 90° then moves
                 // it perpendicular to the baseline by one font height.
-                if (((num7 - 0.01) > 1.5707963267948966) && (num7 <= 4.7123889803846897))
+                if (((num7 - 0.01) > Math.PI / 2) && (num7 <= 3 * Math.PI / 2))
                 {
-                    num8 -= 3.1415926535897931;
+                    num8 -= Math.PI;
                 }
-                num8 += 1.5707963267948966;
+                num8 += Math.PI / 2;
                 pt[0] = num5 + (Math.Cos(num8) * fontH);
                 pt[1] = num6 + (Math.Sin(num8) * fontH);
                 this.c_Text = ToCAD.Document.AddText(id.ToString() + "#", pt, (double) bzzg);
@@ -522,11 +522,11 @@ namespace Publics
                     // The height always comes from the first sorted row, so every label is offset
                     // by the same distance, 1.3 times that height.
                     double num8 = double.Parse(table2.Rows[0]["highly"].ToString());
-                    if (((num7 - 0.01) > 1.5707963267948966) && (num7 <= 4.7123889803846897))
+                    if (((num7 - 0.01) > Math.PI / 2) && (num7 <= 3 * Math.PI / 2))
                     {
-                        num7 -= 3.1415926535897931;
+                        num7 -= Math.PI;
                     }
-                    num7 += 1.5707963267948966;
+                    num7 += Math.PI / 2;
                     pt[0] = num3 + (Math.Cos(num7) * num8) * 1.3;
                     pt[1] = num4 + (Math.Sin(num7) * num8) * 1.3;
                     this.c_Text = ToCAD.Document.AddText((num + i).ToString() + "#", pt, (double) num6);
