@@ -328,8 +328,7 @@ namespace Pillar
             if (zdcj != "")
             {
                 // Side bars are stored as "n#" or "a-b#", with nothing after the "#".
-                List<string> zdcj_list = new List<string>();
-                for (Match m = Regex.Match(zdcj, @"[0-9]+-[0-9]+#|[0-9]+#"); m.Success; m = m.NextMatch()) zdcj_list.Add(m.Value);
+                List<string> zdcj_list = IntTextSignSplit(zdcj, @"[0-9]+-[0-9]+#|[0-9]+#");
                 int pythouge = 0, zhuangjinhao = 0, zjcj_index1 = 0, zjcj_index2 = 0;
                 for (int i = 0; i < zdcj_list.Count; i++)
                 {
@@ -488,11 +487,11 @@ namespace Pillar
 
         }
         //提取中文侧筋指定名称
-        private List<string> IntTextSignSplit(string txt)
+        private List<string> IntTextSignSplit(string txt, string pattern = @"[0-9]+[-]+[0-9]+[#]+[0-9]+|[0-9]+[#]+[0-9]+")
         {
             List<string> zijiao6 = new List<string>();
-            // Accepts either "a-b#n" or "a#n" anywhere in the text.
-            Regex aRegex = new Regex(@"[0-9]+[-]+[0-9]+[#]+[0-9]+|[0-9]+[#]+[0-9]+");//B1C1A1 
+            // By default accepts either "a-b#n" or "a#n" anywhere in the text.
+            Regex aRegex = new Regex(pattern);//B1C1A1 
             for (Match m = aRegex.Match(txt); m.Success; m = m.NextMatch())
             {
                 zijiao6.Add(m.Value);
