@@ -210,8 +210,8 @@ public class ModuleWindowTests : MainWindowTests
         Assert.Equal(new[] { "1X|3250|C10|27", "|4250|C8|16" }, Rows());
     }
 
-    [Fact]
-    public void Beam_picked_in_CAD_sends_its_bars_reopens_from_its_row_and_keeps_its_picture()
+    /// <summary>A two-span beam KL1(2) picked in CAD in a new beam window and sent to the table.</summary>
+    Form BeamSent()
     {
         CadDrawing.Open("AcDbLine|from=0,0|to=13500,0\nAcDbLine|from=0,-300|to=13500,-300\n" +
             string.Join("", new[] { 0, 6500, 13000 }.Select(x => "AcDbPolyline|points=" + x + ",200 " + (x + 500) + ",200 " + (x + 500) + ",-500 " + x + ",-500|closed=1\n")) +
@@ -219,6 +219,13 @@ public class ModuleWindowTests : MainWindowTests
         Form f = Open<Jaltenix.Lang_Form>("梁页面");
         M<ToolStripItem>(f, "拾取ToolStripButton").PerformClick();
         M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
+        return f;
+    }
+
+    [Fact]
+    public void Beam_picked_in_CAD_sends_its_bars_reopens_from_its_row_and_keeps_its_picture()
+    {
+        Form f = BeamSent();
         f.Dispose();
         Assert.Equal(6, Rows().Length);
         Assert.Equal(new[] { "KL1(2)|600+13300+600|C25|2", "|250;550|C8|40" }, new[] { Rows()[0], Rows()[5] });
@@ -250,12 +257,7 @@ public class ModuleWindowTests : MainWindowTests
     [Fact]
     public void Beam_sent_after_a_header_click_is_added_and_a_one_row_beam_replaced_alone()
     {
-        CadDrawing.Open("AcDbLine|from=0,0|to=13500,0\nAcDbLine|from=0,-300|to=13500,-300\n" +
-            string.Join("", new[] { 0, 6500, 13000 }.Select(x => "AcDbPolyline|points=" + x + ",200 " + (x + 500) + ",200 " + (x + 500) + ",-500 " + x + ",-500|closed=1\n")) +
-            "AcDbText|at=-2000,2000|height=250|text=KL1(2) 300x600\nAcDbText|at=-2000,1700|height=250|text=C8@100/200(2)\nAcDbText|at=-2000,1400|height=250|text=2C25;4C25\nAcDbText|at=6500,100|height=250|text=4C25", "select all");
-        Form f = Open<Jaltenix.Lang_Form>("梁页面");
-        M<ToolStripItem>(f, "拾取ToolStripButton").PerformClick();
-        M<ToolStripItem>(f, "料表ToolStripButton").PerformClick();
+        Form f = BeamSent();
         // Reopened from its row, then a click on a column header: sent again, it is added below.
         Modal.Raise(dgv, "OnCellDoubleClick", new DataGridViewCellEventArgs(0, 0));
         // As Windows' grid raises CellMouseDown for a column header (Mono's raises none there).
