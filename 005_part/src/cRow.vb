@@ -125,25 +125,26 @@ Public Class cRow
         ' X and Y are the screen position of InPoint at zoom z. The box spans Size.Height below
         ' InPoint in model Y.
         Dim X = InPoint.X * z, Y = InPoint.Y * z
-        Dim myPen As New Pen(Color)
-        ' Measured with the unzoomed font, so Size is in model units and every coordinate is
-        ' scaled by z. For example, z = 2 doubles the drawn box.
-        Dim Size = TextRenderer.MeasureText(Name, New Font("Arial", Height))
+        Using myPen As New Pen(Color), measureFont As New Font("Arial", Height), fillBrush As New SolidBrush(Color), textFont As New Font("Arial", Height * z)
+            ' Measured with the unzoomed font, so Size is in model units and every coordinate is
+            ' scaled by z. For example, z = 2 doubles the drawn box.
+            Dim Size = TextRenderer.MeasureText(Name, measureFont)
 
-        g.DrawRectangle(myPen, X, (InPoint.Y - Size.Height) * z, Size.Width * z, Size.Height * z)
+            g.DrawRectangle(myPen, X, (InPoint.Y - Size.Height) * z, Size.Width * z, Size.Height * z)
 
-        If Show = DrawType.Selected Then
-            g.FillRectangle(New SolidBrush(Color), X, (InPoint.Y - Size.Height) * z, Size.Width * z, Size.Height * z)
-        End If
-        ' Mirror the Y axis at the anchor before drawing the text. The two calls after DrawString
-        ' undo this in reverse order, so later shapes get the transform as it was.
-        g.TranslateTransform(X, Y)
-        g.ScaleTransform(1, -1)
+            If Show = DrawType.Selected Then
+                g.FillRectangle(fillBrush, X, (InPoint.Y - Size.Height) * z, Size.Width * z, Size.Height * z)
+            End If
+            ' Mirror the Y axis at the anchor before drawing the text. The two calls after DrawString
+            ' undo this in reverse order, so later shapes get the transform as it was.
+            g.TranslateTransform(X, Y)
+            g.ScaleTransform(1, -1)
 
-        g.DrawString(Name, New Font("Arial", Height * z), New SolidBrush(Color), 0, 0)
+            g.DrawString(Name, textFont, fillBrush, 0, 0)
 
-        g.ScaleTransform(1, -1)
-        g.TranslateTransform(-X, -Y)
+            g.ScaleTransform(1, -1)
+            g.TranslateTransform(-X, -Y)
+        End Using
 
     End Sub
 
@@ -160,7 +161,10 @@ Public Class cRow
         ' Locked rows can only be picked when isOpen is False. Invisible rows are never picked.
         If isOpen And Lock Then Return False
         If Show = DrawType.Invisible Then Return False
-        Dim Size = TextRenderer.MeasureText(Name, New Font("Arial", Height))
+        Dim Size As System.Drawing.Size
+        Using measureFont As New Font("Arial", Height)
+            Size = TextRenderer.MeasureText(Name, measureFont)
+        End Using
         ' Same box as Draw, in model units, so the hit area matches the drawn box at any zoom.
         Dim newPoint As New RectangleF(InPoint.X, InPoint.Y - Size.Height, Size.Width, Size.Height)
         Return newPoint.IntersectsWith(rect)
