@@ -117,8 +117,12 @@ Public Class sForm
 
         Dim FileStream = New IO.FileStream(FileString, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         Dim Formatter As BinaryFormatter = New BinaryFormatter
-        Dim Ao As ArrayList = Formatter.Deserialize(FileStream)
-        FileStream.Close()
+        Dim Ao As ArrayList = Nothing
+        Try
+            Ao = Formatter.Deserialize(FileStream)
+        Finally
+            FileStream.Close()
+        End Try
 
         Dim Block1 As New Y_Block
         For i = 0 To Ao.Count - 1
@@ -325,8 +329,12 @@ Public Class sForm
         End If
         Dim FileStream = New IO.FileStream(FileString, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         Dim Formatter As BinaryFormatter = New BinaryFormatter
-        Dim ListX As List(Of BaseShape) = Formatter.Deserialize(FileStream)
-        FileStream.Close()
+        Dim ListX As List(Of BaseShape) = Nothing
+        Try
+            ListX = Formatter.Deserialize(FileStream)
+        Finally
+            FileStream.Close()
+        End Try
 
         Film1.Document.ModelSpace = ListX
 
@@ -351,8 +359,11 @@ Public Class sForm
             Dim FileStream = New FileStream(FileString, FileMode.Create)
 
             Dim Formatter As BinaryFormatter = New BinaryFormatter
-            Formatter.Serialize(FileStream, Film1.Document.ModelSpace)
-            FileStream.Close()
+            Try
+                Formatter.Serialize(FileStream, Film1.Document.ModelSpace)
+            Finally
+                FileStream.Close()
+            End Try
             Me.Text = FileString
         End If
     End Sub
