@@ -36,8 +36,12 @@ Public Module Module1
         If xx.ShowDialog = Windows.Forms.DialogResult.OK Then FileString = xx.FileName Else Exit Sub
         Dim open_ As New IO.FileStream(FileString, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-        Dim Data As ArrayList = formatter.Deserialize(open_)
-        open_.Close()
+        Dim Data As ArrayList = Nothing
+        Try
+            Data = formatter.Deserialize(open_)
+        Finally
+            open_.Close()
+        End Try
         Form1.Film1.Document.ModelSpace.Clear()
         For i As Integer = 0 To Data.Count - 1
             Dim data_ As ArrayList = Data(i)
