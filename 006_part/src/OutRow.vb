@@ -5,8 +5,7 @@ Imports System.Drawing.Design
 ''' strings as given, with no trimming or removal.
 ''' </summary>
 <Serializable()>
-<TypeConverter(GetType(System.Drawing.FontConverter))>
-<Editor("System.Drawing.Design.FontEditor, System.Drawing.Design, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a", GetType(UITypeEditor))>
+<TypeConverter(GetType(ExpandableObjectConverter))>
 Public Structure OutRow
     Private _ZJ As String
     Public Property ZJ As String
