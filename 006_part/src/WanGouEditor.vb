@@ -2,20 +2,21 @@ Public Class WanGouEditor
     Inherits System.Drawing.Design.UITypeEditor
 
     Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
-        Dim dialog As New 代码编辑器
+        Using dialog As New 代码编辑器
 
-        dialog.TextBox1.Text = value
+            dialog.TextBox1.Text = value
 
-        'Show the form in dialog mode
-        If (dialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+            'Show the form in dialog mode
+            If (dialog.ShowDialog() = Windows.Forms.DialogResult.OK) Then
 
-            ' Only OK returns the edited text. Cancel, Esc or closing the window returns the
-            ' original value unchanged.
-            Return dialog.TextBox1.Text
-        Else
+                ' Only OK returns the edited text. Cancel, Esc or closing the window returns the
+                ' original value unchanged.
+                Return dialog.TextBox1.Text
+            Else
 
-            Return value
-        End If
+                Return value
+            End If
+        End Using
     End Function
 
     ''' <summary>
