@@ -118,21 +118,29 @@ Public Class cRow
     Public Overrides Sub Draw(ByVal g As Graphics, ByVal z As Single)
         Dim nX As Single = Me.InPoint.X * z
         Dim nY As Single = Me.InPoint.Y * z
-        Dim p As Pen = New Pen(Me.Color)
         ' The label is measured at the unscaled Height, so the box is in model units and is scaled
         ' by z afterwards. Pickup builds the same rectangle, so change both together.
-        Dim SL As SizeF = TextRenderer.MeasureText("表格", New Font("黑体", Me.Height))
+        Dim SL As SizeF
+        Using mf As New Font("黑体", Me.Height)
+            SL = TextRenderer.MeasureText("表格", mf)
+        End Using
         ' The box spans InPoint.Y - height up to InPoint.Y. For example, InPoint (10, 50) with z =
         ' 2 puts the box's left edge at x 20 and its edge on the insertion line at y 100.
-        g.DrawRectangle(p, nX, (Me.InPoint.Y - SL.Height) * z, SL.Width * z, SL.Height * z)
+        Using p As Pen = New Pen(Me.Color)
+            g.DrawRectangle(p, nX, (Me.InPoint.Y - SL.Height) * z, SL.Width * z, SL.Height * z)
+        End Using
         If Me.Show = DrawType.FilShap Then
-            g.FillRectangle(New SolidBrush(Me.Color), nX, (Me.InPoint.Y - SL.Height) * z, SL.Width * z, SL.Height * z)
+            Using fb As New SolidBrush(Me.Color)
+                g.FillRectangle(fb, nX, (Me.InPoint.Y - SL.Height) * z, SL.Width * z, SL.Height * z)
+            End Using
         End If
         ' Y is flipped about the insertion point only while the string is drawn. Both transforms
         ' are undone in reverse order, so shapes drawn later keep the caller's transform.
         g.TranslateTransform(nX, nY)
         g.ScaleTransform(1, -1)
-        g.DrawString("表格", New Font("黑体", Me.Height * z), New SolidBrush(Me.Color), 0, 0)
+        Using df As New Font("黑体", Me.Height * z), db As New SolidBrush(Me.Color)
+            g.DrawString("表格", df, db, 0, 0)
+        End Using
         g.ScaleTransform(1, -1)
         g.TranslateTransform(-nX, -nY)
     End Sub
@@ -140,7 +148,10 @@ Public Class cRow
     Public Overrides Function Pickup(ByVal rect As System.Drawing.RectangleF, ByVal isOpen As Boolean) As Boolean
         ' When isOpen is True, a locked row can never be picked.
         If isOpen And Me.Lock Then Return False
-        Dim sl As SizeF = TextRenderer.MeasureText("表格", New Font("黑体", Me.Height))
+        Dim sl As SizeF
+        Using mf As New Font("黑体", Me.Height)
+            sl = TextRenderer.MeasureText("表格", mf)
+        End Using
         ' This is the same rectangle as Draw, in model units, without z.
         Dim nRect As New RectangleF(InPoint.X, InPoint.Y - sl.Height, sl.Width, sl.Height)
         Return nRect.IntersectsWith(rect)
