@@ -5,6 +5,7 @@ Imports System.Drawing.Drawing2D
 Partial Public Class Film
     Public Zoom As Single = 1
     Public bGrp As BufferedGraphics = Nothing
+    Private bGrpTarget As Graphics = Nothing
     Public DrawBase As BaseShape = Nothing
     Public MousePoint As PointF
 
@@ -61,7 +62,9 @@ Partial Public Class Film
     Private Sub SmallCAD_Load(ByVal sender As Object, ByVal e As EventArgs) Handles _
     MyBase.Load
         TooL = New TOOL
-        bGrp = BufferedGraphicsManager.Current.Allocate(Me.CreateGraphics(), Me.ClientRectangle)
+        ReleaseBuffer()
+        bGrpTarget = Me.CreateGraphics()
+        bGrp = BufferedGraphicsManager.Current.Allocate(bGrpTarget, Me.ClientRectangle)
         ' Opaque with AllPaintingInWmPaint skips the background erase; the buffer paints every
         ' pixel, which avoids flicker.
         Me.SetStyle(ControlStyles.Opaque Or ControlStyles.AllPaintingInWmPaint, True)
@@ -73,7 +76,20 @@ Partial Public Class Film
         ' The buffer is only reallocated for a non-empty client area, for example not while
         ' minimized.
         If Me.ClientRectangle.Width > 0 And Me.ClientRectangle.Height > 0 Then
-            bGrp = BufferedGraphicsManager.Current.Allocate(Me.CreateGraphics(), Me.ClientRectangle)
+            ReleaseBuffer()
+            bGrpTarget = Me.CreateGraphics()
+            bGrp = BufferedGraphicsManager.Current.Allocate(bGrpTarget, Me.ClientRectangle)
+        End If
+    End Sub
+
+    Private Sub ReleaseBuffer()
+        If bGrp IsNot Nothing Then
+            bGrp.Dispose()
+            bGrp = Nothing
+        End If
+        If bGrpTarget IsNot Nothing Then
+            bGrpTarget.Dispose()
+            bGrpTarget = Nothing
         End If
     End Sub
 
