@@ -88,9 +88,13 @@ Public Class Y_LineS
         If PointS.Count > 1 Then
             Select Case Show
                 Case DrawType.Normal
-                    Draw2(g, zoom, New Pen(Color, Weight * zoom))
+                    Using p As New Pen(Color, Weight * zoom)
+                        Draw2(g, zoom, p)
+                    End Using
                 Case DrawType.Edit
-                    Draw2(g, zoom, New Pen(Color, Weight * zoom))
+                    Using p As New Pen(Color, Weight * zoom)
+                        Draw2(g, zoom, p)
+                    End Using
             End Select
         End If
     End Sub
@@ -234,7 +238,10 @@ Public Class Y_Text
         ' An empty label is measured with the resource string, so it still has an area that can be
         ' picked.
         Dim TStr As String = If(Text = "", Global.Chameleon.My.Resources.Width, Text)
-        Dim size As SizeF = TextRenderer.MeasureText(TStr, New Drawing.Font(FontName, Height, _FontStyle))
+        Dim size As SizeF
+        Using mf As New Drawing.Font(FontName, Height, _FontStyle)
+            size = TextRenderer.MeasureText(TStr, mf)
+        End Using
         Dim X As Single = 0
         Dim Y As Single = 0
         ' Format(0) 0, 1 and 2 shift the box by none, half or all of its width, matching
@@ -270,9 +277,6 @@ Public Class Y_Text
     Public Overrides Sub Draw(ByVal g As System.Drawing.Graphics, ByVal z As Single)
         Dim IntX As Single = InPoint.X * z
         Dim IntY As Single = InPoint.Y * z
-        Dim Pen As New Pen(Color)
-        Pen.Width = Weight
-        Pen.DashStyle = PenStyle
 
         ' The insertion point becomes the origin, then the axes are flipped and rotated. The
         ' reverse steps below must run in the opposite order to give later shapes the original
@@ -284,14 +288,20 @@ Public Class Y_Text
             Case DrawType.Normal
                 ' The font size is multiplied by the zoom because the text origin is scaled but
                 ' the text itself is not.
-                g.DrawString(_Text, New Drawing.Font(FontName, Height * z, _FontStyle), New SolidBrush(Color), 0.0!, 0.0!, StringFormat)
+                Using f As New Drawing.Font(FontName, Height * z, _FontStyle), b As New SolidBrush(Color), sf As Drawing.StringFormat = StringFormat
+                    g.DrawString(_Text, f, b, 0.0!, 0.0!, sf)
+                End Using
             Case DrawType.Edit
                 ' VB treats a Nothing string as "", so a missing TipText or Text counts as empty
                 ' here.
                 If TipText <> "" And Text = "" Then
-                    g.DrawString(TipText, New Drawing.Font(FontName, Height * z, _FontStyle), New SolidBrush(Drawing.Color.HotPink), 0.0!, 0.0!, StringFormat)
+                    Using f As New Drawing.Font(FontName, Height * z, _FontStyle), b As New SolidBrush(Drawing.Color.HotPink), sf As Drawing.StringFormat = StringFormat
+                        g.DrawString(TipText, f, b, 0.0!, 0.0!, sf)
+                    End Using
                 Else
-                    g.DrawString(_Text, New Drawing.Font(FontName, Height * z, _FontStyle), New SolidBrush(Drawing.Color.Red), 0.0!, 0.0!, StringFormat)
+                    Using f As New Drawing.Font(FontName, Height * z, _FontStyle), b As New SolidBrush(Drawing.Color.Red), sf As Drawing.StringFormat = StringFormat
+                        g.DrawString(_Text, f, b, 0.0!, 0.0!, sf)
+                    End Using
                 End If
         End Select
         g.RotateTransform(-Angle)
@@ -301,10 +311,12 @@ Public Class Y_Text
     Public Overrides Function Pickup(ByVal rect As RectangleF, ByVal isOpen As Boolean) As Boolean
         If isOpen And Lock Then Return False
         If Show <> DrawType.Hit Then
-            Dim gp As GraphicsPath = SetAreaPath()
-            If gp Is Nothing Then Return False
-            Dim pathFillRegion As New Region(gp)
-            Return pathFillRegion.IsVisible(rect)
+            Using gp As GraphicsPath = SetAreaPath()
+                If gp Is Nothing Then Return False
+                Using pathFillRegion As New Region(gp)
+                    Return pathFillRegion.IsVisible(rect)
+                End Using
+            End Using
         End If
         Return False
     End Function
@@ -315,10 +327,12 @@ Public Class Y_Text
     End Sub
     Public Sub SetControl(ByVal control As Control, ByVal cad As Film)
         control.Font = New System.Drawing.Font(FontName, Height * cad.Zoom)
-        Dim g As System.Drawing.Graphics = control.CreateGraphics()
+        Dim size As SizeF
         ' This uses the same padding string as TextBox_TextChanged, so the box keeps the same size
         ' rule as the user types.
-        Dim size As SizeF = g.MeasureString(control.Text & Global.Chameleon.My.Resources.Width, New System.Drawing.Font(FontName, Height * cad.Zoom))
+        Using g As System.Drawing.Graphics = control.CreateGraphics(), mf As New System.Drawing.Font(FontName, Height * cad.Zoom)
+            size = g.MeasureString(control.Text & Global.Chameleon.My.Resources.Width, mf)
+        End Using
         Dim CX = InPoint.X
         Dim CY = InPoint.Y
         ' With ModPoint set, InPoint is an offset from the block's InPoint. For example, InPoint
@@ -410,8 +424,10 @@ Public Class GPoint
     Sub Draw(ByVal g As Graphics, ByVal z As Single)
         ' The handle is a 10-pixel square centered on the zoomed point, so its size stays the same
         ' at any zoom.
-        g.FillRectangle(New SolidBrush(Drawing.Color.Blue), X * z - 5, Y * z - 5, 10, 10)
-        g.DrawRectangle(New Pen(Drawing.Color.Yellow, 0), X * z - 5, Y * z - 5, 10, 10)
+        Using b As New SolidBrush(Drawing.Color.Blue), p As New Pen(Drawing.Color.Yellow, 0)
+            g.FillRectangle(b, X * z - 5, Y * z - 5, 10, 10)
+            g.DrawRectangle(p, X * z - 5, Y * z - 5, 10, 10)
+        End Using
     End Sub
     Public Function Pickup(ByVal rect As RectangleF) As Boolean
         ' X and Y are unzoomed, so rect must be in model units.
