@@ -47,15 +47,19 @@ Public Class Y_Block
     ''' 模型的最小点
     ''' </summary>
     Public Overrides Function MinPoint() As PointF
-        ' The lower bound is the insertion point itself; children are not examined.
-        Return InPoint
+        ' The children's smallest X and Y are added to InPoint; an empty block gives InPoint.
+        If Me.ModelSpace.Count = 0 Then Return InPoint
+        Dim dx As Single = Me.ModelSpace.Min(Function(ByVal shape As BaseShape) shape.MinPoint().X)
+        Dim dy As Single = Me.ModelSpace.Min(Function(ByVal shape As BaseShape) shape.MinPoint().Y)
+        Return New PointF(Me.InPoint.X + dx, Me.InPoint.Y + dy)
     End Function
     ''' <summary>
     ''' 模型的最大点
     ''' </summary>
     Public Overrides Function MaxPoint() As PointF
         ' The children's largest X and Y are added to InPoint, so InPoint (10,5) with children
-        ' reaching (4,6) gives (14,11). An empty ModelSpace makes Max throw.
+        ' reaching (4,6) gives (14,11). An empty ModelSpace gives InPoint.
+        If Me.ModelSpace.Count = 0 Then Return InPoint
         Dim dx As Single = Me.ModelSpace.Max(Function(ByVal shape As BaseShape) shape.MaxPoint().X)
         Dim dy As Single = Me.ModelSpace.Max(Function(ByVal shape As BaseShape) shape.MaxPoint().Y)
         Dim Pt As New PointF(Me.InPoint.X + dx, Me.InPoint.Y + dy)

@@ -54,6 +54,16 @@ Public Class RuleTests
             Assert.Equal(1.0F, film.Zoom)
             Assert.Equal(New Point(200, 150), film.GetFromPoint(200, 50))
             Assert.Equal(New Point(0, 200), film.GetFromPoint(0, 0))
+            '显示全部：块的范围由其中的图形定出，空块只占插入点
+            Dim outline As New Y_LineS
+            outline.Add(10, 20) : outline.Add(50, 60)
+            Dim block As New Y_Block With {.InPoint = New PointF(100, 300)}
+            block.ModelSpace.Add(outline)
+            film.Document.Add(block)
+            film.Document.Add(New Y_Block With {.InPoint = New PointF(130, 340)})
+            film.DisplayAll()
+            Assert.Equal(7.5F, film.Zoom)
+            Assert.Equal(New Point(200, 150), film.GetFromPoint(130, 340))
         End Using
     End Sub
 End Class
