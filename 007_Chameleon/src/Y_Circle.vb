@@ -58,7 +58,11 @@ Public Class Y_Circle
                 g.DrawArc(p2, (InPoint.X - Radius) * z, (InPoint.Y - Radius) * z, Radius * 2 * z, Radius * 2 * z, 0, 360)
                 p2.Dispose()
         End Select
-        If isFill Then g.FillEllipse(New System.Drawing.SolidBrush(Me.Color), (InPoint.X - Radius) * z, (InPoint.Y - Radius) * z, Radius * 2 * z, Radius * 2 * z)
+        If isFill Then
+            Using b As New System.Drawing.SolidBrush(Me.Color)
+                g.FillEllipse(b, (InPoint.X - Radius) * z, (InPoint.Y - Radius) * z, Radius * 2 * z, Radius * 2 * z)
+            End Using
+        End If
 
     End Sub
 
