@@ -109,7 +109,7 @@ Public Class Column
             Next
 
             LX = LineS(LineS.Count - 1)
-            Dim P1X() As Double = LX.SPoint
+            Dim P1X() As Double = LX.EPoint
             LX = LineS(0)
             Dim P1Y() As Double = LX.SPoint
             Dim L1 As New X_Line(P1X, P1Y)
@@ -175,17 +175,17 @@ Public Structure Column_Polyline
                 For i As Integer = 0 To UB Step 2
 
                     Dim ST(1) As Double
-                    ST(0) = P(i)
-                    ST(1) = P(i + 1)
+                    ST(0) = P(i) * Column.Zom
+                    ST(1) = P(i + 1) * Column.Zom
                     Pts.Add(ST)
 
                 Next
-            Case "AcDbArc"
+            Case "AcDbArc", "AcDb2dPolyline"
                 For i As Integer = 0 To UB Step 3
 
                     Dim ST(1) As Double
-                    ST(0) = P(i)
-                    ST(1) = P(i + 1)
+                    ST(0) = P(i) * Column.Zom
+                    ST(1) = P(i + 1) * Column.Zom
                     Pts.Add(ST)
 
                 Next
