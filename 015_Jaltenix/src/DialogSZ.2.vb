@@ -10,24 +10,24 @@ Partial Public Class DialogSZ
         ' The slash form is rewritten before the "h.*" pass runs. Swapping the two would let "h.*"
         ' delete the whole entry from the first h onward.
         Dim upRegex As New Regex("h(?<top>.+)/(?<bot>.+)")
-        TextBox1.Text = upRegex.Replace(TextBox1.Text, "$+{top}/$+{bot}") '用正则表达式替换
+        TextBox1.Text = upRegex.Replace(TextBox1.Text, "${top}/${bot}") '用正则表达式替换
         Dim html As New Regex("h.*")
         TextBox1.Text = html.Replace(TextBox1.Text, "") '用正则表达式替换
 
 
         upRegex = New Regex("h(?<top>.+)/(?<bot>.+)")
-        TextBox2.Text = upRegex.Replace(TextBox2.Text, "$+{top}/$+{bot}") '用正则表达式替换
+        TextBox2.Text = upRegex.Replace(TextBox2.Text, "${top}/${bot}") '用正则表达式替换
         html = New Regex("h.*")
         TextBox2.Text = html.Replace(TextBox2.Text, "") '用正则表达式替换
 
 
         upRegex = New Regex("h(?<top>.+)/(?<bot>.+)")
-        TextBox30.Text = upRegex.Replace(TextBox30.Text, "$+{top}/$+{bot}") '用正则表达式替换
+        TextBox30.Text = upRegex.Replace(TextBox30.Text, "${top}/${bot}") '用正则表达式替换
         html = New Regex("h.*")
         TextBox30.Text = html.Replace(TextBox30.Text, "") '用正则表达式替换
 
         upRegex = New Regex("h(?<top>.+)/(?<bot>.+)")
-        TextBox31.Text = upRegex.Replace(TextBox31.Text, "$+{top}/$+{bot}") '用正则表达式替换
+        TextBox31.Text = upRegex.Replace(TextBox31.Text, "${top}/${bot}") '用正则表达式替换
         html = New Regex("h.*")
         TextBox31.Text = html.Replace(TextBox31.Text, "") '用正则表达式替换
 
@@ -129,19 +129,19 @@ Partial Public Class DialogSZ
         TextBox27.Text = TextBox27.Text.ToUpper
         TextBox27.Text = New Regex("Ф|φ").Replace(TextBox27.Text, "Φ")
         TextBox27.Text = New Regex("før").Replace(TextBox27.Text, "Φ")
-        TextBox27.Text = New Regex("h(?<top>.+)/(?<bot>.+)").Replace(TextBox27.Text, "$+{top}/$+{bot}") '用正则表达式替换
+        TextBox27.Text = New Regex("h(?<top>.+)/(?<bot>.+)").Replace(TextBox27.Text, "${top}/${bot}") '用正则表达式替换
         TextBox27.Text = New Regex("h.*").Replace(TextBox27.Text, "") '用正则表达式替换
         st.箍筋表 = TextBox27.Text '箍筋
 
         TextBox32.Text = TextBox32.Text.ToUpper
         TextBox32.Text = New Regex("Ф|φ").Replace(TextBox32.Text, "Φ")
         TextBox32.Text = New Regex("før").Replace(TextBox32.Text, "Φ")
-        TextBox32.Text = New Regex("h(?<top>.+)/(?<bot>.+)").Replace(TextBox32.Text, "$+{top}/$+{bot}") '用正则表达式替换
+        TextBox32.Text = New Regex("h(?<top>.+)/(?<bot>.+)").Replace(TextBox32.Text, "${top}/${bot}") '用正则表达式替换
         TextBox32.Text = New Regex("h.*").Replace(TextBox32.Text, "") '用正则表达式替换
 
         ' The text was upper-cased above, so IgnoreCase is what lets a typed n (now N) still
         ' match.
-        TextBox32.Text = New Regex("(?<top>.+)n(?<bot>.+)", RegexOptions.IgnoreCase).Replace(TextBox32.Text, "$+{top}2$+{bot}")  '纵向钢筋排数与根数
+        TextBox32.Text = New Regex("(?<top>.+)n(?<bot>.+)", RegexOptions.IgnoreCase).Replace(TextBox32.Text, "${top}2${bot}")  '纵向钢筋排数与根数
         st.腰筋表 = TextBox32.Text '腰筋
 
 
@@ -330,8 +330,8 @@ Partial Public Class DialogSZ
 
         ' Row 0 suggests the name "_假" and any other row suggests "_非假". The name changes only if
         ' the user answers Yes.
-        If Combo1 = 0 And Not TextBox23.Text = "_假" Then
-            If MsgBox("加密区选择此行，是否加密区名称改为““_假””", MsgBoxStyle.YesNo, Msg) = MsgBoxResult.Yes Then TextBox23.Text = "_假"
+        If Combo1 = 0 Then
+            If Not TextBox23.Text = "_假" AndAlso MsgBox("加密区选择此行，是否加密区名称改为““_假””", MsgBoxStyle.YesNo, Msg) = MsgBoxResult.Yes Then TextBox23.Text = "_假"
         ElseIf TextBox23.Text <> "_非假" Then
             If MsgBox("加密区选择除此行，是否加密区名称改为““_非假””", MsgBoxStyle.YesNo, Msg) = MsgBoxResult.Yes Then TextBox23.Text = "_非假"
         End If

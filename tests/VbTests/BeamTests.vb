@@ -228,13 +228,16 @@ Public Class BeamTests
                         C(Of MaskedTextBox)(d, "MaskedTextBox9").Text = "60"
                         '搭接长度写成式子：/N 是直径
                         C(Of TextBox)(d, "TextBox2").Text = "40*/N"
+                        'h上/下 的写法：确定时去掉 h，留下上/下
+                        C(Of TextBox)(d, "TextBox1").Text = "25,9000;h1/2"
                         C(Of Button)(d, "OK_Button").PerformClick()
                     End Sub)
         梁分析.设置 = Nothing
         梁分析.Open_SZ()
-        '改了的两项存下读回，其余各项经过对话框不变
+        '改了的几项存下读回，其余各项经过对话框不变
         Assert.Equal({60, 32, 31, 37, 45, 100, 150, 450, 100, 12, 10, 50, 80, 3}, {梁分析.设置.GuCyvatixW, 梁分析.设置.Mg(0), 梁分析.设置.Mg(1), 梁分析.设置.Mg(2), 梁分析.设置.Mg(3), 梁分析.设置._F2(0), 梁分析.设置.JaLi, 梁分析.设置.Fuban, 梁分析.设置.BanHou, 梁分析.设置.Lxmg, 梁分析.设置.F20, 梁分析.设置.TaoBao, 梁分析.设置.OTaoH, 梁分析.设置.Pan(0)})
         Assert.Equal({"25b", "4C12"}, {梁分析.设置.YanBao, 梁分析.设置.YanCyvatix2})
+        Assert.Equal("25,9000;1/2", 梁分析.设置.GYcai)
         '确定后这道梁按新设置重算：箍筋框宽 300 - 60
         Ui.ClickItem(f, "料表ToolStripButton")
         Assert.Equal("|22|240;550|C8|40|第1跨箍筋|", String.Join("|", CType(rows(0)(4), String())))
