@@ -563,6 +563,7 @@ Public Class FaBanFil
                 For i As Integer = Layers("05筏板Y钢筋").Count - 1 To 0 Step -1
                     If GP.IsVisible(CType(Layers("05筏板Y钢筋")(i), J_Line).Middle) Then Layers("05筏板Y钢筋").RemoveAt(i)
                 Next
+                GP.Dispose()
 
             End If
 
@@ -766,7 +767,7 @@ Public Class FaBanFil
                         End If
 
                         If JsList(i).EPlane(3).Length(New Point3(Ken.X2, Ken.Y1, Ken.Z)) < 150 Then '010
-                            Dim pt As Point3? = JsList(i).EPlane(3).InPoint(New Line3(New Point3(Ken.X1, Ken.Y1, Ken.Z), New Point3(Ken.X2, Ken.Y1, Ken.Z)))
+                            Dim pt As Point3? = JsList(i).EPlane(3).InPoint(New Line3(New Point3(Ken.X2, Ken.Y1, Ken.Z), New Point3(Ken.X2, Ken.Y2, Ken.Z)))
                             If pt.HasValue Then Ken.Y1 = pt.Value.Y
                         End If
 
