@@ -32,7 +32,7 @@ Public Class FindArc
                             Dim r As Double, kd As Double
                             ' r and kd are read for segment 0 only, and r alone decides the whole
                             ' polyline: above 1 it counts as wide.
-                            AcadSSet.Item(i).GetBulge(0, r, kd)
+                            AcadSSet.Item(i).GetWidth(0, r, kd)
                             ' Ubz = 3 means four values, one x,y pair per vertex, so a single
                             ' segment.
                             If Ubz = 3 Then

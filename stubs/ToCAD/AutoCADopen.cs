@@ -192,8 +192,6 @@ public class AcadEntity
     public double Rotation { get { return e.Rotation; } }
     /// <summary>A segment's start and end width (a polyline here has one width).</summary>
     public void GetWidth(int i, ref double start, ref double end) { start = end = e.ConstantWidth; }
-    /// <summary>Read by its callers as GetWidth: above 1 the polyline is a wide one.</summary>
-    public void GetBulge(int i, ref double start, ref double end) { GetWidth(i, ref start, ref end); }
     /// <summary>Read by JiChu as GetWidth too: the polyline's width.</summary>
     public void offset(int i, ref double start, ref double end) { GetWidth(i, ref start, ref end); }
 }
