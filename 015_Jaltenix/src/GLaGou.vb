@@ -57,7 +57,9 @@ Public Class GLagou
                 PenColor = Color.Red
         End Select
         ' Pen width scales with zoom: Weight 4 at zoom 0.5 draws 2 wide.
-        g.DrawLines(New Pen(PenColor, Weight * zoom), tpts)
+        Using p As New Pen(PenColor, Weight * zoom)
+            g.DrawLines(p, tpts)
+        End Using
     End Sub
 
     Public Overrides Function IntersectsWith(ByVal rect As System.Drawing.RectangleF) As Boolean
