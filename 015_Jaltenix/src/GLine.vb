@@ -130,7 +130,9 @@ Public Class GLine
                 PenColor = Color.Red
         End Select
         ' Width 0 draws a one-pixel line whatever the zoom.
-        g.DrawLine(New Pen(PenColor, 0), Line.X1 * zoom, Line.Y1 * zoom, Line.X2 * zoom, Line.Y2 * zoom)
+        Using P As New Pen(PenColor, 0)
+            g.DrawLine(P, Line.X1 * zoom, Line.Y1 * zoom, Line.X2 * zoom, Line.Y2 * zoom)
+        End Using
 
     End Sub
 
