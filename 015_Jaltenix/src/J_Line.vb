@@ -123,7 +123,9 @@ Public Class J_Line
 
                 ' Zoom scales the coordinates, not the Graphics transform, so pen widths stay in
                 ' pixels. A width of 0 gives the thinnest line GDI+ can draw at any scale.
-                g.DrawLine(New Pen(PenColor, 0), X1 * zoom, Y1 * zoom, X2 * zoom, Y2 * zoom)
+                Using pn0 As Pen = New Pen(PenColor, 0)
+                    g.DrawLine(pn0, X1 * zoom, Y1 * zoom, X2 * zoom, Y2 * zoom)
+                End Using
             Case CADDraw.DisplayMode.Deselect
 
 
