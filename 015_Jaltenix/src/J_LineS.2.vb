@@ -134,7 +134,9 @@ Sub New(ByVal p)
     Overrides Sub Draw(ByVal g As Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
         Select Case Me.Show
             Case DisplayMode.Visible
-                Draw2(g, zoom, New Pen(PenColor, Weight * zoom))
+                Using VisPen As New Pen(PenColor, Weight * zoom)
+                    Draw2(g, zoom, VisPen)
+                End Using
             Case DisplayMode.NoMode
             ' The solid pen is drawn first and the black dash pattern on top, so the gaps show the
             ' line colour.
@@ -193,7 +195,6 @@ Sub New(ByVal p)
         Return Intersect
     End Function
     Public Overrides Function FindVertexPt(ByVal pot As PointF) As Nullable(Of PointF)
-        Dim pt As System.Drawing.PointF
         Dim PolyPt As New Object
         PolyPt = Nothing
         For i As Int32 = 0 To Controls.Count - 1
@@ -203,7 +204,7 @@ Sub New(ByVal p)
                 Exit For
             End If
         Next
-        Return If(PolyPt Is Nothing, pt, PolyPt)
+        Return PolyPt
     End Function
     Public Overrides Function FindMiddlePt(ByVal pot As PointF) As Nullable(Of PointF)
         Dim LS As List(Of X_Line) = Me.LineS
@@ -211,6 +212,7 @@ Sub New(ByVal p)
         For i As Int32 = 0 To LS.Count - 1
             MidpointS.Add(LS(i).Middle)
         Next
+        If MidpointS.Count = 0 Then Return Nothing
         Dim NowPt As PointF = MidpointS(0)
         For i As Int32 = 1 To MidpointS.Count - 1
             ' The strict comparison keeps the earlier midpoint when distances tie.
