@@ -146,7 +146,9 @@ Imports CadApplication.CadDraw
         Select Case Me.Show
             Case DisplayMode.Nothing
             Case DisplayMode.Thin
-                Draw2(g, zoom, New Pen(PenColor, Weight * zoom))
+                Using thinPen As New Pen(PenColor, Weight * zoom)
+                    Draw2(g, zoom, thinPen)
+                End Using
             Case DisplayMode.Virtual1
                 Dim red As New Pen(PenColor, Weight * zoom)
                 red.DashStyle = Drawing2D.DashStyle.Solid
