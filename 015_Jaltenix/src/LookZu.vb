@@ -74,6 +74,8 @@ Public Class Look_GP
 
     End Sub
     Public Overloads Overrides Sub Draw(ByVal g As System.Drawing.Graphics, ByVal z As Single, Optional ByVal Black As Boolean = False)
-        g.DrawLine(New Pen(Brushes.Blue, 40 * z), X * z, Y * z, X * z, (Y + 3700) * z)
+        Using p As New Pen(Brushes.Blue, 40 * z)
+            g.DrawLine(p, X * z, Y * z, X * z, (Y + 3700) * z)
+        End Using
     End Sub
 End Class
