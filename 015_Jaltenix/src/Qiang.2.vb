@@ -164,28 +164,25 @@ Partial Public Class Qiang
     End Sub
 
     Private Sub 打开ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 打开ToolStripMenuItem.Click
-        Dim bl As Boolean = True
         If 层集 IsNot Nothing Then
-            If MsgBox("是否先保存原来的文件？", MsgBoxStyle.YesNo, Tishi) = MsgBoxResult.No Then
-                bl = False
+            If MsgBox("是否先保存原来的文件？", MsgBoxStyle.YesNo, Tishi) = MsgBoxResult.Yes Then
+                保存ToolStripMenuItem_Click(sender, e)
             End If
         End If
-        If bl Then
-            OpenFileDialog1.Filter = Wenjian
-            If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                FileString = OpenFileDialog1.FileName
-                SetValDGV = False
-                打开(FileString)
-                SetValDGV = True
-            End If
+        OpenFileDialog1.Filter = Wenjian
+        If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            FileString = OpenFileDialog1.FileName
+            SetValDGV = False
+            打开(FileString)
+            SetValDGV = True
         End If
     End Sub
     Public Sub 打开(ByVal File As String)
         Try
-            Dim s As New System.IO.FileStream(File, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-            Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            层集 = bf.Deserialize(s)
-            s.Close()
+            Using s As New System.IO.FileStream(File, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+                Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                层集 = bf.Deserialize(s)
+            End Using
             DataGridView1.RowCount = 层集.Count
             For i As Integer = 0 To 层集.Count - 1 Step 1
                 DataGridView1.Rows(i).Tag = 层集(层集.Count - 1 - i)
@@ -204,6 +201,7 @@ Partial Public Class Qiang
             Cform.DrawShap()
             Me.Text = "产品名称" + "  " + Copyright + FileString
         Catch ex As Exception
+            FileString = ""
             梁分析.MsgRadio(Tishi + vbCrLf + "请检查文件是否正确！")
         End Try
     End Sub
