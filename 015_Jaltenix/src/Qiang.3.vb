@@ -188,7 +188,7 @@ Partial Public Class Qiang
                 If ZJG IsNot Nothing Then
                     ZJZJ = ZJG(0)
                 End If
-            Else
+            ElseIf ZCyvatix IsNot Nothing Then
                 If UBound(ZCyvatix) > 0 Then
                     If MT.Groups.Item("K").Value <> "" Then
                         If MT.Groups.Item("K").Value.ToUpper = "左" Then
