@@ -79,10 +79,14 @@ Public Class QiangTooL3
                         NewPoint(2) = XL_List(i).Y1
                         NewPoint(3) = XL_List(i).Y2
                         Dim Ymax = NewPoint.Max
-                        ' The merged line spans the bounding box of both lines, from (min X, min
-                        ' Y) to (max X, max Y). Indices already passed are not checked again
+                        ' The merged line spans the bounding box of both lines, along the diagonal
+                        ' that matches their slope. Indices already passed are not checked again
                         ' against the grown line.
-                        Xline = New X_Line(Xmin, Ymin, Xmax, Ymax)
+                        If (Xline.X2 - Xline.X1) * (Xline.Y2 - Xline.Y1) < 0 Then
+                            Xline = New X_Line(Xmin, Ymax, Xmax, Ymin)
+                        Else
+                            Xline = New X_Line(Xmin, Ymin, Xmax, Ymax)
+                        End If
                         XL_List.RemoveAt(i)
                     End If
                 Next
@@ -132,10 +136,14 @@ Public Class QiangTooL3
                         ' the same midpoint are merged by Distinct using exact float equality.
                         If NewList.Count = 2 Then
                             ' The centre line joins the midpoints of the two MinPoints and the two
-                            ' MaxPoints, not the collected midpoints. In the example above it runs
-                            ' from (0,100) to (1000,100).
+                            ' MaxPoints, not the collected midpoints; for lines falling to the right
+                            ' their Y values are swapped. In the example above it runs from (0,100)
+                            ' to (1000,100).
                             Dim pt5 = (New X_Line(line1.MinPoint, line2.MinPoint)).Middle
                             Dim pt6 = (New X_Line(line1.MaxPoint, line2.MaxPoint)).Middle
+                            If (line1.X2 - line1.X1) * (line1.Y2 - line1.Y1) < 0 Then
+                                Dim y5 = pt5.Y : pt5.Y = pt6.Y : pt6.Y = y5
+                            End If
                             Dim js_Line As New J_LineS
 
                             js_Line.PointS.Add(pt5)

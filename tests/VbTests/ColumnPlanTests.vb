@@ -74,7 +74,9 @@ Public Class ColumnPlanTests
 
     <Fact>
     Public Sub Mirrored_columns_take_the_name_walls_get_centre_lines_and_the_base_point_moves_the_floor()
-        Dim q = OpenPlan()
+        '一道斜墙（向右下）：一侧是相叠的两段，另一侧一整条
+        Dim diag = Function(a As String, b As String) "AcDbLine" & vbTab & "layer=DIAG" & vbTab & "from=" & a & vbTab & "to=" & b
+        Dim q = OpenPlan(diag("10000,3000", "12400,1200"), diag("11600,1800", "14000,0"), diag("10120,3160", "14120,160"))
         Dim c = Cad(q)
         Ui.ClickItem(q, "按柱号识别ToolStripMenuItem")
         '对称柱号：框住 KZ1，点对称轴 x = 3300
@@ -90,6 +92,11 @@ Public Class ColumnPlanTests
         Ui.Click(c, 2000, 3000, MouseButtons.Right)
         Dim wall = Assert.Single(c.Layers("识别线").OfType(Of Qqing))
         Assert.Equal({New PointF(1000, 3100), New PointF(5000, 3100)}, wall.LineS.PointS)
+        '斜墙：相叠的两段并成一条，中线仍向右下
+        Ui.ClickItem(q, "ToolStripButton3")
+        Ui.Click(c, 10800, 2400)
+        Ui.Click(c, 10800, 2400, MouseButtons.Right)
+        Assert.Equal({New PointF(10060, 3080), New PointF(14060, 80)}, c.Layers("识别线").OfType(Of Qqing).Last.LineS.PointS)
         '识别基点：两根轴线的交点 (-500, -500) 成为原点
         Ui.ClickItem(q, "ToolStripButton5")
         Ui.Click(c, 4000, -500)
