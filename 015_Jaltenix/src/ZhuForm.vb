@@ -156,7 +156,9 @@ Public Class ZhuForm
                 g.DrawLine(Pens.Lime, (Listx(0) - 50) * zoom, (y8 + 150) * zoom, (Listx.Last + 50) * zoom, (y8 + 150) * zoom)
                 For i = 0 To Listx.Count - 1
                     g.DrawLine(Pens.Lime, Listx(i) * zoom, (y8 + 200) * zoom, Listx(i) * zoom, (y8 + 100) * zoom)
-                    g.DrawLine(New Pen(Brushes.Lime, 10 * zoom), (Listx(i) - 15) * zoom, (y8 + 135) * zoom, (Listx(i) + 15) * zoom, (y8 + 165) * zoom)
+                    Using tickPen As New Pen(Brushes.Lime, 10 * zoom)
+                        g.DrawLine(tickPen, (Listx(i) - 15) * zoom, (y8 + 135) * zoom, (Listx(i) + 15) * zoom, (y8 + 165) * zoom)
+                    End Using
                     If i < Listx.Count - 1 Then
                         Dim d As Integer = (Listx(i + 1) - Listx(i))
                         If d > 0 Then
@@ -171,7 +173,9 @@ Public Class ZhuForm
                 g.DrawLine(Pens.Lime, (x8 - 150) * zoom, (Listy.First - 50) * zoom, (x8 - 150) * zoom, (Listy.Last + 50) * zoom)
                 For i = 0 To Listy.Count - 1
                     g.DrawLine(Pens.Lime, (x8 - 100) * zoom, Listy(i) * zoom, (x8 - 200) * zoom, Listy(i) * zoom)
-                    g.DrawLine(New Pen(Brushes.Lime, 10 * zoom), (x8 - 165) * zoom, (Listy(i) + 15) * zoom, (x8 - 135) * zoom, (Listy(i) - 15) * zoom)
+                    Using tickPen As New Pen(Brushes.Lime, 10 * zoom)
+                        g.DrawLine(tickPen, (x8 - 165) * zoom, (Listy(i) + 15) * zoom, (x8 - 135) * zoom, (Listy(i) - 15) * zoom)
+                    End Using
                     If i < Listy.Count - 1 Then
                         Dim d As Integer = (Listy(i + 1) - Listy(i))
                         If d > 0 Then
@@ -250,7 +254,9 @@ Public Class ZhuForm
                 g.DrawLine(Pens.Lime, (Listx(0) - 50) * zoom, (y8 + 150) * zoom, (Listx.Last + 50) * zoom, (y8 + 150) * zoom)
                 For i = 0 To Listx.Count - 1
                     g.DrawLine(Pens.Lime, Listx(i) * zoom, (y8 + 200) * zoom, Listx(i) * zoom, (y8 + 100) * zoom)
-                    g.DrawLine(New Pen(Brushes.Lime, 10 * zoom), (Listx(i) - 15) * zoom, (y8 + 135) * zoom, (Listx(i) + 15) * zoom, (y8 + 165) * zoom)
+                    Using tickPen As New Pen(Brushes.Lime, 10 * zoom)
+                        g.DrawLine(tickPen, (Listx(i) - 15) * zoom, (y8 + 135) * zoom, (Listx(i) + 15) * zoom, (y8 + 165) * zoom)
+                    End Using
                     If i < Listx.Count - 1 Then
                         Dim d As Integer = (Listx(i + 1) - Listx(i))
                         If d > 0 Then
@@ -265,7 +271,9 @@ Public Class ZhuForm
                 g.DrawLine(Pens.Lime, (x8 - 150) * zoom, (Listy.First - 50) * zoom, (x8 - 150) * zoom, (Listy.Last + 50) * zoom)
                 For i = 0 To Listy.Count - 1
                     g.DrawLine(Pens.Lime, (x8 - 100) * zoom, Listy(i) * zoom, (x8 - 200) * zoom, Listy(i) * zoom)
-                    g.DrawLine(New Pen(Brushes.Lime, 10 * zoom), (x8 - 165) * zoom, (Listy(i) + 15) * zoom, (x8 - 135) * zoom, (Listy(i) - 15) * zoom)
+                    Using tickPen As New Pen(Brushes.Lime, 10 * zoom)
+                        g.DrawLine(tickPen, (x8 - 165) * zoom, (Listy(i) + 15) * zoom, (x8 - 135) * zoom, (Listy(i) - 15) * zoom)
+                    End Using
                     If i < Listy.Count - 1 Then
                         Dim d As Integer = (Listy(i + 1) - Listy(i))
                         If d > 0 Then
@@ -546,7 +554,7 @@ Public Class ZhuForm
             TopMost = False
             Dim len2 As Integer = Val(InputBox("请输入两点间的长度", "输入", "", -1, -1))
             TopMost = True
-            If len1 > 0 Then
+            If len1 > 0 And len2 > 0 Then
                 Dim bi As Single = len2 / len1
 
                 TextBox5.Text = bi

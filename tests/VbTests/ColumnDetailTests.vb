@@ -101,7 +101,7 @@ Public Class ColumnDetailTests
 
     <Fact>
     Public Sub The_scale_is_a_picked_lines_length_or_a_typed_length_over_two_points()
-        Drawing("entity 9", "point 0,0", "point 300,400")
+        Drawing("entity 9", "point 0,0", "point 300,400", "point 0,0", "point 300,400")
         Dim q = JaltenixTests.OpenQiang(), z = NewDetail(q, "")
         Dim scale As TextBox = Ui.Member(z, "TextBox5")
         CType(Ui.Member(z, "Button5"), Button).PerformClick()
@@ -110,6 +110,10 @@ Public Class ColumnDetailTests
                         Modal.Controls(box).OfType(Of TextBox).Single.Text = "1000"
                         Modal.Controls(box).OfType(Of Button).First(Function(b) b.Text.Contains("OK")).PerformClick()
                     End Sub)
+        CType(Ui.Member(z, "Button6"), Button).PerformClick()
+        Assert.Equal("2", scale.Text)
+        '再点两点而取消输入：比例不变
+        Modal.Press("Cancel")
         CType(Ui.Member(z, "Button6"), Button).PerformClick()
         Assert.Equal("2", scale.Text)
         z.Close() : q.Close()
