@@ -84,10 +84,10 @@ Public Class ZuShen
                 ' point.
                 If i <> 0 Then LineS.Add(New Jaltenix.GLine(PList(i - 3) * Zom, PList(i - 2) * Zom, PList(i) * Zom, PList(i + 1) * Zom))
             Next
-            Dim PS As PointF = LineS(LineS.Count - 1).Line.SPoint
+            Dim PS As PointF = LineS(LineS.Count - 1).Line.EPoint
             Dim pE As PointF = LineS(0).Line.SPoint
             Dim Lin As New X_Line(PS, pE)
-            ' Adds a closing edge when the start of the last edge is more than 50 from the first
+            ' Adds a closing edge when the end of the last edge is more than 50 from the first
             ' point.
             If Lin.Length > 50 Then LineS.Add(New Jaltenix.GLine(pE.X, pE.Y, PS.X, PS.Y))
             Dim ss = AutoCADopen.AcadDet.Layouts.Add("SST")
@@ -160,7 +160,7 @@ Public Class ZuShen
     Public Shared ReadOnly Property Get接头(ByVal f As String)
         Get
             Dim s As String = ""
-            If Not 主筋接头 Is Nothing AndAlso 主筋接头.ContainsKey(CInt(f)) Then s = 主筋接头(f)
+            If Not 主筋接头 Is Nothing AndAlso 主筋接头.ContainsKey(f) Then s = 主筋接头(f)
             Return s
         End Get
     End Property
@@ -189,10 +189,10 @@ Public Class ZuShen
         Dim BSZName As String = 梁分析.设置路径 + "\柱设置.set"
         Dim RTObj As Object = Nothing
         Try
-            Dim Save3 As New FileStream(BSZName, FileMode.Open, FileAccess.Read, FileShare.Read)
-            Dim bf3 As New BinaryFormatter()
-            RTObj = bf3.Deserialize(Save3)
-            Save3.Close()
+            Using Save3 As New FileStream(BSZName, FileMode.Open, FileAccess.Read, FileShare.Read)
+                Dim bf3 As New BinaryFormatter()
+                RTObj = bf3.Deserialize(Save3)
+            End Using
         Catch ex As Exception
 
         Finally

@@ -96,6 +96,8 @@ Public Class ColumnDetailTests
         Assert.Equal({"KZ1", "C8@100/200", "-0.05,3.55"}, {"TextBox1", "TextBox3", "TextBox4"}.Select(Function(n) CType(Ui.Member(z, n), TextBox).Text))
         Assert.Equal(4, z(0).GPointS.Count)
         Assert.Single(z(0).Gujin)
+        '取图框：两角点围成的四条边，已闭合不再补边
+        Assert.Equal(4, z(0).LineS.Count)
         z.Close() : q.Close()
     End Sub
 

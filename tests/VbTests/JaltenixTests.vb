@@ -86,6 +86,8 @@ Public Class JaltenixTests
     <Fact>
     Public Sub The_joint_settings_dialog_saves_and_reloads_the_search_sizes()
         梁分析.设置路径 = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "rebar-tests", Guid.NewGuid().ToString("N"))).FullName
+        '读不出的柱设置.set：用默认值，照样能保存
+        IO.File.WriteAllText(梁分析.设置路径 & "/柱设置.set", "damaged")
         ZuShen.NewSZ()
         Modal.Reply(Sub(f)
                         Assert.Equal("25", f.Controls.Find("TextBox1", True)(0).Text)
