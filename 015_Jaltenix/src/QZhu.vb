@@ -10,8 +10,8 @@ Public Class QZhu
     Public 类型 As String = ""
     Private _Name As String = ""
     ''' <summary>
-    ''' Returns Nothing when there are no settings. The setter ignores Nothing and stores into the
-    ''' settings.
+    ''' Returns Nothing when there are no settings. The setter ignores Nothing, does nothing when
+    ''' there are no settings, and otherwise stores into the settings.
     ''' </summary>
     Public Property 柱大样 As 柱大样
         Get
@@ -21,6 +21,7 @@ Public Class QZhu
         End Get
         Set(ByVal value As 柱大样)
             If value Is Nothing Then Exit Property
+            If 设置 Is Nothing Then Exit Property
             设置.柱大样 = value
         End Set
     End Property
@@ -33,7 +34,7 @@ Public Class QZhu
             Dim _TName = Trim(value)
             If _TName <> _Name Then
                 _Name = _TName
-                柱大样 = Nothing
+                If 设置 IsNot Nothing Then 设置.柱大样 = Nothing
             End If
         End Set
     End Property
