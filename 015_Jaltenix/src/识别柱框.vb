@@ -44,7 +44,7 @@ Public Class 识别柱框
             If ZT.LineS IsNot Nothing Then
                 For i2 As Integer = 0 To CAD_Draw.Layers(QandZTu.柱标注).Count - 1
                     Dim ZT2 As QZhu = CAD_Draw.Layers(QandZTu.柱标注)(i2)
-                    If ZT.LineS IsNot Nothing And Not ZT.Equals(ZT2) Then
+                    If ZT2.LineS IsNot Nothing And Not ZT.Equals(ZT2) Then
                         If ZT.LineS.isIntersect(ZT2.LineS) Then
                             ZT2.LineS = Nothing
                             Continue For
