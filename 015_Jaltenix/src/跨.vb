@@ -65,11 +65,11 @@ Partial Public Class 跨
         Dim cyvatixKAdd As IEnumerable(Of CADDraw.BaseShape) = YanBaoCyvatixS.OrderBy(Function(te) CType(te, CAD_Text).InsertionPoint.X)
 
 
-        For di As Integer = 0 To YanBaoCyvatixS.Count - 1
-            Dim cc = CType(YanBaoCyvatixS(di), CAD_Text)
+        For di As Integer = 0 To cyvatixKAdd.Count - 1
+            Dim cc = CType(cyvatixKAdd(di), CAD_Text)
             ' Maps the label's drawing X into CAD X by shifting from LPoint(0) to Lcad_pt; e.g.
             ' Lcad_pt 5000, LPoint(0) 200 and label X 1200 give 6000, so points below 7100 hit it.
-            ' The first label in Controls order that passes wins.
+            ' The first label in X order that passes wins.
             Dim iosp As Single = l + cc.InsertionPoint.X - LPoint(0)
             If px < iosp + 1100 Then
                 cc.Text = STxt
@@ -96,7 +96,7 @@ Partial Public Class 跨
                 ' points 5300 and 6100 with Lcad_pt 5000 and LRPoint(0) 200 give length 800 at X
                 ' 900.
                 Dim len As Integer = Math.Abs(pt(1) - pt(0))
-                Dim nx As Single = LRPoint(0) + pt(0) - Lcad_pt + len / 2
+                Dim nx As Single = LRPoint(0) + Math.Min(pt(0), pt(1)) - Lcad_pt + len / 2
                 AddYanBao(len, nx, 梁分析.设置.YanBao)
 
             End If
@@ -329,7 +329,7 @@ Partial Public Class 跨
 
             Dim txtP As String = CType(Controls(4), CAD_Text).Text
             Dim gjp As New BiaoZhuSB.GjingP(txtP, False)
-            Dim hk As String = "-?\d+.00"
+            Dim hk As String = "-?\d+\.00"
             If Regex.IsMatch(txtP, hk) Then
                 Dim m As Match = Regex.Match(txtP, hk)
                 hp = Val(m.Value)
