@@ -354,7 +354,7 @@ Public Class 设置
                 Dim Ty As String = ma.Value
                 Dim i% = InStr(t, Ty)
                 Dim top As String = Mid(t, 1, i - 1)
-                t = Mid(t, i - 1)
+                t = Mid(t, Math.Max(i - 1, 1))
                 t = New Regex(pa).Replace(t, "", 1)
                 If Eval2(top) = 1 Then
                     sr = Ty
