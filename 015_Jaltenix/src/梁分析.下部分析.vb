@@ -159,7 +159,7 @@ Partial Public Class 梁分析
                                         g.RPoint.X = P1.RPoint(0) + lae
                                     Else
                                         g.RPoint.X = P1.Right.RPoint(0) - 设置.ZhuBao(P1.Right)
-                                        Dim 弯钩长度 As Integer = 设置.GetWanGou(If(tgjingT, tgjing), P2.梁高, P1.Right)
+                                        Dim 弯钩长度 As Integer = 设置.GetWanGou(If(tgjingT, tgjing), P1.梁高, P1.Right)
                                         If 弯钩长度 = 0 Then
                                             g(1, False) = {0}
                                         Else
