@@ -14,6 +14,8 @@ Friend Class 主筋排序
         ElseIf Ga.LPoint.X = Gb.LPoint.X Then
             If Ga.Gjing.Pai < Gb.Gjing.Pai Then
                 I = 1
+            ElseIf Ga.Gjing.Pai = Gb.Gjing.Pai Then
+                I = 0
             Else
                 I = -1
             End If
