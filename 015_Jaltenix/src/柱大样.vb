@@ -259,7 +259,7 @@ REINPUT: Dim dicts As New List(Of Single()) : For j As Integer = 0 To LineS.Coun
                     And Geometry.isAbove(p(3), G.GPoint3.Point) Then
                     IsBottom = True
                 End If
-                If IsUP Or IsBottom Then Exit For
+                If IsUP And IsBottom Then Exit For
             End If
         Next
 

@@ -76,6 +76,11 @@ Public Class ColumnDetailTests
         Assert.Equal("C25", dy.GPointS.Last.上接)
         '料表行：钩端新加的点没有钢筋、箍筋拉钩没有自己的标注时也能写出
         Assert.Equal("GJZ 套 +G-2C22-+-4-+-1C25-C25+)+K-1-410*410+H)+L-1-430+H)", dy.Row(False))
+        '箍筋横竖两向都有与它相叠的箍筋：两边都不扣
+        Dim Pt = Function(x As Single, y As Single) New GPoint(x, y)
+        Dim G As New GGujin(Pt(300, 300), Pt(300, 600), Pt(600, 600), Pt(600, 300))
+        Dim wide As New GGujin(Pt(0, 300), Pt(0, 600), Pt(900, 600), Pt(900, 300)), tall As New GGujin(Pt(300, 0), Pt(300, 900), Pt(600, 900), Pt(600, 0))
+        Assert.Equal("340*340", dy.GetHV(G, {wide, tall, G}))
         Ui.ClickItem(z, "ToolStripButton9")
         Ui.Click(cad, 200, 200)
         Ui.Click(cad, 100, 100, MouseButtons.Right) : Ui.Click(cad, 100, 100, MouseButtons.Right)
