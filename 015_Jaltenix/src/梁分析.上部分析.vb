@@ -173,7 +173,7 @@ Partial Public Class 梁分析
                         End If
                         If left上筋.Right.Right Is Nothing Then
                             上筋.Right = left上筋.Right
-                            Dim lae = 设置.GetLae(上筋.Gjing, left上筋.Left)
+                            Dim lae = 设置.GetLae(上筋.Gjing, left上筋.Right)
                             If 右上直锚(上筋.Gjing, left上筋, lae + 25) And 集注.isJL = False Then
                                 上筋.RPoint.X = left上筋.Right.LPoint(0) + lae
                             Else
@@ -279,7 +279,7 @@ Partial Public Class 梁分析
                                 If right上筋.Right.Right Is Nothing Then
                                     上筋.Right = right上筋.Right
 
-                                    Dim lae = 设置.GetLae(上筋.Gjing, right上筋.Left)
+                                    Dim lae = 设置.GetLae(上筋.Gjing, right上筋.Right)
                                     If 右上直锚(上筋.Gjing, right上筋, lae + 25) And 集注.isJL = False Then
                                         上筋.RPoint.X = right上筋.Right.LPoint(0) + lae
                                     Else
@@ -425,10 +425,10 @@ Partial Public Class 梁分析
                     ' Identical means same JB, ZJ and Pai, the same end objects and the same end X
                     ' positions.
                     If tmp.Gjing.JB = temp.Gjing.JB And tmp.Gjing.ZJ = temp.Gjing.ZJ And Equals(tmp.Right, temp.Right) And Equals(tmp.Left, temp.Left) And tmp.Gjing.Pai = temp.Gjing.Pai And tmp.LPoint.X = temp.LPoint.X And tmp.RPoint.X = temp.RPoint.X Then
+                        ' Each duplicate adds its count to the first matching bar and is zeroed,
+                        ' so the outer loop skips the duplicate later.
+                        With tmp : .Gjing.SL += temp.Gjing.SL : End With
                         temp.Gjing.SL = 0
-                        ' Each duplicate is zeroed and adds one to the first matching bar, so the
-                        ' outer loop skips the duplicate later.
-                        With tmp : .Gjing.SL += 1 : End With
                     End If
                 Next
             End If
