@@ -2,8 +2,7 @@ Imports Chameleon
 Imports System.ComponentModel
 Imports System.Drawing.Design
 <Serializable()> _
-<EditorAttribute("System.Drawing.Design.FontEditor, System.Drawing.Design, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a", GetType(UITypeEditor))> _
-<TypeConverterAttribute(GetType(FontConverter))> _
+<TypeConverterAttribute(GetType(ExpandableObjectConverter))> _
 Public Structure OutRow
     Public Property Diameter() As String
     Public Property Quantity() As String
