@@ -25,8 +25,11 @@ Public Module Module1
             Next
             Dim stream As New System.IO.FileStream(FileString, IO.FileMode.Create)
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-            formatter.Serialize(stream, NA)
-            stream.Close()
+            Try
+                formatter.Serialize(stream, NA)
+            Finally
+                stream.Close()
+            End Try
             Form1.Text = FileString
         End If
     End Sub
