@@ -236,10 +236,13 @@ Public Class JiChu
                             Dim efyE As Single = Math.Max(Math.Max(item_L.Y1, item_L.Y2), Math.Max(item.Y1, item.Y2))
 
                             ' The merged line spans the bounding box of both lines, from its
-                            ' smallest X and Y to its largest. For example, (0,0)-(5,0) and
-                            ' (3,0)-(10,0) give (0,0)-(10,0). A diagonal always comes out running
-                            ' from lower-left to upper-right.
-                            item_L = New X_Line(sfxS, sfyS, efxE, efyE)
+                            ' smallest X to its largest, along the diagonal that matches its slope.
+                            ' For example, (0,0)-(5,0) and (3,0)-(10,0) give (0,0)-(10,0).
+                            If (item_L.X2 - item_L.X1) * (item_L.Y2 - item_L.Y1) < 0 Then
+                                item_L = New X_Line(sfxS, efyE, efxE, sfyS)
+                            Else
+                                item_L = New X_Line(sfxS, sfyS, efxE, efyE)
+                            End If
                             List2(r) = item_L
                             List2(j) = Nothing
                         End If
