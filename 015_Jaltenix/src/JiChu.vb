@@ -92,7 +92,7 @@ Public Class JiChu
                             Next
                             item.Closed = SelSet.Item(图元).Closed                        '判定是否闭合
                             找颜色(SelSet.Item(图元), item)                    '取颜色
-                            SelSet.Item(图元).offset(0, Acab_PT0, Acab_PT1)
+                            SelSet.Item(图元).GetWidth(0, Acab_PT0, Acab_PT1)
                             item.Weight = Acab_PT0
                             item.Layer = SelSet.Item(图元).Layer
                             item.LayerID = 10

@@ -192,6 +192,4 @@ public class AcadEntity
     public double Rotation { get { return e.Rotation; } }
     /// <summary>A segment's start and end width (a polyline here has one width).</summary>
     public void GetWidth(int i, ref double start, ref double end) { start = end = e.ConstantWidth; }
-    /// <summary>Read by JiChu as GetWidth too: the polyline's width.</summary>
-    public void offset(int i, ref double start, ref double end) { GetWidth(i, ref start, ref end); }
 }
