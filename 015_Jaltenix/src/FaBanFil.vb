@@ -471,6 +471,7 @@ Public Class FaBanFil
                 For i As Integer = Layers("03筏板内边土方").Count - 1 To 0 Step -1
                     If GP.IsVisible(CType(Layers("03筏板内边土方")(i), J_Line).Middle) Then Layers("03筏板内边土方").RemoveAt(i)
                 Next
+                GP.Dispose()
 
             End If
 
