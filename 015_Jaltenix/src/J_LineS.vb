@@ -224,7 +224,7 @@ Imports CadApplication.CadDraw
         For i As Integer = 0 To lins.Count - 1
             myPt.Add(lins(i).Middle)
         Next
-        ' With fewer than two points myPt is empty, and this index throws.
+        If myPt.Count = 0 Then Return Nothing
         Dim lenPt = myPt(0)
         For i As Integer = 1 To myPt.Count - 1
             If Distance(pot, lenPt) > Distance(pot, myPt(i)) Then lenPt = myPt(i)
