@@ -50,15 +50,19 @@ Imports ZGDI
         ' Nothing is drawn unless both boxes are set. The cross-lines (show2) are nested inside
         ' show1, so they appear only when show1 is also true.
         If Not WellBox1 Is Nothing And Not WellBox2 Is Nothing Then
-            g.DrawRectangle(New Pen(Color.Tomato, 2 * zoom), WellBox.X * zoom, WellBox.Y * zoom, WellBox.Width * zoom, WellBox.Height * zoom)
+            Using p As New Pen(Color.Tomato, 2 * zoom)
+                g.DrawRectangle(p, WellBox.X * zoom, WellBox.Y * zoom, WellBox.Width * zoom, WellBox.Height * zoom)
+            End Using
             ZGDI.ZGDI.DrawString(g, Name, (WellBox.X + WellBox.Width / 2) * zoom, (WellBox.Y + WellBox.Height / 2) * zoom, 200 * zoom, Color.DarkOrange, 0, 1, 1, "Arial")
             If show1 Then
                 ' These join matching corners of the inner and outer boxes. A pen width of 0 draws
                 ' one pixel wide at any zoom.
-                g.DrawLine(New Pen(Color.DeepPink, 0), WellBox1.X1 * zoom, WellBox1.Y1 * zoom, WellBox2.X1 * zoom, WellBox2.Y1 * zoom)
-                g.DrawLine(New Pen(Color.DeepPink, 0), WellBox1.X1 * zoom, WellBox1.Y2 * zoom, WellBox2.X1 * zoom, WellBox2.Y2 * zoom)
-                g.DrawLine(New Pen(Color.DeepPink, 0), WellBox1.X2 * zoom, WellBox1.Y2 * zoom, WellBox2.X2 * zoom, WellBox2.Y2 * zoom)
-                g.DrawLine(New Pen(Color.DeepPink, 0), WellBox1.X2 * zoom, WellBox1.Y1 * zoom, WellBox2.X2 * zoom, WellBox2.Y1 * zoom)
+                Using pk As New Pen(Color.DeepPink, 0)
+                    g.DrawLine(pk, WellBox1.X1 * zoom, WellBox1.Y1 * zoom, WellBox2.X1 * zoom, WellBox2.Y1 * zoom)
+                    g.DrawLine(pk, WellBox1.X1 * zoom, WellBox1.Y2 * zoom, WellBox2.X1 * zoom, WellBox2.Y2 * zoom)
+                    g.DrawLine(pk, WellBox1.X2 * zoom, WellBox1.Y2 * zoom, WellBox2.X2 * zoom, WellBox2.Y2 * zoom)
+                    g.DrawLine(pk, WellBox1.X2 * zoom, WellBox1.Y1 * zoom, WellBox2.X2 * zoom, WellBox2.Y1 * zoom)
+                End Using
                 If WellBox1.Show = CadApplication.CADDraw.DisplayMode.Dimension Or WellBox2.Show = CadApplication.CADDraw.DisplayMode.Dimension Then
                     Dim V1, V2, V3, VM As Single
                     V1 = WellBox2.X1

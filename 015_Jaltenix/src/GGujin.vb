@@ -25,7 +25,9 @@ Public Class GGujin
     '箍筋框：四个主筋点连成的闭合线，选中为黄色
     Public Overrides Sub Draw(ByVal g As System.Drawing.Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
         Dim pts = {GPoint1, GPoint2, GPoint3, GPoint4}.Select(Function(p) New PointF(p.X * zoom, p.Y * zoom)).ToArray
-        g.DrawPolygon(New Pen(If(Show = CADDraw.DisplayMode.Select, Color.Yellow, PenColor), Weight * zoom), pts)
+        Using pen As New Pen(If(Show = CADDraw.DisplayMode.Select, Color.Yellow, PenColor), Weight * zoom)
+            g.DrawPolygon(pen, pts)
+        End Using
     End Sub
 
     ''' <summary>

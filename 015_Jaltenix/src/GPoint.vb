@@ -92,7 +92,9 @@ Public Class GPoint
 
     '主筋：半径 15 的圆点（拾取范围），选中、框选中为黄色；旁边写钢筋
     Public Overrides Sub Draw(ByVal g As System.Drawing.Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
-        g.FillEllipse(New SolidBrush(If(Show = CADDraw.DisplayMode.Select Or Show = CADDraw.DisplayMode.内定点, Color.Yellow, PenColor)), (X - 15) * zoom, (Y - 15) * zoom, 30 * zoom, 30 * zoom)
+        Using b As New SolidBrush(If(Show = CADDraw.DisplayMode.Select Or Show = CADDraw.DisplayMode.内定点, Color.Yellow, PenColor))
+            g.FillEllipse(b, (X - 15) * zoom, (Y - 15) * zoom, 30 * zoom, 30 * zoom)
+        End Using
         ZGDI.ZGDI.DrawString(g, sTyp.Text, (X + 20) * zoom, (Y + 20) * zoom, 40 * zoom, Color.White, 0, 0, 0, "Arial")
     End Sub
 

@@ -40,7 +40,9 @@ Imports CadApplication.CADDraw
     End Property
     Public Overrides Sub Draw(ByVal g As Graphics, ByVal zoom As Single, Optional ByVal Black As Boolean = False)
         Dim p = LPoint
-        g.DrawRectangle(New Pen(If(Black, Color.Black, PenColor), 0), p(0) * zoom, (p(1) - 700) * zoom, Width * zoom, 900 * zoom)
+        Using pen As New Pen(If(Black, Color.Black, PenColor), 0)
+            g.DrawRectangle(pen, p(0) * zoom, (p(1) - 700) * zoom, Width * zoom, 900 * zoom)
+        End Using
     End Sub
 End Class
 

@@ -93,6 +93,7 @@ End Module
             g.DrawLine(p, j.X * zoom, y - 60 * zoom, j.X * zoom, y + 60 * zoom)
         Next
         ZGDI.ZGDI.DrawString(g, BGjing & " L=" & GetLong, (LPoint.X + RPoint.X) / 2 * zoom, (LPoint.Y + 30) * zoom, 100 * zoom, p.Color, 0, 1)
+        p.Dispose()
     End Sub
     Public Overrides Function IntersectsWith(ByVal rect As RectangleF) As Boolean
         Return New X_Line(LPoint, RPoint).isIntersect(rect)
