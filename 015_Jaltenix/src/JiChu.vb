@@ -8,10 +8,10 @@ Public Class JiChu
         Try
             ' Any failure to read or deserialize the settings file replaces the settings with
             ' defaults and writes them back.
-            Dim readStream As New IO.FileStream(梁分析.设置路径 & "\筏板.set", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-            Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-            筏设 = formatter.Deserialize(readStream)
-            readStream.Close()
+            Using readStream As New IO.FileStream(梁分析.设置路径 & "\筏板.set", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+                Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+                筏设 = formatter.Deserialize(readStream)
+            End Using
         Catch ex As Exception
             筏设 = New 筏设
             Serva_SZ()

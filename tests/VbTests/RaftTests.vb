@@ -92,6 +92,8 @@ Public Class RaftTests
         Dim grid As DataGridView = Ui.Member(f, "DataGridView1"), tree As TreeView = Ui.Member(f, "TreeView1")
         '筏板.set 写在还没有的设置文件夹里
         Assert.True(IO.File.Exists(梁分析.设置路径 & "/筏板.set"))
+        '读不出的筏板.set 换成默认设置，写回
+        IO.File.WriteAllText(梁分析.设置路径 & "/筏板.set", "damaged") : JiChu.Open_SZ()
         JiChu.筏设.F4 = 12000 : JiChu.Serva_SZ()
         JiChu.筏设 = Nothing : JiChu.Open_SZ()
         Assert.Equal(12000, JiChu.筏设.F4)
