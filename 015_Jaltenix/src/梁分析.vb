@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Runtime.Serialization.Formatters.Binary
 
 ''' <summary>
-''' 梁分析 的共用成员（柱平面图也用）：设置文件夹、提示、十字光标、深拷贝。梁的部分在 ___.vb、___.2.vb、___.3.vb。
+''' 梁分析 的共用成员（柱平面图也用）：设置文件夹、提示、十字光标、深拷贝。梁的部分在 梁分析.上部分析.vb、梁分析.下部分析.vb、梁分析.放接头.vb、梁分析.端部与箍筋.vb。
 ''' </summary>
 Partial Public Class 梁分析
     ''' <summary>设置文件（柱设置.set、筏板.set）所在的文件夹，主窗口给出</summary>
