@@ -62,9 +62,7 @@ Partial Public Class Film
     Private Sub SmallCAD_Load(ByVal sender As Object, ByVal e As EventArgs) Handles _
     MyBase.Load
         TooL = New TOOL
-        ReleaseBuffer()
-        bGrpTarget = Me.CreateGraphics()
-        bGrp = BufferedGraphicsManager.Current.Allocate(bGrpTarget, Me.ClientRectangle)
+        NewBuffer()
         ' Opaque with AllPaintingInWmPaint skips the background erase; the buffer paints every
         ' pixel, which avoids flicker.
         Me.SetStyle(ControlStyles.Opaque Or ControlStyles.AllPaintingInWmPaint, True)
@@ -76,21 +74,17 @@ Partial Public Class Film
         ' The buffer is only reallocated for a non-empty client area, for example not while
         ' minimized.
         If Me.ClientRectangle.Width > 0 And Me.ClientRectangle.Height > 0 Then
-            ReleaseBuffer()
-            bGrpTarget = Me.CreateGraphics()
-            bGrp = BufferedGraphicsManager.Current.Allocate(bGrpTarget, Me.ClientRectangle)
+            NewBuffer()
         End If
     End Sub
 
-    Private Sub ReleaseBuffer()
-        If bGrp IsNot Nothing Then
-            bGrp.Dispose()
-            bGrp = Nothing
-        End If
-        If bGrpTarget IsNot Nothing Then
-            bGrpTarget.Dispose()
-            bGrpTarget = Nothing
-        End If
+    ' The old buffer and the Graphics it drew to are released before a new pair is made for the
+    ' client area.
+    Private Sub NewBuffer()
+        If bGrp IsNot Nothing Then bGrp.Dispose()
+        If bGrpTarget IsNot Nothing Then bGrpTarget.Dispose()
+        bGrpTarget = Me.CreateGraphics()
+        bGrp = BufferedGraphicsManager.Current.Allocate(bGrpTarget, Me.ClientRectangle)
     End Sub
 
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
