@@ -604,6 +604,7 @@ namespace UI
                     {
                         pipeStream.WaitForConnection();
                         BinaryFormatter b = new BinaryFormatter();
+                        b.Binder = new PipeBinder();
                         inout_arrL = (ArrayList)b.Deserialize(pipeStream);
                     }
                     this.Invoke(new MethodInvoker(Receive));//调用主线程
@@ -612,6 +613,22 @@ namespace UI
                 {
 					
                 }
+            }
+        }
+
+        /// <summary>
+        /// Only the simple types that the pipe's messages hold may be deserialized; any other type
+        /// throws, and the pipe loop's catch drops that message.
+        /// </summary>
+        sealed class PipeBinder : System.Runtime.Serialization.SerializationBinder
+        {
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                Type t = Type.GetType(typeName + ", " + assemblyName, false);
+                if (t == typeof(ArrayList) || t == typeof(string) || t == typeof(string[])
+                    || t == typeof(object[]) || t == typeof(int) || t == typeof(double) || t == typeof(bool))
+                    return t;
+                throw new System.Runtime.Serialization.SerializationException("Type not allowed: " + typeName);
             }
         }
 
