@@ -181,6 +181,7 @@ Partial Public Class Qiang
         Try
             Using s As New System.IO.FileStream(File, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
                 Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                bf.Binder = New PlanBinder
                 层集 = bf.Deserialize(s)
             End Using
             DataGridView1.RowCount = 层集.Count
@@ -383,4 +384,25 @@ Partial Public Class Qiang
     End Sub
 
     Public Event onSetDataTable As onSetDataTableEventHandler
+
+    ''' <summary>
+    ''' A plan file may hold only this program's own types (this part and Chameleon), primitives,
+    ''' enums, and the System.Drawing and collection types that they are made of; any other type
+    ''' throws, and 打开 asks the user to check the file.
+    ''' </summary>
+    Private NotInheritable Class PlanBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName, False)
+            If t IsNot Nothing AndAlso Allowed(t) Then Return t
+            Throw New System.Runtime.Serialization.SerializationException("Type not allowed: " & typeName)
+        End Function
+        Private Shared Function Allowed(ByVal t As Type) As Boolean
+            If t.IsArray Then Return Allowed(t.GetElementType)
+            If t.IsGenericType AndAlso Not t.IsGenericTypeDefinition Then Return Allowed(t.GetGenericTypeDefinition) AndAlso t.GetGenericArguments.All(AddressOf Allowed)
+            If t.Assembly Is GetType(Qiang).Assembly OrElse t.Assembly Is GetType(X_Line).Assembly Then Return True
+            If t.IsPrimitive OrElse t.IsEnum OrElse t Is GetType(String) OrElse t Is GetType(Object) OrElse t Is GetType(Decimal) OrElse t Is GetType(DateTime) Then Return True
+            Return t.Namespace = "System.Drawing" OrElse t.Namespace = "System.Collections" OrElse t.Namespace = "System.Collections.Generic"
+        End Function
+    End Class
 End Class
