@@ -226,10 +226,12 @@ namespace DataTables
                         myBuffer.Graphics.DrawString(fujiashuju, cellFont, Brushes.Black, x, y, sf);
                     }
                     else myBuffer.Graphics.DrawString(fujiashuju, cellFont, Brushes.Black, x, y, StringFormat.GenericDefault);
+                    cellFont.Dispose();
                 }
                 myBuffer.Graphics.DrawRectangle(p, r2);
                 myBuffer.Render(e.Graphics);
                 myBuffer.Dispose();
+                p.Dispose(); brush.Dispose(); brush1.Dispose();
             }
         }
 
@@ -436,10 +438,10 @@ namespace DataTables
                                 m = m.XmlDeserializeTable(path + "T_biao_BAK.xml");
                                 if (m != null)
                                 {
-                                    // After a restore, the main file is copied over
-                                    // T_biao_default.xml.
-                                    File.Delete(path + "T_biao_default.xml");
-                                    File.Copy(path + "T_biao.xml", path + "T_biao_default.xml");
+                                    // After a restore, the backup replaces the damaged main
+                                    // file, so the backup refreshed below is a good copy too.
+                                    File.Delete(path + "T_biao.xml");
+                                    File.Copy(path + "T_biao_BAK.xml", path + "T_biao.xml");
                                 }
                             }
                         }
