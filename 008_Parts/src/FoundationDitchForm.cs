@@ -1162,7 +1162,7 @@ namespace Parts
             for (int i = 1; i < gsl + 1; i++)
             {
                 newRow = dt.NewRow();
-                xxll = met.ceiling(xkcc[gjbh / 2] - xz_bhc + (skcc[gjbh / 2] - xkcc[gjbh / 2]) / jk_jks * jj[gjbh] * i, 10);
+                xxll = met.ceiling(xkcc[gjbh / 2] - xz_bhc + (double)(skcc[gjbh / 2] - xkcc[gjbh / 2]) / jk_jks * jj[gjbh] * i, 10);
                 newRow[1] = zj[gjbh] * 15 + ";" + xxll + ";" + zj[gjbh] * 15;
                 newRow[3] = 10101; ;
                 newRow[2] = jb[gjbh] + zj[gjbh];
