@@ -31,7 +31,7 @@ namespace UI
             if (dataGridView1 == null) return;
             string p = "";
             string people = "";
-            string[] s= null ;
+            string[] s= { "", "", "" };
             if (label1.Text != "未选择构件！")
             {
                 s = label1.Text.Split('》');
