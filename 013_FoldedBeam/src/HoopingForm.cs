@@ -39,7 +39,7 @@ namespace FoldedBeam
         Acad cad;
         Methods met;
         string jm;
-        string pj;
+        string pj = "";
 
         /// <summary>
         /// 清理所有正在使用的资源。
@@ -391,7 +391,7 @@ namespace FoldedBeam
             float FH = A[1] - (int.Parse(GjsxbhcTextBox.Text)) * 2;
             srcd = "";
             // pj keeps its value from earlier clicks, so an empty pick ends the loop once any
-            // earlier pick has set pj.
+            // earlier pick has set pj; before that, the pick is asked again.
             do {
                 srcd = cad.PickText("点选骨架尺寸（任意文字）：", g_setup.sqhwzys);
                 if (srcd != "") {
