@@ -126,14 +126,14 @@ Public Class 设置
                     sr = Zdj
             End Select
             Dim abeL% = 0
-            If Regex.IsMatch(sr, "abe:\d{3}") Then
-                Dim mm As Match = Regex.Match(sr, "abe:\d{3}")
-                Dim Itab$ = mm.Value
+            If Regex.IsMatch(sr, "abe:\w{3}") Then
+                Dim mm As Match = Regex.Match(sr, "abe:\w{3}")
+                Dim Itab$ = Mid(mm.Value, 5)
                 Dim ii! = Asc(Gjing.JB) - 65
                 If ii > 3 Then ii = 3
                 abeL = GetAbe(Itab, ABE(0))(ii) * If(Gjing.ZJ > 25, 1.1, 1)
                 abeL *= Gjing.ZJ
-                sr = New Regex("abe:\d{3}").Replace(sr, "")
+                sr = New Regex("abe:\w{3}").Replace(sr, "")
             End If
             ' GetAbe returns zeros for an unknown concrete code or a row outside 0..2, and the
             ' first column of ABE_400 and ABE_500 is zero, so these cases fall back to Lae.

@@ -56,6 +56,9 @@ Public Class BeamTests
         Dim s As New 设置, g As New BiaoZhuSB.Gjing("G2C25", True)
         'Gdj、Gmg、NGxgou 都是 45De
         Assert.Equal({1125, 1125, 1125}, {s.Lle(g), s.GetLae(g), s.GetWanGou(g, 600, New 柱(500))})
+        '"abe:40a" 取锚固表 40a 一列（第 2 行、C 级 34d）作 Nmg
+        s.Gdj = "abe:40aNmg"
+        Assert.Equal(850, s.Lle(g))
     End Sub
 
     ''' <summary>The beam of the test above in CAD: beam lines, column boxes, the collective and the in-place labels.</summary>
