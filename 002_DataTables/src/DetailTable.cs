@@ -318,12 +318,13 @@ namespace DataTables
                 bPen.Dispose();
 
                 met.DrawLines(myBuffer.Graphics, mpen, zuoshangX, zuoshangY + PianyiY, data, 1f);
+                mpen.Dispose();
 
                 // A non-null Tag on Number8 marks the row with a red cross in the top-left corner.
                 if (dgv["Number8", RowIndex].Tag != null)
                 {
                     Point[] pointArray = { new Point(zuoshangX + 6, zuoshangY - 3), new Point(zuoshangX - 3, zuoshangY + 6) };
-                    myBuffer.Graphics.DrawLines(new Pen(Color.Red, 6), pointArray);     //绘制左上角小红叉
+                    using (Pen red = new Pen(Color.Red, 6)) myBuffer.Graphics.DrawLines(red, pointArray);     //绘制左上角小红叉
                 }
                 met.DiagramText(myBuffer.Graphics, e.CellBounds.X, e.CellBounds.Y + PianyiY, strData, strDataPoint, type, t_setup.Lb_jtcdqz, t_setup.Lb_cddwxs, 1f, "黑体", 0, 1f);
 
@@ -334,9 +335,13 @@ namespace DataTables
             }
             catch (Exception ex)
             {
-                mypen.Dispose();
-                sB2.Dispose();
                 MessageBox.Show(ex.Message);
+            }
+            finally
+            {
+                mypen.Dispose();
+                sB1.Dispose();
+                sB2.Dispose();
             }
         }
 
