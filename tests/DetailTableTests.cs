@@ -123,8 +123,15 @@ public class DetailTableTests : System.IDisposable
             new[] { "", "3000", "1L40X4", "10000", "5", "", "" });
         DataGridView dgv2 = new DataGridView();
         table.MergeSameData_Beam(new Publics.Methods().DataGridViewToDataTable(dgv), dgv2);
-        Assert.Equal(new[] { "KL2|1|3000|6|18.36|", "KL1|2|3000|5|15.30|", "|3|1500|4|6.12|" },
+        Assert.Equal(new[] { "KL1|1|3000|5|15.30|", "|2|1500|4|6.12|", "KL2|3|3000|6|18.36|" },
             Enumerable.Range(0, 3).Select(r => string.Join("|", new[] { "Number1", "Number9", "Number11", "Number13", "Number14", "Number15" }.Select(c => "" + dgv2[c, r].Value))));
+        // a member's bars stay together under its name, though another member's count lies between theirs
+        dgv.Rows.Clear();
+        Add(new[] { "KL1", "3000", "1L40X4", "10000", "5", "", "" },
+            new[] { "", "1500", "1L40X4", "10000", "1", "", "" },
+            new[] { "KL2", "3000", "1L40X4", "10000", "3", "", "" });
+        table.MergeSameData_Beam(new Publics.Methods().DataGridViewToDataTable(dgv), dgv2);
+        Assert.Equal(new[] { "KL1|5", "|1", "KL2|3" }, Enumerable.Range(0, 3).Select(r => dgv2["Number1", r].Value + "|" + dgv2["Number13", r].Value));
     }
 
     [Fact]

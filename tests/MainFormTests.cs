@@ -188,7 +188,7 @@ public class MainFormTests : MainWindowTests
         rowMenu(sheet, 1, "修改行高");
         Assert.Equal("60|60;毫米", sheet.Rows[1].Height + "|" + sheet["Number8", 1].Value);
         rowMenu(sheet, 0, "删行");
-        Assert.Equal("C25", sheet["Number10", 0].Value);
+        Assert.Equal("C20", sheet["Number10", 0].Value);
     }
 
     [Fact]

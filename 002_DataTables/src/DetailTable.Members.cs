@@ -135,10 +135,10 @@ namespace DataTables
                 dtFiltered.Rows[j]["Number12"] = countNum;
                 dtFiltered.Rows[j]["Number13"] = countNum;
             }
-            dtFiltered.DefaultView.Sort = "Number13 DESC";
+            dtFiltered.DefaultView.Sort = "lbLet,Number13 DESC";
             DataTable dtFinal = dtFiltered.DefaultView.ToTable();
-            // After sorting by Num descending, FileID is written only on the first row of each run
-            // of equal lbLet, which acts as a group header.
+            // After sorting by member, as above, and then by Num descending, FileID is written only
+            // on the first row of each member's run, which acts as a group header.
             dtFinal.Rows[0]["Number1"] = dtFinal.Rows[0]["lbLet"].ToString();
             for (int j = 1; j < dtFinal.Rows.Count; j++)
             {
