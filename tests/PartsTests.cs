@@ -79,6 +79,11 @@ public class PartsTests : System.IDisposable
         // 6 steps of 390 by 160: (150 + 150 + 2340 - 75) × 421.5 / 390.
         Assert.Equal(new[] { "2770|C10|1005|6|横档-200", "180;2770;180|C12|3019|8|上踏档-150", "1050|A8|10000|22|立柱-250" }, Rows());
         Assert.Equal("铁艺护栏", sent.Rows[0][0]);
+        // CT with a lower bar: the posts are counted over the whole run, the upper flight with the upper landing, and the lower flight
+        Get<TabControl>(f, "tabControl1").SelectedTab = Get<TabPage>(f, "CT");
+        Fill(f, "textBox_ct1=C10@200 textBox_ct2=C12@150 textBox_ct3=C10@200 ct_sfjcd=400 ct_xfjcd=1200 ct_spbjc=1100");
+        Get<Button>(f, "生成料表").PerformClick();
+        Assert.Equal("1050|A8|10000|28|立柱-250", Rows()[3]);
         f.Dispose();
     }
 
@@ -109,7 +114,7 @@ public class PartsTests : System.IDisposable
             "point 0,0", "point 6000,0", "point 12000,0", "cancel",
             "point 0,0", "entity 1", "point 6000,0", "entity 2", "point 12000,0", "entity 3", "cancel",
             "point 0,-20000",
-            "entity 4", "entity 5", "point 0,0", "point 6000,0", "point 12000,0", "cancel", "point 0,-30000");
+            "entity 4", "cancel", "entity 5", "point 0,0", "point 6000,0", "point 12000,0", "cancel", "point 0,-30000");
         FoldedBeam.FoldedBeamForm f = new FoldedBeam.FoldedBeamForm(dgv);
         f.onSetDataTable += ToDetail;
         f.g_setup = new GlobalSetup();
@@ -178,6 +183,8 @@ public class PartsTests : System.IDisposable
         Get<Button>(f, "生成料表").PerformClick();
         Assert.Equal(rows, string.Join(" ", sent.Rows.Cast<DataRow>().Select(r => r[3]).Distinct()) + " (" + sent.Rows.Count + ")");
         Assert.Equal("JK1", sent.Rows[0][0]);
+        // the vertical bars of a D型 wall: each row's middle grows by the slope's run per depth times its spacing
+        if (type == "D型") Assert.Equal("1780 2010 2240 2470 2700 2940", string.Join(" ", sent.Rows.Cast<DataRow>().Where(r => "" + r[3] == "10101").Select(r => ("" + r[1]).Split(';')[1])));
         f.Dispose();
     }
 }

@@ -640,8 +640,8 @@ namespace Parts
 				if (pj_3 != "")
 				{
 					gs = met.ceiling((tbdjc * kxb + spbjc - 100.0) / (double)jj + 1.3, 1);
-					gs += met.ceiling((sfjcd * kxb - 100.0) / (double)jj + 1.3, 1);
-					gs += met.ceiling((xfjcd * kxb + spbjc - 100.0) / (double)jj + 1.3, 1);
+					gs += met.ceiling((sfjcd * kxb + spbjc - 100.0) / (double)jj + 1.3, 1);
+					gs += met.ceiling((xfjcd * kxb - 100.0) / (double)jj + 1.3, 1);
 				}
 				else
 				{
