@@ -87,6 +87,17 @@ public class FloorStagedTests : IDisposable
     }
 
     [Fact]
+    public void A_hanging_layout_with_its_first_zone_past_a_stock_length_staggers_the_second_row_back()
+    {
+        // A span of 45000, then one of 6000: both rows' first joints fall a stock length in, before the first zone, and the second row's moves back.
+        CadDrawing.Open("AcDbLine|from=0,0|to=0,1000\nAcDbLine|from=300,0|to=300,1000\nAcDbLine|from=45300,0|to=45300,1000\nAcDbLine|from=45600,0|to=45600,1000\n" +
+            "AcDbLine|from=51600,0|to=51600,1000\nAcDbLine|from=51900,0|to=51900,1000\n", "select all", "point 0,-500");
+        Ends("吊搭1/3", 0, "", 0, "");
+        Click("拾取尺寸布筋");
+        Assert.Equal("12000+12000+12000+12000+3800 11000+12000+12000+12000+4800", Get<TextBox>("textBox_pjfa1").Text + " " + Get<TextBox>("textBox_pjfa2").Text);
+    }
+
+    [Fact]
     public void A_plan_is_drawn_with_each_end_bent_as_its_type_and_the_types_in_the_bar_code()
     {
         CadDrawing.Open("", "point 0,0");

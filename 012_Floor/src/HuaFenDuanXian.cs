@@ -958,7 +958,7 @@ namespace Floor
 						}
 					}
 					if (!flag) {
-						if (this.starts[jtwz] <= item && item <= this.ends[jtwz]) {
+						if (jtwz == -1 || this.starts[jtwz] <= item && item <= this.ends[jtwz]) {
 							if (jtwz == -1)
 								item -= this.f_setup.ckcd;
 							else if (item + this.f_setup.ckcd <= this.ends[jtwz] && item + this.f_setup.ckcd - this.pjjdwz2[this.pjjdwz2.Count - 1] <= this.jc) {
