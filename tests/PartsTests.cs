@@ -109,12 +109,13 @@ public class PartsTests : System.IDisposable
     [Fact]
     public void Folded_beam_picks_draws_takes_off_stirrups_and_sends_its_rows()
     {
+        // in the hooping's first run the outline size pick is empty, so the size is typed; an empty frame pick is asked again
         CadDrawing.Open("AcDbText|at=0,0|text=10.200\nAcDbText|at=6000,0|text=12.700\nAcDbText|at=12000,0|text=10.200\n" +
             "AcDbText|at=0,900|text=KL 300×600\nAcDbText|at=0,1300|text=A8@100/200(2)\n",
             "point 0,0", "point 6000,0", "point 12000,0", "cancel",
             "point 0,0", "entity 1", "point 6000,0", "entity 2", "point 12000,0", "entity 3", "cancel",
             "point 0,-20000",
-            "entity 4", "cancel", "entity 5", "point 0,0", "point 6000,0", "point 12000,0", "cancel", "point 0,-30000");
+            "cancel", "string 300×600", "cancel", "entity 5", "point 0,0", "point 6000,0", "point 12000,0", "cancel", "point 0,-30000");
         FoldedBeam.FoldedBeamForm f = new FoldedBeam.FoldedBeamForm(dgv);
         f.onSetDataTable += ToDetail;
         f.g_setup = new GlobalSetup();

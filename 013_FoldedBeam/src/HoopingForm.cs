@@ -38,7 +38,7 @@ namespace FoldedBeam
         public DataTable data;//量料行，由折梁窗口的料表取走
         Acad cad;
         Methods met;
-        string jm;
+        string jm = "";
         string pj = "";
 
         /// <summary>
@@ -373,8 +373,9 @@ namespace FoldedBeam
             string srcd = ""; //数字尺度
 
             srcd = cad.PickText("点选宣纸外观尺寸（任意文字）：", g_setup.sqhwzys);
-            // An empty pick reuses the size from the last run. Otherwise the last space-separated
-            // word of the picked text is used.
+            // An empty pick reuses the size from the last run (on the first run there is none, and
+            // the size is asked for below). Otherwise the last space-separated word of the picked
+            // text is used.
             if (srcd == "") srcd = jm;
             else {
                 string[] B = srcd.Split(' ');
