@@ -56,6 +56,10 @@ public class DetailTableTests : System.IDisposable
         Assert.Equal("3200", Cell("Number11", 0));
         Assert.Equal("24", Cell("Number13", 0));
         Assert.Equal("78.34", Cell("Number14", 0));
+        // Enter in the count of the new-row placeholder has no row to go to
+        dgv.CurrentCell = dgv["Number12", dgv.RowCount - 1];
+        table.Keys_Enter();
+        Assert.Equal(dgv.RowCount - 1, dgv.CurrentCell.RowIndex);
     }
 
     [Fact]
@@ -181,6 +185,12 @@ public class DetailTableTests : System.IDisposable
         dgv["Number11", 0].Value = "13000；";
         dgv.CurrentCell = dgv["Number1", 0];
         table.onSetDataTable += () => { };
+        // a row whose count was cleared (as a copied row's is) is passed over with a message
+        dgv["Number13", 0].Value = "";
+        Modal.Press("OK");
+        table.LongSteelDecomposition(dgv);
+        Assert.Equal(2, dgv.RowCount);
+        dgv["Number13", 0].Value = "2";
         Modal.Press("Yes");
         table.LongSteelDecomposition(dgv);
         Assert.Equal("0", Cell("Number13", 0));

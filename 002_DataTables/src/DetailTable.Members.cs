@@ -292,7 +292,7 @@ namespace DataTables
             {
                 if (dgv["Number13", row1].Value != null)
                 {
-                    if (int.Parse(dgv["Number13", row1].Value.ToString()) < 1)
+                    if (met.TextToInt(dgv["Number13", row1].Value.ToString()) < 1)
                     {
                         MessageBox.Show("构件数量不够 ","提示！",MessageBoxButtons.OK ,MessageBoxIcon.Asterisk);
                         row1++;

@@ -184,9 +184,10 @@ namespace DataTables
             }
             else if (dgv.Columns[col].Name == "Number12")
             {
-                // Skips rows that are not visible before moving on; if every remaining row is not
-                // visible, row + 1 runs past the last row and the indexer throws.
-                while (!dgv.Rows[row + 1].Visible) { row++; }
+                // Skips rows that are not visible before moving on; past the last row (Enter on the
+                // new-row placeholder, or every remaining row hidden) there is nowhere to go.
+                while (row + 1 < dgv.Rows.Count && !dgv.Rows[row + 1].Visible) { row++; }
+                if (row + 1 == dgv.Rows.Count) return;
                 if (t_setup.Xsjtbh)
                 {
                     dgv.CurrentCell = dgv["Number3", row + 1];
