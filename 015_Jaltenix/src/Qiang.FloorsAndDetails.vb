@@ -114,7 +114,7 @@ Partial Public Class Qiang
                 Dim va As String = DataGridView1.Item(Col, Row).Value
                 Select Case Col
                     Case 0
-                        DataGridView1.Rows(Row).Tag.柱号 = va
+                        DataGridView1.Rows(Row).Tag.Name = va
                     Case 1
                         If Row = DataGridView1.RowCount - 1 Then 算标高()
                     Case 2
@@ -192,6 +192,7 @@ Partial Public Class Qiang
                 If i <> 层集.Count - 1 Then DataGridView1.Rows(i).Cells(1).ReadOnly = True
                 DataGridView1.Item(2, i).Value = 层集(层集.Count - 1 - i).Height / 1000
             Next
+            Set3 = True
 
             层集.SetTreeView(TreeView2)
 

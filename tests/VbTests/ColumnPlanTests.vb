@@ -188,6 +188,20 @@ Public Class ColumnPlanTests
         deleteAndOpen("Yes")
         Assert.Equal(2, floors.RowCount)
         q.Close()
+        '新开的窗口打开存的文件：改楼层名写回该层，改层高则上面的标高随之改变
+        Dim q2 As New Qiang()
+        q2.Show()
+        Dim floors2 As DataGridView = Ui.Member(q2, "DataGridView1")
+        Modal.Reply(Sub(box)
+                        Ui.AnswerFile(file)
+                        Modal.Controls(box).OfType(Of Button).First(Function(b) b.Text.Contains("No")).PerformClick()
+                    End Sub)
+        Ui.ClickItem(q2, "打开ToolStripMenuItem")
+        floors2(0, 1).Value = "一层"
+        Assert.Equal("一层", CType(floors2.Rows(1).Tag, QandZTu).Name)
+        floors2(2, 1).Value = 5
+        Assert.Equal("5", CStr(floors2(1, 0).Value))
+        q2.Close()
     End Sub
 
     <Fact>
