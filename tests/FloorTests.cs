@@ -198,6 +198,7 @@ public class FloorTests : System.IDisposable
         Assert.Empty(Rows(2));
         Click("tButton_rework");
         Assert.Equal("A1||||||||", Rows(2).Single());
+        g[g.ColumnCount - 1, 0].Value = true;
         Click("tButton_save");
         Assert.Single(((DataTable)((ArrayList)new Methods().BinaryDeserialize(project))[1]).Rows);
         // 新建 clears the tables and names the project through the save-as dialog.
@@ -212,6 +213,8 @@ public class FloorTests : System.IDisposable
         Modal.FileDialog(project);
         Click("tButton_open");
         Assert.Equal("A1||||||||", Rows(2).Single());
+        // the row ticked for 删除 stays ticked
+        Assert.Equal("True", "" + Grid(2)[Grid(2).ColumnCount - 1, 0].Value);
         Assert.Equal(project, f.Text);
     }
 
@@ -320,5 +323,10 @@ public class FloorTests : System.IDisposable
         Assert.Equal("B0|板底筋|1|200|3000|200|200|3000|200|C10@150|C8@200||", Rows(1)[0]);
         item(0, "删除列");
         Assert.Equal(new[] { "", "" }, Rows(1).Select(r => r.Split('|')[0]));
+        // the 删除 column's menu marks the row as its items say
+        item(g.ColumnCount - 1, "全部为True");
+        Assert.Equal(true, g[g.ColumnCount - 1, 0].Value);
+        item(g.ColumnCount - 1, "全部为False");
+        Assert.Equal(false, g[g.ColumnCount - 1, 0].Value);
     }
 }

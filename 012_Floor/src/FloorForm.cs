@@ -242,7 +242,7 @@ namespace Floor
                 int col3 = dgv.ColumnCount - 1;
                 for (int i = 0; i < dgv.RowCount - 1; i++)
                 {
-                    if (dgv[col3, i].Value == null || dgv[col3, i].Value.ToString() != "是")
+                    if (dgv[col3, i].Value == null || (dgv[col3, i].Value.ToString() != "是" && dgv[col3, i].Value.ToString() != "True"))
                     {
                         dgv[col3, i].Value = "False";
                     }
@@ -605,11 +605,11 @@ namespace Floor
                 {
                     if (e.ClickedItem.Text == "全部为False")
                     {
-                        edit.False_True(dgv, true);
+                        edit.False_True(dgv, false);
                     }
                     else
                     {
-                        edit.False_True(dgv, false);
+                        edit.False_True(dgv, true);
                     }
                 }
                 this.SaveTemp();
