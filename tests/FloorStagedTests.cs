@@ -87,7 +87,7 @@ public class FloorStagedTests : IDisposable
     }
 
     [Fact]
-    public void A_hanging_layout_with_its_first_zone_past_a_stock_length_staggers_the_second_row_back()
+    public void A_hanging_layout_joints_in_its_first_zone_or_before_it_and_staggers_the_second_row_back()
     {
         // A span of 45000, then one of 6000: both rows' first joints fall a stock length in, before the first zone, and the second row's moves back.
         CadDrawing.Open("AcDbLine|from=0,0|to=0,1000\nAcDbLine|from=300,0|to=300,1000\nAcDbLine|from=45300,0|to=45300,1000\nAcDbLine|from=45600,0|to=45600,1000\n" +
@@ -95,6 +95,11 @@ public class FloorStagedTests : IDisposable
         Ends("吊搭1/3", 0, "", 0, "");
         Click("拾取尺寸布筋");
         Assert.Equal("12000+12000+12000+12000+3800 11000+12000+12000+12000+4800", Get<TextBox>("textBox_pjfa1").Text + " " + Get<TextBox>("textBox_pjfa2").Text);
+        // two spans of 9000: the first joint falls in the first span's zone, not past its support
+        CadDrawing.Open("AcDbLine|from=0,0|to=0,1000\nAcDbLine|from=300,0|to=300,1000\nAcDbLine|from=9300,0|to=9300,1000\nAcDbLine|from=9600,0|to=9600,1000\n" +
+            "AcDbLine|from=18600,0|to=18600,1000\nAcDbLine|from=18900,0|to=18900,1000\n", "select all", "point 0,-500");
+        Click("拾取尺寸布筋");
+        Assert.Equal("6500+9000+3300", Get<TextBox>("textBox_pjfa1").Text);
     }
 
     [Fact]
@@ -126,6 +131,16 @@ public class FloorStagedTests : IDisposable
         // (6000 - 100) / 200 + 1 + 0.35 bars.
         Assert.Equal("1-,,,C12,31,10845@200, | 1,180 | 0 | 5845,5000,0", Row(0));
         Assert.Equal("2-", Get<TextBox>("textBox_xybh").Text);
+    }
+
+    [Fact]
+    public void A_single_bar_picked_under_a_mark_without_a_number_is_handed_out()
+    {
+        CadDrawing.Open(Bar, "cancel", "string C12@200", "select all", "point 3000,500");
+        Get<TabControl>("tabControl1").SelectedIndex = 1;
+        Get<TextBox>("textBox_xybh").Text = "B1";
+        Click("拾取单根分段筋");
+        Assert.Equal("0-,,,C12 1-", Row(0).Substring(0, 8) + " " + Get<TextBox>("textBox_xybh").Text);
     }
 
     [Fact]

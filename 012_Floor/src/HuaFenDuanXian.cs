@@ -900,8 +900,8 @@ namespace Floor
         private int FirstStageLength()
 		{
 			int num = this.sdcd;
-			// Scans the zones from the last one down to index 1. Index 0 is never checked.
-			for (int i = this.ends.Count - 1; i > 0; i--) { // 从两边端头向里算
+			// Scans the zones from the last one down to the first.
+			for (int i = this.ends.Count - 1; i >= 0; i--) { // 从两边端头向里算
 				if (this.sdcd > this.ends[i]) {
 					// If the first segment overshoots a zone end, it is cut back to that zone end.
 					// The bend correction is applied around the rounding to cdqz.
@@ -1643,8 +1643,9 @@ namespace Floor
 		// 分解钢筋编号
 		private string[] fenjiebianhao(string txt)
 		{
-			string[] result = new string[] { "", "", "-" };
-			// Marks without "-" return the default parts.
+			string[] result = new string[] { "", "0", "-" };
+			// Marks without "-", or without a number before it, return the default parts, as
+			// huoqubianhao's do.
 			if (txt.Contains("-")) {
 				Match match = Regex.Match(txt, @"(\D*)(\d*)(-)(.*)");
 				result[0] = match.Groups["1"].Value;
