@@ -84,6 +84,11 @@ public class PartsTests : System.IDisposable
         Fill(f, "textBox_ct1=C10@200 textBox_ct2=C12@150 textBox_ct3=C10@200 ct_sfjcd=400 ct_xfjcd=1200 ct_spbjc=1100");
         Get<Button>(f, "生成料表").PerformClick();
         Assert.Equal("1050|A8|10000|28|立柱-250", Rows()[3]);
+        // BT with a lower bar: the upper bar runs from the upper support l2
+        Get<TabControl>(f, "tabControl1").SelectedTab = Get<TabPage>(f, "BT");
+        Fill(f, "textBox_bt1=C10@200 textBox_bt2=C12@150 textBox_bt3=C10@200 bt_l1=150 bt_l2=400");
+        Get<Button>(f, "生成料表").PerformClick();
+        Assert.Equal("135;1010;180|C12|3018|8|上踏档-150", Rows()[1]);
         f.Dispose();
     }
 
@@ -185,6 +190,13 @@ public class PartsTests : System.IDisposable
         Assert.Equal(rows, string.Join(" ", sent.Rows.Cast<DataRow>().Select(r => r[3]).Distinct()) + " (" + sent.Rows.Count + ")");
         Assert.Equal("JK1", sent.Rows[0][0]);
         // the vertical bars of a D型 wall: each row's middle grows by the slope's run per depth times its spacing
+        // B型 with its two slopes unequal: each slope leg of the bent wall bars is its own slope's
+        if (type == "B型")
+        {
+            Fill(f, "t_b5=500");
+            Get<Button>(f, "生成料表").PerformClick();
+            Assert.Equal("200;1460;1490;1140;200;120", sent.Rows.Cast<DataRow>().Single(r => "" + r[5] == "坡壁1@200")[1]);
+        }
         if (type == "D型") Assert.Equal("1780 2010 2240 2470 2700 2940", string.Join(" ", sent.Rows.Cast<DataRow>().Where(r => "" + r[3] == "10101").Select(r => ("" + r[1]).Split(';')[1])));
         f.Dispose();
     }

@@ -1027,7 +1027,7 @@ namespace Parts
                 for (int i = 1; i < gs[gjbh] + 1; i++)
                 {
                     var newRow = dt.NewRow();
-                    newRow[1] = qk_cc + ";" + met.ceiling((int)xbcc[gjbh] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + ";" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + ";" + met.ceiling((int)xbcc[gjbh] - jk_bhc - jj[gjbh] * i, 10) + ";" + (jk_bh - 100) + ";" + zj[gjbh] * 10;
+                    newRow[1] = qk_cc + ";" + met.ceiling((int)xbcc[gjbh - 1] - jk_bhc + mg[gjbh] - qk_cc - jj[gjbh] * i, 10) + ";" + met.ceiling(xkcc[gjbh / 2] - xz_bhc - kj2d + jj[gjbh] * spjcddz[1] * i, 10) + ";" + met.ceiling((int)xbcc[gjbh] - jk_bhc - jj[gjbh] * i, 10) + ";" + (jk_bh - 100) + ";" + zj[gjbh] * 10;
                     newRow[3] = 6003; ;
                     newRow[2] = jb[gjbh] + zj[gjbh];
                     newRow[4] = gjsl > 1 ? (object)(2 + "*" + gjsl) : 2; //钢筋根数 张数

@@ -469,7 +469,7 @@ namespace Parts
 			}
 			else
 			{
-				dataRow[1] = bh - bhc + ";" + met.ceiling((double)((float)l1 - 50f + sfjcd) * kxb, 10) + ";" + zj * 15f;
+				dataRow[1] = bh - bhc + ";" + met.ceiling((double)((float)l2 - 50f + sfjcd) * kxb, 10) + ";" + zj * 15f;
 				dataRow[3] = ((jb == "方钢") ? 3101 : 3018);
 			}
 			if (gs == 0)
