@@ -189,7 +189,6 @@ public class PartsTests : System.IDisposable
         Get<Button>(f, "生成料表").PerformClick();
         Assert.Equal(rows, string.Join(" ", sent.Rows.Cast<DataRow>().Select(r => r[3]).Distinct()) + " (" + sent.Rows.Count + ")");
         Assert.Equal("JK1", sent.Rows[0][0]);
-        // the vertical bars of a D型 wall: each row's middle grows by the slope's run per depth times its spacing
         // B型 with its two slopes unequal: each slope leg of the bent wall bars is its own slope's
         if (type == "B型")
         {
@@ -197,6 +196,7 @@ public class PartsTests : System.IDisposable
             Get<Button>(f, "生成料表").PerformClick();
             Assert.Equal("200;1460;1490;1140;200;120", sent.Rows.Cast<DataRow>().Single(r => "" + r[5] == "坡壁1@200")[1]);
         }
+        // the vertical bars of a D型 wall: each row's middle grows by the slope's run per depth times its spacing
         if (type == "D型") Assert.Equal("1780 2010 2240 2470 2700 2940", string.Join(" ", sent.Rows.Cast<DataRow>().Where(r => "" + r[3] == "10101").Select(r => ("" + r[1]).Split(';')[1])));
         f.Dispose();
     }

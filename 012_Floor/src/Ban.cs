@@ -76,7 +76,7 @@ namespace Floor
         /// <summary>
         /// 删除列未标记(表头全选写"是",勾选为True)的行才计入料表
         /// </summary>
-        protected static bool Kept(DataGridView dgv, int i)
+        protected internal static bool Kept(DataGridView dgv, int i)
         {
             string s = "" + dgv[dgv.ColumnCount - 1, i].Value;
             return s != "是" && s != "True";

@@ -242,7 +242,7 @@ namespace Floor
                 int col3 = dgv.ColumnCount - 1;
                 for (int i = 0; i < dgv.RowCount - 1; i++)
                 {
-                    if (dgv[col3, i].Value == null || (dgv[col3, i].Value.ToString() != "是" && dgv[col3, i].Value.ToString() != "True"))
+                    if (Ban.Kept(dgv, i))
                     {
                         dgv[col3, i].Value = "False";
                     }

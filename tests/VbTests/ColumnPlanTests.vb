@@ -172,15 +172,19 @@ Public Class ColumnPlanTests
         Dim file = IO.Path.Combine(梁分析.设置路径, "plan.zpt")
         Ui.SetMember(q, "FileString", file)
         Ui.ClickItem(q, "保存ToolStripMenuItem")
+        '打开：先答是否保存原来的文件，再在文件框里选存的文件
+        Dim open = Sub(w As Qiang, answer As String)
+                       Modal.Reply(Sub(box)
+                                       Ui.AnswerFile(file)
+                                       Modal.Controls(box).OfType(Of Button).First(Function(b) b.Text.Contains(answer)).PerformClick()
+                                   End Sub)
+                       Ui.ClickItem(w, "打开ToolStripMenuItem")
+                   End Sub
         Dim deleteAndOpen = Sub(answer As String)
                                 SwitchTo(q, 1)
                                 Ui.ClickItem(q, "删除楼层ToolStripMenuItem")
                                 Assert.Equal(2, floors.RowCount)
-                                Modal.Reply(Sub(box)
-                                                Ui.AnswerFile(file)
-                                                Modal.Controls(box).OfType(Of Button).First(Function(b) b.Text.Contains(answer)).PerformClick()
-                                            End Sub)
-                                Ui.ClickItem(q, "打开ToolStripMenuItem")
+                                open(q, answer)
                             End Sub
         deleteAndOpen("No")
         Assert.Equal({"0", "3", "7"}, Enumerable.Range(0, 3).Reverse.Select(Function(i) CStr(floors(1, i).Value)))
@@ -192,11 +196,7 @@ Public Class ColumnPlanTests
         Dim q2 As New Qiang()
         q2.Show()
         Dim floors2 As DataGridView = Ui.Member(q2, "DataGridView1")
-        Modal.Reply(Sub(box)
-                        Ui.AnswerFile(file)
-                        Modal.Controls(box).OfType(Of Button).First(Function(b) b.Text.Contains("No")).PerformClick()
-                    End Sub)
-        Ui.ClickItem(q2, "打开ToolStripMenuItem")
+        open(q2, "No")
         floors2(0, 1).Value = "一层"
         Assert.Equal("一层", CType(floors2.Rows(1).Tag, QandZTu).Name)
         floors2(2, 1).Value = 5
