@@ -86,6 +86,21 @@ public class FloorTests : System.IDisposable
         Assert.Equal("3250", "" + detail["Number11", 0].Value);
     }
 
+    [Theory]
+    [InlineData("5*d", "1X|3100|C10|27 |4100|C8|16")]
+    [InlineData("150", "1X|3300|C10|27 |4300|C8|16")]
+    public void Anchorage_set_as_a_factor_of_d_or_a_length_reaches_the_bar_lengths(string setting, string rows)
+    {
+        // 5*d: 5 × 10 at each end of the C10, 5 × 8 of the C8 (4080, taken up to 4100 by the 50 rounding);
+        // 150: 150 at every end.
+        Settings(new FloorSetup { srzzcd = setting });
+        CadDrawing.Open(Slab, "select all", "point 1700,2200");
+        Open();
+        Click("tBoxButton_方形板");
+        Click("tBoxButton_生成料表");
+        Assert.Equal(rows, string.Join(" ", Sent()));
+    }
+
     const string Top = "AcDbLine|from=3000,0|to=3000,3000\nAcDbLine|from=3200,0|to=3200,3000\nAcDbPolyline|points=2100,1100 2100,1000 4100,1000 4100,1100\n"
         + "AcDbText|at=2500,1050|height=100|text=C10@150\nAcDbText|at=2500,900|height=100|text=900\nAcDbText|at=3600,900|height=100|text=900";
 

@@ -89,6 +89,14 @@ public class PartsTests : System.IDisposable
         Fill(f, "textBox_bt1=C10@200 textBox_bt2=C12@150 textBox_bt3=C10@200 bt_l1=150 bt_l2=400");
         Get<Button>(f, "生成料表").PerformClick();
         Assert.Equal("135;1010;180|C12|3018|8|上踏档-150", Rows()[1]);
+        // A support left empty is told, and no table is sent.
+        sent = null;
+        string caption = null;
+        Modal.Reply(box => { caption = box.Text; box.Controls.OfType<Button>().First().PerformClick(); });
+        Get<TextBox>(f, "bt_l1").Text = "";
+        Get<Button>(f, "生成料表").PerformClick();
+        Assert.Equal("错误", caption);
+        Assert.Null(sent);
         f.Dispose();
     }
 
@@ -129,6 +137,13 @@ public class PartsTests : System.IDisposable
         foreach (string b in new[] { "拾取跨度", "拾取标高", "绘制折线", "箍筋量料" }) Get<Button>(f, b).PerformClick();
         Form hf = Application.OpenForms.OfType<FoldedBeam.HoopingForm>().Single();
         Get<Button>(hf, "量取尺寸").PerformClick();
+        // A box left empty on closing is kept as 0, and the box after it is kept too.
+        Get<TextBox>(hf, "textBox_wmbh").Text = "";
+        Get<TextBox>(hf, "textBox_fjguj").Text = "2";
+        hf.Close();
+        Get<Button>(f, "箍筋量料").PerformClick();
+        hf = Application.OpenForms.OfType<FoldedBeam.HoopingForm>().Single();
+        Assert.Equal("0 2", Get<TextBox>(hf, "textBox_wmbh").Text + " " + Get<TextBox>(hf, "textBox_fjguj").Text);
         hf.Close();
         Get<Button>(f, "生成料表").PerformClick();
         // Two slopes of 6000 rising 2500 unfold to 13000; the stirrups are densified over 1.5 × 600 at each end.

@@ -75,6 +75,18 @@ public class PillarTests : System.IDisposable
     }
 
     [Fact]
+    public void Concealed_column_ties_with_their_count_after_a_comma_are_listed()
+    {
+        Row(Kz1 + " 暗柱筋=矩300x500,2*");
+        g[g.ColumnCount - 1, 0].Value = true;
+        // The row carries its kind (拉筋) where a part code goes, which the detail table refuses; the rows sent are checked.
+        Modal.Press("OK");
+        Click("tBoxButton_生成料表");
+        // 300×500 less the 20 cover each side; the hoop count 24, twice.
+        Assert.Equal("|260,460|C10|拉筋|48", string.Join("|", sent.Rows[sent.Rows.Count - 1].ItemArray.Take(5)));
+    }
+
+    [Fact]
     public void More_than_ten_columns_need_the_dongle()
     {
         for (int i = 0; i < 11; i++) Row(Kz1 + " 类型=KZ" + i);
@@ -277,6 +289,18 @@ public class PillarTests : System.IDisposable
         // Picked back: the second bar now joins low, at the upper level's 500.
         c("拾取到柱表").PerformClick();
         Assert.StartsWith("500+500+500+1200+", "" + g["sczc", 1].Value);
+        // The first pick's per-bar lengths are kept too, though every bar bears one of the two marks.
+        Assert.StartsWith("500+500+500+1200+", "" + g["bczc", 1].Value);
+        // A label that does not start with its bar size is reported, once for each of the two picks.
+        string[] now = CadDrawing.Entities();
+        now[label + 4] = now[label + 4].Replace("text=20", "text=XX");
+        CadDrawing.Open(string.Join("\n", now), "entity " + label, "select " + labels, "select " + labels, "cancel");
+        var captions = new System.Collections.Generic.List<string>();
+        System.Action<Form> ok = null;
+        ok = box => { captions.Add(box.Text); if (captions.Count < 2) Modal.Reply(ok); box.Controls.OfType<Button>().First().PerformClick(); };
+        Modal.Reply(ok);
+        c("拾取到柱表").PerformClick();
+        Assert.Equal(new[] { "桩柱墩台", "桩柱墩台" }, captions);
         Modal.Press("Yes");
         c("删除分析数据").PerformClick();
         Assert.Equal("", g["GYD_ZJJTBL", 1].Value);

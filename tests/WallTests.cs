@@ -98,6 +98,10 @@ public class WallTests : System.IDisposable
         CompleteAndSend();
         Assert.Equal(new[] { "1|150;3375|C10|4203|15|水平龙骨200", "骨架|2900;|C12|10000|30|>3500高度200", "|160|C6|4220|41|浪沟600*600" }, Sent());
         Assert.Equal(new[] { "3530", "2900", "220" }, Enumerable.Range(1, 3).Select(r => "" + detail["Number11", r].Value));
+        // A wall with no horizontal bars gets no horizontal row, and its other rows are sent.
+        g["nspjsj", 0].Value = "";
+        Click("tButton_生成料表");
+        Assert.Equal(new[] { "1|2900;|C12|10000|30|>3500高度200", "骨架|160|C6|4220|41|浪沟600*600" }, Sent());
     }
 
     [Fact]
@@ -109,6 +113,12 @@ public class WallTests : System.IDisposable
         Dialog(WallDialog.Replace("comboBox_zwz=10d,10d", "comboBox_zwz=0.5mgcd,10d").Replace(" radioButton_gj", ""), "拾取数据");
         Click("tButton_拾取数据");
         Assert.Equal("170/3375/100(100/3375/100", g["xs15", 0].Value);
+        // A marked line with a part missing is reported with its row.
+        g["xs15", 0].Value = "170/3375";
+        string caption = null;
+        Modal.Reply(box => { caption = box.Text; box.Controls.OfType<Button>().First().PerformClick(); });
+        CompleteAndSend();
+        Assert.Equal("提示", caption);
     }
 
     [Fact]
@@ -152,8 +162,27 @@ public class WallTests : System.IDisposable
         Assert.Equal("|LL1|60|HL|2|300+1500+300|200×500|C10@100/200(2)|2C20|2C20||C6@400|||||True", string.Join("|", Enumerable.Range(0, 17).Select(c => g[c, 0].Value)));
         detail.Rows.Add();
         Click("tButton_生成料表");
-        Assert.Equal(new[] { "LL1|300;2000;300|C20|10202|2*2|上部1筋", "|300;2000;300|C20|10202|2*2|下部1筋", "|150;450|C10|4202|15*2|C10|T100@+|H200@2+", "|170|C6|4220|3*2|@400" }, Sent());
+        // Ties: the 1500 gap over the 400 spacing is 3.75, with the 0.3 allowance 4.
+        Assert.Equal(new[] { "LL1|300;2000;300|C20|10202|2*2|上部1筋", "|300;2000;300|C20|10202|2*2|下部1筋", "|150;450|C10|4202|15*2|C10|T100@+|H200@2+", "|170|C6|4220|4*2|@400" }, Sent());
         Assert.Equal(new[] { "2600", "2600", "1440" }, Enumerable.Range(1, 3).Select(r => "" + detail["Number11", r].Value));
+    }
+
+    [Fact]
+    public void Schedule_labels_far_apart_in_height_stay_on_their_own_lines()
+    {
+        Open(new TieBeamForm());
+        // The left label lies well above the right one: two lines, the top one first.
+        CadDrawing.Open("AcDbText|at=0,1000|height=100|text=D1\nAcDbText|at=100,0|height=100|text=D2", "select all");
+        string picked = null;
+        Modal.Reply(box =>
+        {
+            ((TabControl)box.Controls.Find("tabControl1", true)[0]).SelectedIndex = 1;
+            ((Button)box.Controls.Find("拾取连梁数据", true)[0]).PerformClick();
+            picked = box.Controls.Find("textBox1", true)[0].Text;
+            box.Close();
+        });
+        Click("tButton_拾取数据");
+        Assert.Equal("D1\rD2", picked);
     }
 
     [Fact]
@@ -197,9 +226,16 @@ public class WallTests : System.IDisposable
         Modal.Reply(box => { kept = new[] { box.Controls.Find("textBox_gjsxbhc", true)[0].Text }; box.Close(); });
         Click("tButton_setup");
         Assert.Equal(new[] { "30" }, kept);
-        // A seismic grade picked from its labels is kept by its place in the list.
-        Modal.Reply(box => { ((ComboBox)box.Controls.Find("comboBox_kzdj", true)[0]).SelectedIndex = 1; box.Close(); });
+        // A seismic grade picked from its labels is kept by its place in the list; a lap factor
+        // picked from labels that are no number keeps the factor set before.
+        Modal.Reply(box =>
+        {
+            ((ComboBox)box.Controls.Find("comboBox_kzdj", true)[0]).SelectedIndex = 1;
+            ((ComboBox)box.Controls.Find("comboBox_djxs", true)[0]).SelectedIndex = 0;
+            box.Close();
+        });
         Click("tButton_setup");
-        Assert.Equal(2, ((TieBeamSetup)new Methods().BinaryDeserialize(dir + "/连梁设置.set")).kzdj);
+        TieBeamSetup saved = (TieBeamSetup)new Methods().BinaryDeserialize(dir + "/连梁设置.set");
+        Assert.Equal(new[] { 2f, 1.4f }, new[] { saved.kzdj, saved.djxs });
     }
 }

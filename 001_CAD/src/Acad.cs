@@ -373,8 +373,8 @@ namespace CAD
         {
             string pattern = @"(?i:C)(\d+)\((A|B|C|D)\)-(\d+.?\d+)";
             Match ggms = Regex.Match(pj, pattern);
-            string lbdj = ggms.Groups[1].Value;
-            float zjgg = float.Parse(ggms.Groups[2].Value);
+            string lbdj = ggms.Groups[2].Value;
+            float zjgg = float.Parse(ggms.Groups[1].Value);
             float yzisxs = 1.0f;
             if (zjgg > 25) yzisxs = 1.1f;
             if (zxcd == 0) zxcd = 250;

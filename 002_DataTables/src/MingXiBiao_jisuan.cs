@@ -303,6 +303,7 @@ namespace DataTables
             // visited. An empty table skips the walk.
             value = (i > 0) ? string.Concat(table.Rows[i - 1]["mm2"]) : "";
             num4 = (i > 0) ? TextToInt(string.Concat(table.Rows[i - 1]["cm"])) : 0;
+            if (i > 0) table.Rows[i - 1]["mx_sl"] = table.Rows[i - 1]["csl_dj"] = num4;
             num2 = i - 2;
             for (; !(num2 < 0); num2--)
             {
@@ -319,8 +320,7 @@ namespace DataTables
                     value = string.Concat(table.Rows[num2]["mm2"]);
                     num4 = TextToInt(string.Concat(table.Rows[num2]["cm"]));
                 }
-                // The last row (index i-1) is never assigned here, so it keeps the single-row
-                // quantity set before the sort.
+                // The last row (index i-1) took its own count before the walk.
                 table.Rows[num2]["mx_sl"] = num4;
                 table.Rows[num2]["csl_dj"] = num4;
             }

@@ -529,8 +529,8 @@ namespace DataTables
                         m_setup.XmlSerialize(Application.StartupPath + @"\MB_Setup.xml", m_setup);
                         if (File.Exists(path + @"\T_biao_default.xml")) { File.Delete(path + @"\T_biao_default.xml"); }
                         // Runs only if serialization succeeded, so an existing default file is
-                        // replaced only by a complete new one.
-                        File.Move(path + @"\T_biao.xml", path + @"\T_biao_default.xml");
+                        // replaced only by a complete new one; T_biao.xml stays for OpenTable.
+                        File.Copy(path + @"\T_biao.xml", path + @"\T_biao_default.xml");
                     }
                 }
                 else//bf

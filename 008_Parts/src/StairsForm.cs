@@ -924,80 +924,88 @@ namespace Parts
 				dataTable.Columns.Add("列" + i);
 			}
 			mc = textBox_mc.Text;
-			// int.Parse throws on an empty or non-numeric box, which ends the handler before any
-			// table is built.
-			sl = int.Parse(textBox_sl.Text);
-			tk = (float)int.Parse(textBox_tk.Text);
-			bh = int.Parse(textBox_bh.Text);
-			fbj = textBox_fbj.Text;
-			// Tabs are matched by their Name string. If a TabPage is renamed, none of these
-			// branches runs and its fields keep their earlier values.
-			if (tabControl1.SelectedTab.Name == "AT")
+			// int.Parse throws on an empty or non-numeric box; the user is told, as for the tread
+			// text below, and no table is built.
+			try
 			{
-				l1 = int.Parse(at_l1.Text);
-				l2 = int.Parse(at_l2.Text);
-				hs = (float)int.Parse(at_hs.Text);
-				tbdjcS = at_tbdjc.Text;
-				sfjcd = (float)int.Parse(at_sfjcd.Text);
-				xfjcd = (float)int.Parse(at_xfjcd.Text);
-				pj_1 = textBox_at1.Text;
-				pj_2 = textBox_at2.Text;
-				pj_3 = textBox_at3.Text;
+				sl = int.Parse(textBox_sl.Text);
+				tk = (float)int.Parse(textBox_tk.Text);
+				bh = int.Parse(textBox_bh.Text);
+				fbj = textBox_fbj.Text;
+				// Tabs are matched by their Name string. If a TabPage is renamed, none of these
+				// branches runs and its fields keep their earlier values.
+				if (tabControl1.SelectedTab.Name == "AT")
+				{
+					l1 = int.Parse(at_l1.Text);
+					l2 = int.Parse(at_l2.Text);
+					hs = (float)int.Parse(at_hs.Text);
+					tbdjcS = at_tbdjc.Text;
+					sfjcd = (float)int.Parse(at_sfjcd.Text);
+					xfjcd = (float)int.Parse(at_xfjcd.Text);
+					pj_1 = textBox_at1.Text;
+					pj_2 = textBox_at2.Text;
+					pj_3 = textBox_at3.Text;
+				}
+				else if (tabControl1.SelectedTab.Name == "BT")
+				{
+					l1 = int.Parse(bt_l1.Text);
+					l2 = int.Parse(bt_l2.Text);
+					hs = (float)int.Parse(bt_hs.Text);
+					tbdjcS = bt_tbdjc.Text;
+					sfjcd = (float)int.Parse(bt_sfjcd.Text);
+					xfjcd = (float)int.Parse(bt_xfjcd.Text);
+					xpbjc = (float)int.Parse(bt_xpbjc.Text);
+					pj_1 = textBox_bt1.Text;
+					pj_2 = textBox_bt2.Text;
+					pj_3 = textBox_bt3.Text;
+					pj_5 = textBox_bt5.Text;
+				}
+				else if (tabControl1.SelectedTab.Name == "CT")
+				{
+					l1 = int.Parse(ct_l1.Text);
+					l2 = int.Parse(ct_l2.Text);
+					hs = (float)int.Parse(ct_hs.Text);
+					tbdjcS = ct_tbdjc.Text;
+					sfjcd = (float)int.Parse(ct_sfjcd.Text);
+					xfjcd = (float)int.Parse(ct_xfjcd.Text);
+					spbjc = (float)int.Parse(ct_spbjc.Text);
+					pj_1 = textBox_ct1.Text;
+					pj_2 = textBox_ct2.Text;
+					pj_3 = textBox_ct3.Text;
+					pj_5 = textBox_ct5.Text;
+				}
+				else if (tabControl1.SelectedTab.Name == "DT")
+				{
+					l1 = int.Parse(dt_l1.Text);
+					l2 = int.Parse(dt_l2.Text);
+					hs = (float)int.Parse(dt_hs.Text);
+					tbdjcS = dt_tbdjc.Text;
+					sfjcd = (float)int.Parse(dt_sfjcd.Text);
+					xfjcd = (float)int.Parse(dt_xfjcd.Text);
+					spbjc = (float)int.Parse(dt_spbjc.Text);
+					xpbjc = (float)int.Parse(dt_xpbjc.Text);
+					pj_1 = textBox_dt1.Text;
+					pj_2 = textBox_dt2.Text;
+					pj_3 = textBox_dt3.Text;
+					pj_5 = textBox_dt5.Text;
+					pj_6 = textBox_dt6.Text;
+				}
+				else if (tabControl1.SelectedTab.Name == "PT")
+				{
+					// Only these fields are read for PT. l1, sfjcd, xfjcd, xpbjc and spbjc keep
+					// whatever an earlier tab or the constructor left.
+					l2 = int.Parse(pt_l2.Text);
+					hs = (float)int.Parse(pt_hs.Text);
+					tbdjcS = pt_tbdjc.Text;
+					pj_1 = textBox_pt1.Text;
+					pj_2 = textBox_pt2.Text;
+					pj_3 = textBox_pt3.Text;
+				}
 			}
-			else if (tabControl1.SelectedTab.Name == "BT")
+			catch (FormatException)
 			{
-				l1 = int.Parse(bt_l1.Text);
-				l2 = int.Parse(bt_l2.Text);
-				hs = (float)int.Parse(bt_hs.Text);
-				tbdjcS = bt_tbdjc.Text;
-				sfjcd = (float)int.Parse(bt_sfjcd.Text);
-				xfjcd = (float)int.Parse(bt_xfjcd.Text);
-				xpbjc = (float)int.Parse(bt_xpbjc.Text);
-				pj_1 = textBox_bt1.Text;
-				pj_2 = textBox_bt2.Text;
-				pj_3 = textBox_bt3.Text;
-				pj_5 = textBox_bt5.Text;
-			}
-			else if (tabControl1.SelectedTab.Name == "CT")
-			{
-				l1 = int.Parse(ct_l1.Text);
-				l2 = int.Parse(ct_l2.Text);
-				hs = (float)int.Parse(ct_hs.Text);
-				tbdjcS = ct_tbdjc.Text;
-				sfjcd = (float)int.Parse(ct_sfjcd.Text);
-				xfjcd = (float)int.Parse(ct_xfjcd.Text);
-				spbjc = (float)int.Parse(ct_spbjc.Text);
-				pj_1 = textBox_ct1.Text;
-				pj_2 = textBox_ct2.Text;
-				pj_3 = textBox_ct3.Text;
-				pj_5 = textBox_ct5.Text;
-			}
-			else if (tabControl1.SelectedTab.Name == "DT")
-			{
-				l1 = int.Parse(dt_l1.Text);
-				l2 = int.Parse(dt_l2.Text);
-				hs = (float)int.Parse(dt_hs.Text);
-				tbdjcS = dt_tbdjc.Text;
-				sfjcd = (float)int.Parse(dt_sfjcd.Text);
-				xfjcd = (float)int.Parse(dt_xfjcd.Text);
-				spbjc = (float)int.Parse(dt_spbjc.Text);
-				xpbjc = (float)int.Parse(dt_xpbjc.Text);
-				pj_1 = textBox_dt1.Text;
-				pj_2 = textBox_dt2.Text;
-				pj_3 = textBox_dt3.Text;
-				pj_5 = textBox_dt5.Text;
-				pj_6 = textBox_dt6.Text;
-			}
-			else if (tabControl1.SelectedTab.Name == "PT")
-			{
-				// Only these fields are read for PT. l1, sfjcd, xfjcd, xpbjc and spbjc keep
-				// whatever an earlier tab or the constructor left.
-				l2 = int.Parse(pt_l2.Text);
-				hs = (float)int.Parse(pt_hs.Text);
-				tbdjcS = pt_tbdjc.Text;
-				pj_1 = textBox_pt1.Text;
-				pj_2 = textBox_pt2.Text;
-				pj_3 = textBox_pt3.Text;
+				MessageBox.Show("输入格式不正确，请重新输入！", "错误", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+				return;
 			}
 			string pattern = "^(\\d+)\\*(\\d+)$";
 			if (Regex.IsMatch(tbdjcS, pattern))

@@ -102,10 +102,8 @@ namespace Floor
                 lengths[3] = met.TextToInt(com.Eval(f_setup.srzzcd.Replace("W", h3 + "")));
                 return lengths;
             }
-            // An exact single-digit "N*d" pattern is turned straight into one number for all four
-            // ends. It must be tested before the general "d" branch below, or it would be scaled
-            // by bar diameter instead.
-            if (Regex.IsMatch(f_setup.srzzcd, @"^[1-9]\*d$"))
+            // A plain number, such as "150", is one fixed length for all four ends.
+            if (Regex.IsMatch(f_setup.srzzcd, @"^[1-9]\d*$"))
             {
                 int fixedLength = met.TextToInt(f_setup.srzzcd);
                 lengths[0] = fixedLength;

@@ -348,12 +348,11 @@ namespace FoldedBeam
             h_setup.StirrupCount = comboBox_lgsl.Text;
             h_setup.StirrupSpacing = textBox_lgpj.Text;
             h_setup.SurfaceGrade = textBox_wmpd.Text;
-            // int.Parse throws on empty or non-numeric text, which stops the remaining fields from
-            // being saved.
-            h_setup.DefaultUpperCount = int.Parse(GjsxbhcTextBox.Text);
-            h_setup.DefaultLowerCount = int.Parse(GjlcbhcTextBox.Text);
-            h_setup.FaceNumber = int.Parse(textBox_wmbh.Text);
-            h_setup.AttachmentIndex = int.Parse(textBox_fjguj.Text);
+            // TextToInt reads the first run of digits, so an empty box saves 0 and "2.5" saves 2.
+            h_setup.DefaultUpperCount = met.TextToInt(GjsxbhcTextBox.Text);
+            h_setup.DefaultLowerCount = met.TextToInt(GjlcbhcTextBox.Text);
+            h_setup.FaceNumber = met.TextToInt(textBox_wmbh.Text);
+            h_setup.AttachmentIndex = met.TextToInt(textBox_fjguj.Text);
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void 量取尺寸_Click(object sender, EventArgs e)
@@ -388,8 +387,8 @@ namespace FoldedBeam
             }
             // Width loses twice the lower value and height twice the upper value. With A = {300,
             // 500}, lower 10 and upper 20, FW = 280 and FH = 460.
-            float FW = A[0] - (int.Parse(GjlcbhcTextBox.Text)) * 2;
-            float FH = A[1] - (int.Parse(GjsxbhcTextBox.Text)) * 2;
+            float FW = A[0] - (met.TextToInt(GjlcbhcTextBox.Text)) * 2;
+            float FH = A[1] - (met.TextToInt(GjsxbhcTextBox.Text)) * 2;
             srcd = "";
             // pj keeps its value from earlier clicks, so an empty pick ends the loop once any
             // earlier pick has set pj; before that, the pick is asked again.

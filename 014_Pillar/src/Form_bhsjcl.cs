@@ -1086,6 +1086,8 @@ namespace Pillar
             try
             {
                 ArrayList al = cad.huoquzigao_wenzi();
+                // Nothing picked skips this step; labels that cannot be read are reported below.
+                if (al.Count == 0) return;
                 List<int> ys = (List<int>)al[0];
                 List<String> nrs = (List<String>)al[1];
                 String zccc = "";
@@ -1120,15 +1122,16 @@ namespace Pillar
                     haset.Add(c2s[i]);
                     if (c3s[i] != null) cj = cj + "+" + c3s[i];
                 }
-                // Per-bar lengths are stored only when the set of values holds more than two
-                // entries.
-                if (haset.Count > 2) dgv[21, dqhs].Value = zc.Substring(1);
+                // Per-bar lengths are stored only when the bars do not all take the same value.
+                if (haset.Count > 1) dgv[21, dqhs].Value = zc.Substring(1);
                 dgv[27, dqhs].Value = zccc.Substring(1);
                 if (boo) dgv[23, dqhs].Value = cj.Substring(1);
                 else dgv[23, dqhs].Value = "";
             }
-            catch
+            catch (Exception ex)
             {
+                cad.SetWindow(1);
+                MessageBox.Show(ex.Message, "桩柱墩台", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
 
@@ -1137,6 +1140,8 @@ namespace Pillar
             try
             {
                 ArrayList al = cad.huoquzigao_wenzi();
+                // Nothing picked skips this step; labels that cannot be read are reported below.
+                if (al.Count == 0) return;
                 List<int> ys = (List<int>)al[0];
                 List<String> nrs = (List<String>)al[1];
                 String content = "";
@@ -1210,8 +1215,10 @@ namespace Pillar
                 if (boo) dgv[25, dqhs].Value = lx3.Substring(1);
                 else dgv[25, dqhs].Value = "";
             }
-            catch
+            catch (Exception ex)
             {
+                cad.SetWindow(1);
+                MessageBox.Show(ex.Message, "桩柱墩台", MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
         }
         #endregion

@@ -342,8 +342,9 @@ namespace Pillar
                 zhu.azsj = zhu.azsj.Replace("﹉", "x");
             }
             int j = 0;
-            // Entries are split on commas, semicolons and whitespace, and a hyphen ends an entry.
-            Regex reg = new Regex(@"[^,;\s][^,;\-]+");
+            // An entry starts at a character other than a comma, semicolon or whitespace and runs to
+            // the next semicolon or hyphen, so the comma before its count stays in it ("300x500,2").
+            Regex reg = new Regex(@"[^,;\s][^;\-]+");
             for (Match m = reg.Match(zhu.azsj); m.Success; m = m.NextMatch())
             {
                 string[] shuju = az_gujinshuju(m.Value);

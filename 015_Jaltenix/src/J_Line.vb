@@ -200,7 +200,7 @@ Public Class J_Line
     End Sub
     Public Function Lisp(ByVal nx As Single, ByVal ny As Single) As String
         ' nx and ny shift both ends the same way Xf and Yf do in AutoCAD_Draw.
-        Lisp = ("(command""line""" & 公共.ColorTo16(PenColor) & "" & X1 + nx & "," & Y1 + ny & "" & X2 + nx & "," & Y2 + ny & """""""""" & ")")
+        Lisp = ("(command""line"" " & 公共.ColorTo16(PenColor) & " " & X1 + nx & "," & Y1 + ny & " " & X2 + nx & "," & Y2 + ny & " """"""""" & ")")
     End Function
 
 End Class

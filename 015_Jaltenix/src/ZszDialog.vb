@@ -7,8 +7,7 @@ Public Class ZszDialog
         ZuShen.BF = Val(TextBox1.Text)
         ZuShen.FindL = Val(TextBox3.Text)
         Dim Str上铁 = TextBox4.Text, Str下铁 = TextBox5.Text, Str箍筋长 = TextBox6.Text, Str箍筋短 = TextBox7.Text
-        ' SortedList.Add throws on a duplicate key, so a marker repeated in any of the four boxes
-        ' stops the save before SaveSZ.
+        ' A marker given twice keeps the last box's joint.
         Dim List As New SortedList(Of String, String)
         GetF(Str上铁, "D", List)
         GetF(Str下铁, "C", List)
@@ -34,7 +33,7 @@ Public Class ZszDialog
             Dim M = Regex.Match(G, str正则)
             Dim Case_ID = M.Groups("0").Value, F = M.Groups("1").Value
             If F <> "" Then F = "+" & F & "&*"
-            List.Add(Case_ID, TY & F)
+            List(Case_ID) = TY & F
             Dim reg = New Regex(str正则)
             ' Removing only the first match, the one just read, guarantees the loop ends.
             G = reg.Replace(G, "", 1)

@@ -395,7 +395,7 @@ namespace Publics
                 {
                     double y1 = double.Parse(dt1.Rows[i]["y"].ToString());
                     double y2 = double.Parse(dt1.Rows[i + 1]["y"].ToString());
-                    if (y2 - y1 < height)
+                    if (Math.Abs(y2 - y1) < height)
                     {
                         dt1.Rows[i]["y"] = y2;
                     }

@@ -270,9 +270,8 @@ namespace Wall
             int zksl = met.gjgs(spj);
             for (int j = 0; j < jk.Count; j++)
             {
-                // jk[j] / lgjj is integer division, so the fractional part is dropped before the
-                // 0.3 allowance is added.
-                gjjb += met.ceiling(jk[j] / lgjj + 0.3, 1);
+                // The gap over the tie spacing keeps its fraction before the 0.3 allowance is added.
+                gjjb += met.ceiling((float)jk[j] / lgjj + 0.3, 1);
             }
             // When the horizontal bar count parses as 0, two bars are assumed, so the count stays
             // one tie per spacing.

@@ -611,8 +611,7 @@ namespace Wall
         private void shuipingjinshuju(string bw)
         {
             // A spec needs more than 4 characters to count as present. The inner spec has
-            // priority. If neither qualifies, pj keeps its value from an earlier call before the
-            // length check.
+            // priority. If neither qualifies, there are no horizontal rows.
             if(nspj.Length >4)
             {
                 pj = nspj;
@@ -621,6 +620,7 @@ namespace Wall
             {
                 pj = wspj;
             }
+            else pj = "";
             if(pj.Length <5)return;
             gg = met.gjgg(pj);
             int zj = (int)met.gjzj(pj);
@@ -781,7 +781,8 @@ namespace Wall
             }
             catch
             {
-
+                // ToDetaiTable's catch names the row and its spec.
+                throw;
             }
         }
         #endregion

@@ -337,13 +337,14 @@ namespace Wall
         //关闭时操作
         private void TieBeamSetupForm_FormClosing(object sender, FormClosingEventArgs e)
         {
-            // Every numeric field goes through Parse with no check, so an empty or non-numeric
-            // entry throws here and stops the dialog from closing. The grade box's items are text
-            // labels, so a picked grade is stored by its position in the list.
+            // The numeric boxes go through Parse with no check, so an empty or non-numeric entry
+            // throws here and stops the dialog from closing. The grade box's items are text
+            // labels, so a picked grade is stored by its position in the list; the factor box's
+            // items are text too, so a factor that is not a number keeps the stored one.
             this.tb_setup.kzdj = (this.comboBox_kzdj.SelectedIndex >= 0) ? (this.comboBox_kzdj.SelectedIndex + 1) : Int32.Parse(this.comboBox_kzdj.Text);
             this.tb_setup.tqd = this.comboBox_tqd.Text;
             this.tb_setup.mgcs = this.textBox_mgcs.Text;
-            this.tb_setup.djxs = float.Parse(this.comboBox_djxs.Text);
+            this.tb_setup.djxs = float.TryParse(this.comboBox_djxs.Text, out float djxs) ? djxs : this.tb_setup.djxs;
             this.tb_setup.mrbhc = Int32.Parse(this.textBox_mrbhc.Text);
             this.tb_setup.gjsxbhc = Int32.Parse(this.textBox_gjsxbhc.Text);
             this.tb_setup.gjlcbhc = Int32.Parse(this.textBox_gjlcbhc.Text);

@@ -249,6 +249,8 @@ Public Class ColumnPlanTests
         Ui.ClickItem(q, "ToolStripButton9")
         Assert.Equal("pickset", ToCAD.Drawing.Commands(0))
         Assert.Contains("(list 6000,0)", ToCAD.Drawing.Commands(1))
+        '图上的直线：颜色与两端点各以空格隔开
+        Assert.Contains("(command""line"" 16777215 -2000,-500 8000,-500 ", ToCAD.Drawing.Commands(1))
         q.Close()
     End Sub
 End Class

@@ -106,6 +106,12 @@ Public Class JaltenixTests
         Call New ZszDialog().ShowDialog()
         ZuShen.NewSZ()
         Assert.Equal({"H_长", "H_短"}, ZuShen.主筋接头.Values.Select(Function(v) Left(v, 3)))
+        '同一接头写了两遍：照样保存
+        Modal.Reply(Sub(f)
+                        f.Controls.Find("TextBox6", True)(0).Text = "࿧25࿧25"
+                        CType(f.Controls.Find("OK_Button", True)(0), Button).PerformClick()
+                    End Sub)
+        Assert.Equal(DialogResult.OK, New ZszDialog().ShowDialog())
     End Sub
 
     <Fact>
