@@ -155,6 +155,15 @@ public class DiagramTests : IDisposable
         Modal.Press("OK");
         Library(10, 6 * 30 + 5, MouseButtons.Right);
         Assert.False(File.Exists(jtk));
+
+        // A number outside 8000-9999 is told, and the sketch takes the whole library's next number, after a search too.
+        Search("C3");
+        Find<TextBox>("textBoxNumber").Text = "12";
+        Modal.Press("OK");
+        Tool("t_Save");
+        jtk = Path.Combine(Application.StartupPath, "整体简图库", "1007.jtk");
+        Assert.True(File.Exists(jtk));
+        File.Delete(jtk);
     }
 
     [Fact]
@@ -199,6 +208,7 @@ public class DiagramTests : IDisposable
 
         Tool("t_ExportCad");
         Library(10, 5);
+        Library(10, 3 * 30 + 5); // 1004, a rectangle, which CAD does not get
         Tool("t_Confirm");
         Assert.Contains(CadDrawing.Entities(), e => e.StartsWith("AcDbPolyline") && e.Contains("points=1500,1050 7500,1050"));
     }

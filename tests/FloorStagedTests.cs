@@ -100,6 +100,17 @@ public class FloorStagedTests : IDisposable
             "AcDbLine|from=18600,0|to=18600,1000\nAcDbLine|from=18900,0|to=18900,1000\n", "select all", "point 0,-500");
         Click("拾取尺寸布筋");
         Assert.Equal("6500+9000+3300", Get<TextBox>("textBox_pjfa1").Text);
+        // the same, with lines drawn again close beside the first and the last support's: each counts once
+        CadDrawing.Open("AcDbLine|from=0,0|to=0,1000\nAcDbLine|from=30,0|to=30,1000\nAcDbLine|from=60,0|to=60,1000\nAcDbLine|from=300,0|to=300,1000\nAcDbLine|from=9300,0|to=9300,1000\n" +
+            "AcDbLine|from=9600,0|to=9600,1000\nAcDbLine|from=18600,0|to=18600,1000\nAcDbLine|from=18630,0|to=18630,1000\nAcDbLine|from=18900,0|to=18900,1000\n", "select all", "point 0,-500");
+        Get<TextBox>("textBox_pjfa1").Text = "";
+        Click("拾取尺寸布筋");
+        Assert.Equal("6500+9000+3300", Get<TextBox>("textBox_pjfa1").Text);
+        // a named start length is read as its code, and the layout goes on
+        Get<ComboBox>("comboBox_qscd1").SelectedIndex = 0;
+        CadDrawing.Open(Supports, "select all", "point 0,-500");
+        Click("拾取尺寸布筋");
+        Assert.Equal("10500+8600", Get<TextBox>("textBox_pjfa1").Text);
     }
 
     [Fact]

@@ -240,10 +240,12 @@ public class OutputTests : IDisposable
     {
         DataGridView g = new DataGridView();
         g.Columns.Add("a", "A");
+        g.Rows.Add("170/3375"); // a spacing pair, not a date
         string file = Application.StartupPath + "\\统计表\\两表.xls";
         Directory.CreateDirectory(Application.StartupPath + "/统计表");
         ArrayList one = new ArrayList { file, g, "t", "d", "", "一", "", false }, two = new ArrayList { file, g, "t", "d", "", "二", "", false };
         new ExcelHelp().sDataGridViewToExcel(new ArrayList { one, two });
         Assert.Equal(2, Sheet(Application.StartupPath + "/统计表", "两表.xls", 1).RepeatingRows.FirstRow);
+        Assert.Equal("170/3375", Row(Sheet(Application.StartupPath + "/统计表", "两表.xls", 1), 3));
     }
 }

@@ -266,6 +266,7 @@ public class PillarTests : System.IDisposable
         Click("tBoxButton_变化处理");
         Form bh = Application.OpenForms.OfType<Form_bhsjcl>().Single();
         System.Func<string, Button> c = n => (Button)bh.Controls.Find(n, true)[0];
+        bh.Controls.Find("textBox_jmtzg", true)[0].Text = "1a"; // a slip in the height box is not taken
         CheckBox sort = (CheckBox)bh.Controls.Find("checkBox_abhpl", true)[0];
         sort.Checked = false;
         sort.Checked = true;
@@ -276,6 +277,8 @@ public class PillarTests : System.IDisposable
         c("自动分析数据").PerformClick();
         Assert.Equal("C25+C20+C20+C20+C25+C20+C20+C20+C25+C20+C20+C20+C25+C20+C20+C20", g["ZJGZC", 1].Value);
         Assert.StartsWith("500+1200+-1200+", "" + g["sczc", 1].Value);
+        // Joints on the level's top, one a bar, the first one too.
+        Assert.Equal("$${$$${$$${$$${$", g["GYD_ZJJTBL", 1].Value);
         CadDrawing.Open("", "point 0,0");
         c("绘制柱大样").PerformClick();
         string[] e = CadDrawing.Entities();

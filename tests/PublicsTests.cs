@@ -49,6 +49,13 @@ public class MethodsTests
     }
 
     [Fact]
+    public void Price_factor_is_the_one_of_the_first_threshold_above_the_base_price()
+    {
+        Assert.Equal("1.2", met.jtxs(18, "<16?1.1<25?1.2<40?1.5"));
+        Assert.Equal(">3500", met.jtxs(40, "<16?1.1<25?1.2<40?1.5"));
+    }
+
+    [Fact]
     public void Settings_are_saved_and_read_back()
     {
         string file = Path.GetTempFileName();

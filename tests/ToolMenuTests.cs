@@ -77,7 +77,7 @@ public class ToolMenuTests : MainWindowTests
         f = Open<Tool.PeiCyvatixHeiBingForm>();
         Press(f, "开始合并");
         f.Dispose();
-        Assert.Equal(new[] { @"\U+0394H12@150", "C10@100(4)@@250", "" }, CadDrawing.Entities().Select(l => ToolTests.Field(l, "text")));
+        Assert.Equal(new[] { @"\U+0394H12@150", "C10@100(4)@250", "" }, CadDrawing.Entities().Select(l => ToolTests.Field(l, "text")));
     }
 
     [Fact]

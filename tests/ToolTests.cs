@@ -246,7 +246,7 @@ public class ToolTests : IDisposable
         Form f = new Tool.PeiCyvatixHeiBingForm();
         f.Show();
         Click(f, "开始合并");
-        Assert.Equal(new[] { "C8@150(2)@@200", "", "", "C10@100(4)@@250" }, CadDrawing.Entities().Select(l => Field(l, "text")));
+        Assert.Equal(new[] { "C8@150(2)@200", "", "", "C10@100(4)@250" }, CadDrawing.Entities().Select(l => Field(l, "text")));
         Assert.Equal(4, f.Controls.OfType<ProgressBar>().Single().Value);
         f.Dispose();
     }

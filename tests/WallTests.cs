@@ -102,6 +102,15 @@ public class WallTests : System.IDisposable
         g["nspjsj", 0].Value = "";
         Click("tButton_生成料表");
         Assert.Equal(new[] { "1|2900;|C12|10000|30|>3500高度200", "骨架|160|C6|4220|41|浪沟600*600" }, Sent());
+        // A vertical spec without its spacing is reported, and the horizontal row made before it goes out alone.
+        g["nspjsj", 0].Value = "C10@200"; g["nxb", 0].Value = "C12@";
+        Modal.Press("OK");
+        Click("tButton_生成料表");
+        Assert.Equal(new[] { "|150;3375|C10|4203|15|水平龙骨200" }, Sent());
+        // A wall without frame counts its troughs over the whole span: 3100 / 400 + 0.3 gives 8.
+        g["gjfl", 0].Value = "无骨架"; g["nxb", 0].Value = "C12@200"; g["lgsj", 0].Value = "C6@400*400";
+        Click("tButton_生成料表");
+        Assert.Equal("|160|C6|4220|8|浪沟400*400", Sent().Last());
     }
 
     [Fact]

@@ -257,8 +257,7 @@ namespace DataTables
                             }
                             else if (list_colName[j] == "DateT" || list_colName[j] == "Date")
                             {
-                                // A date that does not parse is written as DateTime.MinValue,
-                                // because TryParse leaves that default value.
+                                // A date that does not parse is written as its text.
                                 setValue("System.DateTime", ttt, style12, dateStyle, cell);
                             }
                             else
@@ -356,9 +355,9 @@ namespace DataTables
                 {
                     ICell cell = rowI.CreateCell(j);
                     string dgvstr = dgvSum[j, i].Value + "";
-                    // Any text containing digits/digits (for example "3/12") is written as a date
-                    // rather than as plain text.
-                    if (Regex.IsMatch(dgvstr, @"\d+\/\d+"))
+                    // Text containing digits/digits/digits (for example "2026/3/12") is written as a
+                    // date rather than as plain text.
+                    if (Regex.IsMatch(dgvstr, @"\d+\/\d+\/\d+"))
                         setValue("System.DateTime", dgvstr, style12, dateStyle, cell);
                     else
                     {
@@ -976,9 +975,9 @@ namespace DataTables
                 {
                     ICell cell = rowI.CreateCell(idx);
                     string dgvstr = dt.Rows[i][j] + "";
-                    // Any value containing digits/digits is parsed as a date. If parsing fails,
-                    // DateTime.MinValue is written.
-                    if (Regex.IsMatch(dgvstr, @"\d+\/\d+"))
+                    // A value containing digits/digits/digits is parsed as a date. If parsing fails,
+                    // the text is written.
+                    if (Regex.IsMatch(dgvstr, @"\d+\/\d+\/\d+"))
                         setValue("System.DateTime", dgvstr, style10, dateStyle, cell);
                     else
                     {
@@ -1122,7 +1121,7 @@ namespace DataTables
                         {
                             ICell cell = rowI.CreateCell(idx);
                             string dgvstr = dgv[j, i].Value + "";
-                            if (Regex.IsMatch(dgvstr, @"\d+\/\d+"))
+                            if (Regex.IsMatch(dgvstr, @"\d+\/\d+\/\d+"))
                                 setValue("System.DateTime", dgvstr, style10, dateStyle, cell);
                             else
                             {
@@ -1319,7 +1318,7 @@ namespace DataTables
                             break;
                         case 1://System.DateTime
                             DateTime dateV;
-                            DateTime.TryParse(drValue, out dateV);
+                            if (!DateTime.TryParse(drValue, out dateV)) goto case 0;
                             newCell.SetCellValue(dateV);
                             newCell.CellStyle = dateStyle;//格式化显示 
                             break;

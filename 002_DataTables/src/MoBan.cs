@@ -314,9 +314,10 @@ namespace DataTables
 
         private void tex_Validating(object sender, System.ComponentModel.CancelEventArgs e)
         {
-            // Writes the editor text into column 8 of the row it was opened on. This depends on
-            // rowProp still being set from that click.
-            if (xmlStr.Length > 20 && rowProp.Merge)
+            // Writes the editor text into column 8 of the row it was opened on, if that row is
+            // still merged.
+            RowProp prop = XmlDeserializeRowProp("" + this[6, texRow].Value);
+            if (prop != null && prop.Merge)
             {
                 this[8, texRow].Value = tex.Text;
             }
@@ -403,7 +404,7 @@ namespace DataTables
             MB_Setup.Lb_lk = new List<int>();
             for (int i = 0; i < this.ColumnCount; i++)
             {
-                MB_Setup.Lb_lk.Add(this.Columns[i].Width);
+                MB_Setup.Lb_lk.Add(ceiling(this.Columns[i].Width / MB_Setup.xtxsbl, 1));
                 if (this.Columns[i].Visible)
                 {
                     TableSetup.PWidth += this.Columns[i].Width;
@@ -522,9 +523,10 @@ namespace DataTables
                 m.Rq = DateTime.Now.ToString("yyyy-MM-dd HH:mm");
                 m.BH = MB_Setup.banbenhao;
 
+                bool saved;
                 if (bc_bf == "")
                 {
-                    if (m.XmlSerializeTable(path + @"\T_biao.xml", m))
+                    if (saved = m.XmlSerializeTable(path + @"\T_biao.xml", m))
                     {
                         m_setup.XmlSerialize(Application.StartupPath + @"\MB_Setup.xml", m_setup);
                         if (File.Exists(path + @"\T_biao_default.xml")) { File.Delete(path + @"\T_biao_default.xml"); }
@@ -539,12 +541,12 @@ namespace DataTables
                     string path1 = Application.StartupPath + @"\BAK\" + dir;
                     if (!Directory.Exists(path1)) { Directory.CreateDirectory(path1); }
                     string path2 = path1 + @"\" + filename + "_" + DateTime.Now.ToString("yyyy-MM-dd_HHmm") + ".xml";
-                    m.XmlSerializeTable(path2, m);
+                    saved = m.XmlSerializeTable(path2, m);
                     // Only "bf" shows a message. Other non-empty values back up silently.
-                    if (bc_bf == "bf") MessageBox.Show(filename + " 已经备份 确定退出.", "备份", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                    if (saved && bc_bf == "bf") MessageBox.Show(filename + " 已经备份 确定退出.", "备份", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
-                // The unsaved flag is cleared even on the backup path.
-                TableSetup.bool_save = false;
+                // The unsaved flag is cleared once the table or its backup is written.
+                if (saved) TableSetup.bool_save = false;
             }
             catch (Exception ex)
             {
@@ -772,7 +774,7 @@ namespace DataTables
                 List<string> lst = null;
                 if (("" + dgv["删除标志", i].Value) != "")
                 {
-                    string sgly = dgv["施工说明", i].Value.ToString();
+                    string sgly = "" + dgv["施工说明", i].Value;
                     // Aborts the whole pass, not just this row, when the text is over 1100
                     // characters.
                     if (sgly.Length > 1100)

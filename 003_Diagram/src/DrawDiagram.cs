@@ -175,9 +175,9 @@ namespace Diagram
 
         private void numericUpDown1_MouseWheel(object sender, MouseEventArgs e)
         {
-            // Step the page by one per wheel notch, never below 0, and mark the event handled so
-            // the default wheel step is not applied as well.
-            if (e.Delta > 0)
+            // Step the page by one per wheel notch, within the box's range, and mark the event
+            // handled so the default wheel step is not applied as well.
+            if (e.Delta > 0 && numericUpDown1.Value < numericUpDown1.Maximum)
                 numericUpDown1.Value++;
             else if (e.Delta < 0 && numericUpDown1.Value > 0)
                 numericUpDown1.Value--;
@@ -1335,6 +1335,9 @@ namespace Diagram
             }
             else
             {
+                // A search may have narrowed dt, so the whole library is read before the number
+                // is looked up or a new one is given.
+                huoqujiantushuju();
                 // The filter text is placed straight into the expression, so a non-numeric number
                 // makes Select throw.
                 DataRow[] dataRow = dt.Select("序号 =" + textBoxNumber.Text + "");
@@ -1353,12 +1356,12 @@ namespace Diagram
 
                     int yy = met.TextToInt(textBoxNumber.Text);
                     // New sketch numbers must be in the range 8000 to 9999. Anything else takes
-                    // the last row's number plus one, with a message shown unless the box was
-                    // empty or zero.
+                    // the library's highest number plus one, with a message shown unless the box
+                    // was empty or zero.
                     if (yy < 8000 || yy >= 10000)
                     {
                         if (yy != 0) MessageBox.Show("添加缩略图编号规则错误，已按规则结果添加简图，如果是修改常用组合简图，需要修改提交才能生效！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                        yy = int.Parse(dt.Rows[dt.Rows.Count - 1][1].ToString()) + 1;
+                        yy = int.Parse(dt.Compute("max(序号)", "").ToString()) + 1;
                     }
 
                     // The field order here matches the dt columns read by huoqujiantushuju and
@@ -1825,6 +1828,9 @@ namespace Diagram
 
                     foreach (string ss in shapeDetails)
                     {
+                        // CAD gets polylines only; rectangle, circle and arc tokens start with a
+                        // letter and are left out.
+                        if (char.IsLetter(ss[0])) continue;
                         string[] details = ss.Split(',');
 
                         double[] coordinate = new double[details.Length];

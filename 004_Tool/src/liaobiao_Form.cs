@@ -522,7 +522,9 @@ namespace Tool
 
         private void 料表保存_Click(object sender, EventArgs e)
         {
-            if(textBox1.Text.Trim() != "")
+            // With no opened file there is no folder to save into, so the table is saved as.
+            if (t_setup.Open_path.LastIndexOf("\\") < 0) 料表另存为_Click(null, null);
+            else if(textBox1.Text.Trim() != "")
             {
                 string path = t_setup.Open_path.Substring(0, t_setup.Open_path.LastIndexOf("\\"));
                 if (!Directory.Exists(path))
@@ -537,7 +539,7 @@ namespace Tool
         //另存为
         private void 料表另存为_Click(object sender, EventArgs e)
         {
-            string path = t_setup.Open_path.Substring(0, t_setup.Open_path.LastIndexOf("\\"));
+            string path = t_setup.Open_path.Substring(0, Math.Max(0, t_setup.Open_path.LastIndexOf("\\")));
             string filename = met.Saveas(path, "序列化文件(*.dat)|*.dat|所有文件(*.*)|*.*", @"D:\", textBox1.Text + ".dat");
             if (filename.Contains("无效"))
             {

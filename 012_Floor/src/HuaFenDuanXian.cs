@@ -702,8 +702,9 @@ namespace Floor
 				this.f_setup.dbkj = this.comboBox_dbkj.Text;
 				this.f_setup.jtqy = this.comboBox_jtqy.Text;
 				this.f_setup.pjxx = this.comboBox_pjxx.Text;
-				this.f_setup.qscd1 = int.Parse(this.comboBox_qscd1.Text);
-				this.f_setup.qscd2 = int.Parse(this.comboBox_qscd2.Text);
+				// A named start option such as "大放脚自然断-1" is stored as its code, -1.
+				this.f_setup.qscd1 = int.Parse(Regex.Match(this.comboBox_qscd1.Text, @"-?\d+$").Value);
+				this.f_setup.qscd2 = int.Parse(Regex.Match(this.comboBox_qscd2.Text, @"-?\d+$").Value);
 				this.f_setup.yccd1 = int.Parse(this.comboBox_yccd1.Text);
 				// Over 6000, the second stock length is 3000 shorter. For example, 9000 gives
 				// 6000, and 6000 stays 6000.

@@ -368,18 +368,18 @@ namespace Pillar
         private void textBox_jmtzg_TextChanged(object sender, EventArgs e)
         {
             // The value is only saved once the text has at least 2 characters, or 3 in the next
-            // handler, so partial entries are not saved; any non-digit input throws.
-            if (textBox_jmtzg.Text.Length > 1)
+            // handler, so partial entries are not saved; non-digit input keeps the stored value.
+            if (textBox_jmtzg.Text.Length > 1 && int.TryParse(textBox_jmtzg.Text, out int jmtzg))
             {
-                p_setup.jmtzg = int.Parse(textBox_jmtzg.Text);
+                p_setup.jmtzg = jmtzg;
             }
         }
 
         private void textBox_jmtjg_TextChanged(object sender, EventArgs e)
         {
-            if (textBox_jmtjg.Text.Length > 2)
+            if (textBox_jmtjg.Text.Length > 2 && int.TryParse(textBox_jmtjg.Text, out int jmtjg))
             {
-                p_setup.jmtjg = int.Parse(textBox_jmtjg.Text);
+                p_setup.jmtjg = jmtjg;
             }
         }
 
@@ -1458,8 +1458,9 @@ namespace Pillar
                         if (zj2.Length > 2) dgv[23, dqhs+1].Value = zj2.Substring(1);
                         //--------保存本层上截面搭接方式；
                         本层上_上层下接头();
-                        if (tzh_jt1.Length > 2)dgv[26, dqhs].Value = tzh_jt1.Substring(1);
-                        if(tzh_jt2.Length>2)dgv[27, dqhs+1].Value = tzh_jt2.Substring(1);
+                        // Labels start with "+", the symbols ($, {, }) stand alone.
+                        if (tzh_jt1.Length > 2)dgv[26, dqhs].Value = tzh_jt1.Substring(tzh_jt1.StartsWith("+") ? 1 : 0);
+                        if(tzh_jt2.Length>2)dgv[27, dqhs+1].Value = tzh_jt2.Substring(tzh_jt2.StartsWith("+") ? 1 : 0);
                     }
                 }
                 catch (Exception ex)

@@ -104,7 +104,7 @@ Public Class JiChu
                 Next
 
 
-                ' tY ends up holding the smallest X and tX the smallest Y. Both start at 0.
+                ' tY ends up holding the smallest X and tX the smallest Y.
                 Dim tY As Single = 0, tX As Single = 0
                 If JLines.Count > 0 Then
                     tY = JLines.Min(Function(pt) pt.MinPoint.X)
@@ -113,8 +113,8 @@ Public Class JiChu
                 If PLines.Count > 0 Then
                     Dim mins As Single = PLines.Min(Function(pt) pt.MinPoint.X)
                     Dim mins2 As Single = PLines.Min(Function(pt) pt.MinPoint.Y)
-                    tY = Math.Min(tY, mins)
-                    tX = Math.Min(tX, mins2)
+                    tY = If(JLines.Count > 0, Math.Min(tY, mins), mins)
+                    tX = If(JLines.Count > 0, Math.Min(tX, mins2), mins2)
                 End If
 
 

@@ -187,9 +187,9 @@ namespace Publics
                                 int y = (int)t2.InsertionPoint[1];
                                 if (re.Contains(x, y))
                                 {
-                                    // The tail is appended after an extra "@". The tail text is
-                                    // emptied but not deleted from the drawing.
-                                    t2.TextString = t2.TextString + "@" + c_Text.TextString;
+                                    // The tail, which starts with "@", is appended. The tail text
+                                    // is emptied but not deleted from the drawing.
+                                    t2.TextString = t2.TextString + c_Text.TextString;
                                     c_Text.TextString = "";
 
                                     //解决ArrayList删除索引8，8后面的位置变到索引7的问题=>先删最大的

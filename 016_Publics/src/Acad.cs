@@ -792,9 +792,8 @@ namespace Publics
                 qdzb.Sort();
                 int del = 0;
                 // After sorting, any value closer than gldyxt to the last kept value is dropped.
-                // Because the loop limit is read from the shrinking list, the final entries may
-                // not be compared. Example: 0, 10, 300 with gldyxt 50 removes 10.
-                for (int i = 0; i < qdzb.Count - 2; i++)
+                // Example: 0, 10, 20, 300 with gldyxt 50 keeps 0 and 300.
+                while (del < qdzb.Count - 1)
                 {
                     if (qdzb[del + 1] < qdzb[del] + gldyxt)
                         qdzb.RemoveAt(del + 1);

@@ -788,7 +788,7 @@ namespace Publics
          public string jtxs(float zj, string bz)
          {
              string result = ">3500";
-             Regex reg = new Regex(@"<(\d+)\?");
+             Regex reg = new Regex(@"<(\d+)\?(\d+\.?\d*)");
              for (Match m = reg.Match(bz); m.Success; m = m.NextMatch())
              {
                  int regInt = TextToInt(m.Value);

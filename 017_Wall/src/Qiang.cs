@@ -911,9 +911,7 @@ namespace Wall
                     xs = "C";
                 }
             }
-            // Integer division: the spacing is an int, so the quotient is truncated before the 0.3
-            // is added.
-            if (bw == "无骨架") gs = (int)Math.Round((qc - z1 - z2 + 100) / cjmw + 0.3);
+            if (bw == "无骨架") gs = (int)Math.Round((qc - z1 - z2 + 100) / (double)cjmw + 0.3);
             else gs = lagougenshu(cjmw, mgsl, xs);
             DataRow loudayinqiang = dt.NewRow();
             // Trough length is the wall height less the fill difference, plus twice the perimeter
@@ -1072,6 +1070,7 @@ namespace Wall
                 dt1.DefaultView.Sort = "C3 ASC, C2 ASC, C1 ASC, C4 ASC";
                 DataTable dt2 = dt1.DefaultView.ToTable();
                 int total = dt2.Rows.Count;
+                if (total == 0) return dt;
                 // The merge starts from the last sorted row and walks upward. Each row that
                 // matches the running key takes over the accumulated count, and the row below it
                 // is removed.
@@ -1098,8 +1097,7 @@ namespace Wall
                     // Compute still reads it back as a number.
                     dt2.Rows[i][4] = gs;
                 }
-                // Labels only the first merged row. If the filter at 919 moved nothing, dt2 is
-                // empty, and both this line and 928 throw.
+                // Labels only the first merged row.
                 dt2.Rows[0][0] = "骨架";
                 for (int i = 0; i < dt2.Rows.Count; i++)
                 {

@@ -98,6 +98,8 @@ Public Class RaftTests
         JiChu.筏设 = Nothing : JiChu.Open_SZ()
         Assert.Equal(12000, JiChu.筏设.F4)
         Ui.ClickItem(f, "拾取ToolStripMenuItem")
+        '只拾到多段线时也移到原点
+        Assert.Equal({0F, 0F}, JiChu.筏板.Layers("图1").Cast(Of J_LineS).Select(Function(l) {l.MinPoint.X, l.MinPoint.Y}).Single)
         Ui.ClickItem(f, "生成边线ToolStripMenuItem")
         '放置集水坑：两点框出坑底；树中列出，点它表中是它的数据
         Ui.ClickItem(f, "放置集水坑ToolStripMenuItem")
