@@ -794,8 +794,7 @@ namespace Publics
                  int regInt = TextToInt(m.Value);
                  if (zj < regInt)
                  {
-                     Match match = Regex.Match(m.Value, @"<(\d+)\?(\d+\.?\d*)");
-                     result = match.Groups[2].Value;
+                     result = m.Groups[2].Value;
                      break;
                  }
              }
