@@ -66,7 +66,8 @@ public class OutputTests : IDisposable
 
     internal static string PdfText(string file) { return Run("pdftotext", "-layout \"" + file + "\" -"); }
 
-    /// <summary>Answers the print dialog with OK, presses the preview's print button and closes the preview; returns the text of the PDF that the queue writes.</summary>
+    /// <summary>Answers the print dialog with OK, lets the preview draw, presses its print button and closes it; returns the text of the PDF that the queue writes.
+    /// (Under Mono a document that the print dialog left with its status controller goes to the printer as the preview draws it.)</summary>
     internal static string Printed(Action print)
     {
         string dir = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF");
@@ -76,6 +77,7 @@ public class OutputTests : IDisposable
         {
             Modal.Reply(pv =>
             {
+                pv.Refresh();
                 ToolBar tb = pv.Controls.OfType<ToolBar>().First();
                 typeof(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tb, new object[] { new ToolBarButtonClickEventArgs(tb.Buttons[0]) });
                 pv.Close();

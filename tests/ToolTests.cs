@@ -32,8 +32,6 @@ public class ToolTests : IDisposable
 
     static void Click(Form f, string button) { Get<Button>(f, button).PerformClick(); }
 
-    static IEnumerable<Button> Buttons(Control c) { return c.Controls.OfType<Button>().Concat(c.Controls.Cast<Control>().SelectMany(Buttons)); }
-
     internal static string Field(string entity, string key)
     {
         return entity.Split('\t').First(kv => kv.StartsWith(key + "=")).Substring(key.Length + 1);
@@ -101,7 +99,7 @@ public class ToolTests : IDisposable
         f.Dispose();
     }
 
-    /// <summary>Draws a document's pages as the print system asks for them, on white bitmaps: there is no printer here.</summary>
+    /// <summary>Draws a document's pages as the print system asks for them, on white bitmaps.</summary>
     static List<Bitmap> Pages(PrintDocument doc)
     {
         MethodInfo onPrintPage = typeof(PrintDocument).GetMethod("OnPrintPage", BindingFlags.NonPublic | BindingFlags.Instance);
@@ -153,20 +151,9 @@ public class ToolTests : IDisposable
         Form f = new Tool.BarcodeCardForm();
         f.Show();
         foreach (string kv in "textBox_bt=Tags textBox_xm=Project textBox_bhqz=P textBox_qzbh=1-25".Split(' ')) Get<TextBox>(f, kv.Split('=')[0]).Text = kv.Split('=')[1];
-        List<Bitmap> pages = null;
-        // OK in the print dialog; the preview (with Mono's "no printers" message over it) gives its document.
-        Modal.Reply(print =>
-        {
-            Form[] open = Application.OpenForms.Cast<Form>().ToArray();
-            Modal.Reply(preview =>
-            {
-                pages = Pages(((PrintPreviewDialog)preview).Document);
-                foreach (Form x in Application.OpenForms.Cast<Form>().Except(open).Reverse().ToArray()) x.Close();
-            });
-            Buttons(print).First(b => b.Text == "OK").PerformClick();
-        });
-        Click(f, "打印预览");
+        Assert.Contains("ProjectTags", OutputTests.Printed(() => Click(f, "打印预览")));
         Assert.True(f.IsDisposed);
+        List<Bitmap> pages = Pages((PrintDocument)typeof(Tool.BarcodeCardForm).GetField("pdDocument", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f));
         Assert.Equal(3, pages.Count);
         Assert.True(Enumerable.Range(0, 10).All(card => Logo(pages[0], card)));
         Assert.Equal(new[] { true, true, true, true, true, false }, Enumerable.Range(0, 6).Select(card => Logo(pages[2], card)));
